@@ -214,7 +214,7 @@ Partial Public Class BRIVOBEXBaseClass
                 dbC.CommandTimeout = inCommandTimeout
 
                 If inTransaction Is Nothing Then
-                    rowsAffected = CInt(SCLdbExecuteNonQuery(SCLdbQueryType.ExecuteNonQuery, newDB, dbC))
+                    rowsAffected = newDB.ExecuteNonQuery(dbC)
                 Else
                     rowsAffected = newDB.ExecuteNonQuery(dbC, inTransaction)
                 End If
@@ -313,7 +313,7 @@ Partial Public Class BRIVOBEXBaseClass
                 dbC.CommandTimeout = inCommandTimeout
 
                 If inTransaction Is Nothing Then
-                    rowsAffected = CInt(SCLdbExecuteNonQuery(SCLdbQueryType.ExecuteNonQuery, newDB, dbC))
+                    rowsAffected = newDB.ExecuteNonQuery(dbC)
                 Else
                     rowsAffected = newDB.ExecuteNonQuery(dbC, inTransaction)
                 End If
@@ -562,7 +562,7 @@ Partial Public Class BRIVOBEXBaseClass
             dbC.CommandTimeout = inCommandTimeout
 
             If inTransaction Is Nothing Then
-                rowsAffected = CInt(SCLdbExecuteNonQuery(SCLdbQueryType.ExecuteNonQuery, newDB, dbC))
+                rowsAffected = newDB.ExecuteNonQuery(dbC)
             Else
                 rowsAffected = newDB.ExecuteNonQuery(dbC, inTransaction)
             End If

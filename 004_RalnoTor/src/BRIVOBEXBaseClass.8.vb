@@ -380,14 +380,6 @@ Partial Public Class BRIVOBEXBaseClass
 
 #Region "   Enum values for filetypes used by windows applications"
 
-    Public Enum FileType
-        PDF
-        TIFF
-        JPEG
-        GIF
-        BMP
-        PNG
-    End Enum
 
 #End Region
 

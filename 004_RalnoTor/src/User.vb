@@ -2,9 +2,9 @@ Imports Microsoft.Practices.EnterpriseLibrary.Data
 Imports System.Data.OleDb
 Public Class User
     Inherits BRIVOBEXBaseClass
-    Private dbConn As New OleDbConnection
-    Private dbAdap As New OleDbDataAdapter
-    Private dbComm As New OleDbCommand
+    Private dbConn As OleDbConnection
+    Private dbAdap As OleDbDataAdapter
+    Private dbComm As OleDbCommand
 #Region "Variables / Constructor"
     'Variables 
     Private mSysRef As Integer = -1

@@ -5,9 +5,9 @@ Imports Microsoft.Practices.EnterpriseLibrary.Data.Sql
 Public Class UserFunctions
     Inherits BRIVOBEXBaseClass
 
-    Dim dbConn As OleDbConnection = New OleDbConnection
-    Dim dbAdap As OleDbDataAdapter = New OleDbDataAdapter
-    Dim dbComm As OleDbCommand = New OleDbCommand
+    Dim dbConn As OleDbConnection
+    Dim dbAdap As OleDbDataAdapter
+    Dim dbComm As OleDbCommand
     Dim mSysRef As Integer
     Dim mFunctionDescription As String
     Dim mFunctionID As String

@@ -13,9 +13,9 @@ Imports Microsoft.Office.Interop
 ''' </summary>
 Public Class UserRole
     Inherits BRIVOBEXBaseClass
-    Private dbConn As OleDbConnection = New OleDbConnection
-    Private dbAdap As OleDbDataAdapter = New OleDbDataAdapter
-    Private dbComm As OleDbCommand = New OleDbCommand
+    Private dbConn As OleDbConnection
+    Private dbAdap As OleDbDataAdapter
+    Private dbComm As OleDbCommand
 
     Private mSysRef As Integer
     Private mRoleDescription As String
