@@ -5,4 +5,6 @@ set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
 db/start.sh
+stubs/DeviceStandIn/start.sh
+trap stubs/DeviceStandIn/stop.sh EXIT
 xvfb-run -a dotnet test Suite.sln "$@"

@@ -43,7 +43,7 @@ namespace ScanFrontLib
 
             OpenQA.Selenium.Support.UI.WebDriverWait wait = new OpenQA.Selenium.Support.UI.WebDriverWait(driver, TimeSpan.FromSeconds(6));
 
-            driver.Navigate().GoToUrl("http://www.canon.com/lms/license/");
+            driver.Navigate().GoToUrl(System.Configuration.ConfigurationManager.AppSettings["LicencePortalUrl"] ?? "http://www.canon.com/lms/license/");
 
             wait.Until(x => x.FindElement(By.Id("text-field-license-access-number"))).SendKeys("XXXX-XXXX-XXXX-XXXX");
 

@@ -6,6 +6,7 @@ using OpenQA.Selenium;
 using OpenQA.Selenium.Chrome;
 using OpenQA.Selenium.Support.UI;
 using SeleniumExtras.WaitHelpers;
+using ExpectedConditions = SeleniumExtras.WaitHelpers.ExpectedConditions;
 
 namespace ScanFrontLib
 {
@@ -44,9 +45,9 @@ namespace ScanFrontLib
 
         public static IWebDriver SetupChromeBrowser(IWebDriver driver, string chromeDriverUserPath = "")
         {
-            // chromedriver is loaded from the Data folder under the current directory, not from
-            // PATH. The working directory therefore decides which files are used.
-            ChromeDriverService chromeService = ChromeDriverService.CreateDefaultService(Path.Combine(Environment.CurrentDirectory, "Data"));
+            // chromedriver is loaded from the folder the ChromeDriverFolder setting names, else from
+            // the Data folder under the current directory, not from PATH.
+            ChromeDriverService chromeService = ChromeDriverService.CreateDefaultService(System.Configuration.ConfigurationManager.AppSettings["ChromeDriverFolder"] ?? Path.Combine(Environment.CurrentDirectory, "Data"));
 
             chromeService.HideCommandPromptWindow = true;
             Dictionary<string, Object> chromePrefs = new Dictionary<string, Object>();
@@ -57,9 +58,9 @@ namespace ScanFrontLib
             chromePrefs.Add("directory_upgrade", true);
 
             var cOption = new ChromeOptions();
-            // The bundled portable Chrome is used in place of any installed browser, so it must
-            // match the driver in Data.
-            cOption.BinaryLocation = Path.Combine(Environment.CurrentDirectory, "Data", "GoogleChromePortable", "App", "Chrome-bin", "chrome.exe");
+            // The browser the ChromeBinaryPath setting names, else the bundled portable Chrome, is
+            // used in place of any installed browser, so it must match the driver.
+            cOption.BinaryLocation = System.Configuration.ConfigurationManager.AppSettings["ChromeBinaryPath"] ?? Path.Combine(Environment.CurrentDirectory, "Data", "GoogleChromePortable", "App", "Chrome-bin", "chrome.exe");
             cOption.AddUserProfilePreference("download", chromePrefs);
             cOption.AddArguments("disable-infobars");
             cOption.AddArguments("test-type");
@@ -68,6 +69,8 @@ namespace ScanFrontLib
             cOption.AddArguments("no-sandbox");
             cOption.AddArguments("lang=en-GB");
             cOption.AddArguments("ignore-certificate-errors");
+            // Further arguments, space-separated, from the ChromeArguments setting (e.g. "headless").
+            cOption.AddArguments((System.Configuration.ConfigurationManager.AppSettings["ChromeArguments"] ?? "").Split(new[] { ' ' }, StringSplitOptions.RemoveEmptyEntries));
             // The download folder is created before the browser starts, so downloads always have a
             // target.
             if (!Directory.Exists(Path.Combine(Environment.CurrentDirectory, "Downloads")))
