@@ -312,11 +312,11 @@ Public Class BRIVOBEXBaseForm
                             tmpControl = Nothing
 
                             If inMode = ObjectStatus.Edit Or inMode = ObjectStatus.Create Then
-                                ' Number boxes record scltext rather than Text.
-                                UpdateChangesTable(tmpObj.name, tmpObj.scltext)
+                                ' Number boxes record brivobexText rather than Text.
+                                UpdateChangesTable(tmpObj.name, tmpObj.brivobexText)
                             End If
                             If inMode = ObjectStatus.Saving Then
-                                UpdateChangesTable(tmpObj.name, "", tmpObj.scltext)
+                                UpdateChangesTable(tmpObj.name, "", tmpObj.brivobexText)
                             End If
 
                         Case "BRIVOBEXNumberBox"
@@ -345,10 +345,10 @@ Public Class BRIVOBEXBaseForm
                             tmpControl = Nothing
 
                             If inMode = ObjectStatus.Edit Or inMode = ObjectStatus.Create Then
-                                UpdateChangesTable(tmpObj.name, tmpObj.scltext)
+                                UpdateChangesTable(tmpObj.name, tmpObj.brivobexText)
                             End If
                             If inMode = ObjectStatus.Saving Then
-                                UpdateChangesTable(tmpObj.name, "", tmpObj.scltext)
+                                UpdateChangesTable(tmpObj.name, "", tmpObj.brivobexText)
                             End If
 
                         Case "RichTextBox"

@@ -35,7 +35,6 @@ Partial Public Class BRIVOBEXBaseForm_Material
 #End Region
 
 #Region "BRIVOBEXScreenshot"
-    Private Const SRCCOPY As Int32 = &HCC0020
 
     ''' <summary>
     ''' The method returns the saved path, or "" when the dialog is cancelled; callers test for "".

@@ -283,6 +283,39 @@ Public Class BRIVOBEXSearchTextbox
         Me.Refresh()
     End Sub
 
+    ''' <summary>
+    ''' Looks the typed text up in _SearchForm, a lookup form that returns a row (such as a
+    ''' BRIVOBEXFrmViewTable opened to return the SysRef): one match is taken at once when
+    ''' _Accept_If_One_Record_Found, otherwise the list is shown to pick from. inShowAll searches with
+    ''' no filter. When nothing is picked the selection is cleared, unless inKeepSelectionIfNoneFound.
+    ''' </summary>
+    Private Sub DoSearch(ByVal inShowAll As Boolean, ByVal inKeepSelectionIfNoneFound As Boolean)
+        If _SearchForm Is Nothing Then Exit Sub
+        Dim searchForm As Object = _SearchForm
+        Dim filter As String = If(inShowAll, "", txtTextBox.Text.Trim)
+        searchForm._SysRef = -1
+        searchForm._SelectedRow = Nothing
+        If _Accept_If_One_Record_Found Then
+            searchForm.SearchAndGo(filter)
+        Else
+            searchForm.txtFilter.Text = filter
+            searchForm.btnSearch.PerformClick()
+            searchForm.ShowDialog()
+        End If
+
+        Dim newSysRef As Integer = CInt(RalnoTor.BRIVOBEXBaseClass.NVL(searchForm._SysRef, -1))
+        If newSysRef = -1 AndAlso searchForm._SelectedRow Is Nothing AndAlso inKeepSelectionIfNoneFound Then Exit Sub
+
+        RaiseEvent SelectedItem_BeforeChanged(Me._SysRef)
+        Me._SysRef = newSysRef
+        Me._SelectedRow = Nothing
+        If searchForm._SelectedRow IsNot Nothing Then
+            Me._SelectedRow = CType(searchForm._SelectedRow.ListObject, DataRowView).Row
+        End If
+        Me.SelectedItem = True
+        RaiseEvent SelectedItem_Changed()
+    End Sub
+
     Private Sub TabOut()
         Me.btnFind.Focus()
         My.Computer.Keyboard.SendKeys("{TAB}")

@@ -111,7 +111,7 @@ Public Class BRIVOBEXWordAutomation
                                     End If
                                     tbl.Cell(1, cols_loop + 1).Borders(WdBorderType.wdBorderBottom).LineStyle = 1
                                     tbl.Cell(1, cols_loop + 1).Borders(WdBorderType.wdBorderBottom).LineWidth = WdLineWidth.wdLineWidth050pt
-                                    tbl.Cell(1, cols_loop + 1).Borders(WdBorderType.wdBorderBottom).Color = vbBlack
+                                    tbl.Cell(1, cols_loop + 1).Borders(WdBorderType.wdBorderBottom).Color = WdColor.wdColorBlack
                                 Next
                                 'Detail
                                 For rows_loop = 0 To dt.Rows.Count - 1
@@ -122,7 +122,7 @@ Public Class BRIVOBEXWordAutomation
                                             tbl.Cell(rows_loop + 2, cols_loop + 1).Range.Font.Bold = True
                                             tbl.Cell(rows_loop + 2, cols_loop + 1).Borders(WdBorderType.wdBorderTop).LineStyle = 1
                                             tbl.Cell(rows_loop + 2, cols_loop + 1).Borders(WdBorderType.wdBorderTop).LineWidth = WdLineWidth.wdLineWidth050pt
-                                            tbl.Cell(rows_loop + 2, cols_loop + 1).Borders(WdBorderType.wdBorderTop).Color = vbBlack
+                                            tbl.Cell(rows_loop + 2, cols_loop + 1).Borders(WdBorderType.wdBorderTop).Color = WdColor.wdColorBlack
                                         Else
                                             tbl.Cell(rows_loop + 2, cols_loop + 1).Range.Font.Bold = 0
                                         End If

@@ -181,7 +181,7 @@ Public Class GenericReportingTool
             Me.tbMain.Focus()
         Catch ex As Exception
             Dim logger As New RalnoTor.ErrorLogger
-            logger.GenerateError(ex.Message, "GenericReportingTool.btnGenerate_Click")
+            logger.ErrorLog(ex, "GenericReportingTool.btnGenerate_Click")
             MessageBox.Show(ex.Message)
         End Try
     End Sub

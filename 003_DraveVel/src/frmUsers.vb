@@ -54,7 +54,7 @@ Public Class frmUsers
         Try
             Dim sp As String = "sp_subagent_findall"
 
-            Dim dt As DataTable = GetList(sp)
+            Dim dt As DataTable = BRIVOBEXBaseClass.GetList(sp)
 
             dt.Columns.Add(New DataColumn("CodeDescript", GetType(String), "code + ': ' + name"))
 

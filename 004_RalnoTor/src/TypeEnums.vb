@@ -47,7 +47,8 @@ Public Module TypeEnums
     End Enum
 
     ''' <summary>
-    ''' How a command is run. SCLdbExecute* take it and run the command they are given.
+    ''' How a command is run. SCLdbExecute* take it and run the command they are given. DraveVel
+    ''' also names it BRIVOBEXDbQueryType.
     ''' </summary>
     Public Enum SCLdbQueryType
         ExecuteDataSet
@@ -59,6 +60,9 @@ Public Module TypeEnums
         StoredProcedure
         Insert
         Update
+        Select_None_Parameterized = ExecuteDataSet
+        Insert_Parameterized = Insert
+        Update_Parameterized = Update
     End Enum
 
     ''' <summary>

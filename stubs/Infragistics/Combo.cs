@@ -45,7 +45,6 @@ public class UltraCombo : Control
         return pd == null ? item : pd.GetValue(item);
     }
 
-    // Each item's value and shown text.
     internal IEnumerable<KeyValuePair<object, string>> Choices() =>
         Items.Cast<object>().Select(i => new KeyValuePair<object, string>(Field(i, ValueMember), Convert.ToString(Field(i, DisplayMember))));
 

@@ -6,13 +6,13 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
 using System.Linq;
+using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 
 namespace Infragistics.Win.UltraWinGrid;
 
 public enum ButtonDisplayStyle { OnMouseEnter, Always }
 
-// The display settings of a grid: appearances, overrides and the bands of its data.
 public class UltraGridLayout
 {
     internal readonly UltraGrid Grid;
@@ -48,7 +48,6 @@ public class UltraGridLayout
     public int MaxBandDepth { get; set; } = 100;
     public BandsCollection Bands { get; }
 
-    // The grid's main element; ElementFromPoint finds the row and cell under a point.
     public UIElement UIElement => new UIElement(null) { Locate = p => Grid?.ElementAt(p) ?? new UIElement(null) };
 
     public void PerformAutoResizeColumns(bool sizeHiddenColumns, PerformAutoSizeType autoSizeType, bool includeHeader)
@@ -99,38 +98,34 @@ public class GroupByBox
 public class UltraGridOverride
 {
     private readonly Action touch;
-    private readonly Dictionary<string, Appearance> appearances = new Dictionary<string, Appearance>();
-    private AllowAddNew allowAddNew;
-    private DefaultableBoolean allowDelete, allowRowFiltering, allowUpdate, groupByColumnsHidden, summaryFooterCaptionVisible;
-    private CellClickAction cellClickAction;
-    private FilterUIType filterUIType;
-    private HeaderClickAction headerClickAction;
-    private SelectType selectTypeRow;
-    private SummaryDisplayAreas summaryDisplayArea;
-    private int rowSelectorWidth;
+    private readonly Dictionary<string, object> values = new Dictionary<string, object>();
 
     internal UltraGridOverride(Action touch) { this.touch = touch; }
 
-    private Appearance Get(string name)
+    // Settings the grid draws by are kept here; changing one redraws the grid.
+    private T Get<T>([CallerMemberName] string name = null) => values.TryGetValue(name, out var v) ? (T)v : default;
+    private void Set(object value, [CallerMemberName] string name = null) { values[name] = value; touch(); }
+
+    private Appearance GetA([CallerMemberName] string name = null)
     {
-        if (!appearances.TryGetValue(name, out var a)) appearances[name] = a = new Appearance { Changed = touch };
-        return a;
+        if (!values.TryGetValue(name, out var a)) values[name] = a = new Appearance { Changed = touch };
+        return (Appearance)a;
     }
 
-    private void Put(string name, Appearance a) { if (a != null) a.Changed = touch; appearances[name] = a ?? new Appearance(); touch(); }
+    private void SetA(Appearance a, [CallerMemberName] string name = null) { if (a != null) a.Changed = touch; Set(a ?? new Appearance(), name); }
 
-    public AllowAddNew AllowAddNew { get => allowAddNew; set { allowAddNew = value; touch(); } }
-    public DefaultableBoolean AllowDelete { get => allowDelete; set { allowDelete = value; touch(); } }
-    public DefaultableBoolean AllowRowFiltering { get => allowRowFiltering; set { allowRowFiltering = value; touch(); } }
-    public DefaultableBoolean AllowUpdate { get => allowUpdate; set { allowUpdate = value; touch(); } }
-    public DefaultableBoolean GroupByColumnsHidden { get => groupByColumnsHidden; set { groupByColumnsHidden = value; touch(); } }
-    public DefaultableBoolean SummaryFooterCaptionVisible { get => summaryFooterCaptionVisible; set { summaryFooterCaptionVisible = value; touch(); } }
-    public CellClickAction CellClickAction { get => cellClickAction; set { cellClickAction = value; touch(); } }
-    public FilterUIType FilterUIType { get => filterUIType; set { filterUIType = value; touch(); } }
-    public HeaderClickAction HeaderClickAction { get => headerClickAction; set { headerClickAction = value; touch(); } }
-    public SelectType SelectTypeRow { get => selectTypeRow; set { selectTypeRow = value; touch(); } }
-    public SummaryDisplayAreas SummaryDisplayArea { get => summaryDisplayArea; set { summaryDisplayArea = value; touch(); } }
-    public int RowSelectorWidth { get => rowSelectorWidth; set { rowSelectorWidth = value; touch(); } }
+    public AllowAddNew AllowAddNew { get => Get<AllowAddNew>(); set => Set(value); }
+    public DefaultableBoolean AllowDelete { get => Get<DefaultableBoolean>(); set => Set(value); }
+    public DefaultableBoolean AllowRowFiltering { get => Get<DefaultableBoolean>(); set => Set(value); }
+    public DefaultableBoolean AllowUpdate { get => Get<DefaultableBoolean>(); set => Set(value); }
+    public DefaultableBoolean GroupByColumnsHidden { get => Get<DefaultableBoolean>(); set => Set(value); }
+    public DefaultableBoolean SummaryFooterCaptionVisible { get => Get<DefaultableBoolean>(); set => Set(value); }
+    public CellClickAction CellClickAction { get => Get<CellClickAction>(); set => Set(value); }
+    public FilterUIType FilterUIType { get => Get<FilterUIType>(); set => Set(value); }
+    public HeaderClickAction HeaderClickAction { get => Get<HeaderClickAction>(); set => Set(value); }
+    public SelectType SelectTypeRow { get => Get<SelectType>(); set => Set(value); }
+    public SummaryDisplayAreas SummaryDisplayArea { get => Get<SummaryDisplayAreas>(); set => Set(value); }
+    public int RowSelectorWidth { get => Get<int>(); set => Set(value); }
 
     public AllowColSwapping AllowColSwapping { get; set; }
     public AllowColSizing AllowColSizing { get; set; }
@@ -146,16 +141,16 @@ public class UltraGridOverride
     public SelectType SelectTypeCol { get; set; }
     public UIElementBorderStyle BorderStyleSummaryValue { get; set; }
 
-    public Appearance CardAreaAppearance { get => Get("CardArea"); set => Put("CardArea", value); }
-    public Appearance GroupByRowAppearance { get => Get("GroupByRow"); set => Put("GroupByRow", value); }
-    public Appearance GroupBySummaryValueAppearance { get => Get("GroupBySummaryValue"); set => Put("GroupBySummaryValue", value); }
-    public Appearance HeaderAppearance { get => Get("Header"); set => Put("Header", value); }
-    public Appearance RowAlternateAppearance { get => Get("RowAlternate"); set => Put("RowAlternate", value); }
-    public Appearance RowAppearance { get => Get("Row"); set => Put("Row", value); }
-    public Appearance RowSelectorAppearance { get => Get("RowSelector"); set => Put("RowSelector", value); }
-    public Appearance SelectedRowAppearance { get => Get("SelectedRow"); set => Put("SelectedRow", value); }
-    public Appearance SummaryFooterAppearance { get => Get("SummaryFooter"); set => Put("SummaryFooter", value); }
-    public Appearance SummaryFooterCaptionAppearance { get => Get("SummaryFooterCaption"); set => Put("SummaryFooterCaption", value); }
+    public Appearance CardAreaAppearance { get => GetA(); set => SetA(value); }
+    public Appearance GroupByRowAppearance { get => GetA(); set => SetA(value); }
+    public Appearance GroupBySummaryValueAppearance { get => GetA(); set => SetA(value); }
+    public Appearance HeaderAppearance { get => GetA(); set => SetA(value); }
+    public Appearance RowAlternateAppearance { get => GetA(); set => SetA(value); }
+    public Appearance RowAppearance { get => GetA(); set => SetA(value); }
+    public Appearance RowSelectorAppearance { get => GetA(); set => SetA(value); }
+    public Appearance SelectedRowAppearance { get => GetA(); set => SetA(value); }
+    public Appearance SummaryFooterAppearance { get => GetA(); set => SetA(value); }
+    public Appearance SummaryFooterCaptionAppearance { get => GetA(); set => SetA(value); }
 }
 
 public class BandsCollection : IEnumerable
@@ -200,9 +195,6 @@ public class UltraGridBand
     public bool Hidden { get => hidden; set { hidden = value; Layout.Touch(); } }
     public string SummaryFooterCaption { get => summaryFooterCaption; set { summaryFooterCaption = value; Layout.Touch(); } }
 
-    internal int Depth => ParentBand == null ? 0 : ParentBand.Depth + 1;
-
-    // A setting of this band, else of the layout, else the given default.
     internal T Resolve<T>(Func<UltraGridOverride, T> get, T fallback) where T : struct
     {
         var v = get(Override);
@@ -225,7 +217,6 @@ public class UltraGridBand
         Resolve(o => o.AllowRowFiltering, DefaultableBoolean.False) == DefaultableBoolean.True
         && Resolve(o => o.FilterUIType, FilterUIType.Default) == FilterUIType.FilterRow;
 
-    // The columns shown, in their visible order.
     internal List<UltraGridColumn> VisibleColumns()
     {
         bool hideGrouped = Resolve(o => o.GroupByColumnsHidden, DefaultableBoolean.False) == DefaultableBoolean.True
@@ -257,7 +248,6 @@ public class ColumnsCollection : IEnumerable
     public IEnumerator GetEnumerator() => List.ToArray().GetEnumerator();
 }
 
-// A field of the band's items.
 public class UltraGridColumn
 {
     internal readonly PropertyDescriptor Property;
@@ -317,7 +307,6 @@ public class UltraGridColumn
 
     internal Appearance CellAppearanceIfSet => cellAppearance;
 
-    // The size of this column's cells as drawn.
     public Size CellSizeResolved => new Size(Band.Layout.Grid?.ShownWidth(this) ?? width, Band.Layout.Grid?.RowHeight ?? 20);
 
     // Sizes the column to the widest text of its shown rows, and of its caption when asked.

@@ -36,12 +36,10 @@ public class UltraGridRow
     internal CellsCollection CellsIfMade => cells;
     internal virtual UltraGridCell NewCell(UltraGridColumn column) => new UltraGridCell(this, column);
 
-    // The row's place in the rows collection that holds it.
     public int Index => ParentCollection?.List.IndexOf(this) ?? (IsAddRow ? Grid.Rows.Count : -1);
 
     public bool Expanded { get => expanded; set { expanded = value; Grid.RequestSync(); } }
 
-    // Expands this row and every row below it.
     public void ExpandAll() { SetExpanded(true); Grid.RequestSync(); }
 
     internal void SetExpanded(bool value)
@@ -77,7 +75,7 @@ public class UltraGridGroupByRow : UltraGridRow
         : base(grid, column.Band, null, parent)
     {
         Column = column; Value = value;
-        Rows = new RowsCollection(grid, column.Band, this);
+        Rows = new RowsCollection(grid, column.Band);
     }
 
     public UltraGridColumn Column { get; }
@@ -90,7 +88,6 @@ public class UltraGridGroupByRow : UltraGridRow
         (Column.Header.Caption ?? Column.Key) + ": " + GridData.Format(Value, Column.Format) + " (" + Rows.Count + " item" + (Rows.Count == 1 ? ")" : "s)");
 }
 
-// The row where the user types filter text for each column.
 public class UltraGridFilterRow : UltraGridRow
 {
     internal UltraGridFilterRow(UltraGrid grid, UltraGridBand band) : base(grid, band, null, null) { }
@@ -117,12 +114,11 @@ public class RowsCollection : IEnumerable
 {
     internal readonly UltraGrid Grid;
     internal readonly UltraGridBand Band;
-    internal readonly UltraGridRow Parent;
     internal readonly List<UltraGridRow> List = new List<UltraGridRow>();
 
-    internal RowsCollection(UltraGrid grid, UltraGridBand band, UltraGridRow parent)
+    internal RowsCollection(UltraGrid grid, UltraGridBand band)
     {
-        Grid = grid; Band = band; Parent = parent;
+        Grid = grid; Band = band;
     }
 
     internal void Add(UltraGridRow row) { row.ParentCollection = this; List.Add(row); }
@@ -132,7 +128,6 @@ public class RowsCollection : IEnumerable
     public RowEnumerator GetEnumerator() => new RowEnumerator(List.ToArray());
     IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
 
-    // The empty row at the top or bottom where the user types a new row.
     public UltraGridRow TemplateAddRow => Grid.TemplateAddRow;
 
     public void ExpandAll(bool recursive)
@@ -229,7 +224,6 @@ public class UltraGridCell
     internal ValueList ShownValueList => valueList ?? Column.ValueList;
     internal object ShownEditor => editorComponent ?? Column.EditorComponent;
 
-    // A cell counts as selected when its row is selected.
     public bool Selected => Row.Selected;
 
     public bool CanEnterEditMode => Row.Grid.CanEdit(this);
@@ -254,7 +248,6 @@ public class UltraGridFilterCell : UltraGridCell
     public override string Text => (string)Value;
 }
 
-// One test a row's cell must pass to stay shown.
 public class FilterCondition
 {
     public FilterCondition(UltraGridColumn column, FilterComparisionOperator comparisionOperator, object compareValue)
@@ -382,7 +375,7 @@ public class SummarySettings
                     return sum;
                 case SummaryType.Custom:
                     if (CustomSummaryCalculator == null) return null;
-                    var coll = new RowsCollection(grid, Band, null);
+                    var coll = new RowsCollection(grid, Band);
                     coll.List.AddRange(rows);
                     CustomSummaryCalculator.BeginCustomSummary(this, coll);
                     foreach (var r in rows) CustomSummaryCalculator.AggregateCustomSummary(this, r);

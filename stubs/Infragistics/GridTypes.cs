@@ -110,14 +110,12 @@ public class CancelablePrintPreviewEventArgs : CancelEventArgs
     public UltraGridLayout PrintLayout { get; }
 }
 
-// How a printed grid is laid out on the pages.
 public class LogicalPageLayoutInfo
 {
     // How many pages wide the columns may take; 0 lets them run on.
     public int FitWidthToPages { get; set; }
 }
 
-// The selected rows of a grid, in the order they were selected.
 public class SelectedRowsCollection : IEnumerable
 {
     internal readonly List<UltraGridRow> List = new List<UltraGridRow>();
@@ -132,7 +130,6 @@ public class Selected
     public SelectedRowsCollection Rows { get; } = new SelectedRowsCollection();
 }
 
-// Walks a rows collection; Current is the row.
 public class RowEnumerator : IEnumerator
 {
     private readonly IList<UltraGridRow> rows;
@@ -146,7 +143,6 @@ public class RowEnumerator : IEnumerator
     public void Reset() { pos = -1; }
 }
 
-// Works out a custom summary value over the rows of a band.
 public interface ICustomSummaryCalculator
 {
     void BeginCustomSummary(SummarySettings summarySettings, RowsCollection rows);

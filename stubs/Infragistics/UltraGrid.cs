@@ -56,7 +56,7 @@ public class UltraGrid : UserControl, ISupportInitialize
     public UltraGrid()
     {
         DisplayLayout = new UltraGridLayout(this);
-        dataRows = new RowsCollection(this, null, null);
+        dataRows = new RowsCollection(this, null);
         view = new GridView(this)
         {
             Dock = DockStyle.Fill, VirtualMode = true, AllowUserToAddRows = false, AllowUserToDeleteRows = false,
@@ -105,7 +105,6 @@ public class UltraGrid : UserControl, ISupportInitialize
         set { base.AllowDrop = value; view.AllowDrop = value; }
     }
 
-    #region Data
 
     // A DataTable, DataSet, DataView or list of objects; setting it builds the bands and rows anew.
     public object DataSource
@@ -122,7 +121,7 @@ public class UltraGrid : UserControl, ISupportInitialize
             activeColumn = null;
             Selected.Rows.List.Clear();
             DisplayLayout.BuildBands(rootList);
-            dataRows = new RowsCollection(this, Band0, null);
+            dataRows = new RowsCollection(this, Band0);
             groupRows = null;
             if (Band0 != null) InitializeLayout?.Invoke(this, new InitializeLayoutEventArgs(DisplayLayout));
             ReloadRows();
@@ -179,7 +178,7 @@ public class UltraGrid : UserControl, ISupportInitialize
         foreach (var r in AllDataRows())
             if (r.ListObject != null && !old.ContainsKey(KeyOf(r.ListObject))) old[KeyOf(r.ListObject)] = r;
         var created = new List<UltraGridRow>();
-        dataRows = band0 == null ? new RowsCollection(this, null, null) : Build(band0, rootList, null, old, created);
+        dataRows = band0 == null ? new RowsCollection(this, null) : Build(band0, rootList, null, old, created);
         var live = new HashSet<UltraGridRow>(AllDataRows());
         Selected.Rows.List.RemoveAll(r => !live.Contains(r));
         if (activeRow != null && !activeRow.IsAddRow && !live.Contains(activeRow)) { activeRow = null; activeColumn = null; }
@@ -191,7 +190,7 @@ public class UltraGrid : UserControl, ISupportInitialize
 
     private RowsCollection Build(UltraGridBand band, IList list, UltraGridRow parent, Dictionary<object, UltraGridRow> old, List<UltraGridRow> created)
     {
-        var rows = new RowsCollection(this, band, parent);
+        var rows = new RowsCollection(this, band);
         if (list == null) return rows;
         foreach (var item in list.Cast<object>().ToArray())
         {
@@ -247,7 +246,6 @@ public class UltraGrid : UserControl, ISupportInitialize
         RequestSync();
     }
 
-    // Works out again which rows the column filters hide.
     internal void Refilter()
     {
         foreach (var r in AllDataRows())
@@ -313,7 +311,7 @@ public class UltraGrid : UserControl, ISupportInitialize
     private RowsCollection Group(UltraGridBand band, List<UltraGridRow> rows, int level, UltraGridRow parent, List<UltraGridRow> created)
     {
         var col = band.GroupByColumns[level];
-        var result = new RowsCollection(this, band, parent);
+        var result = new RowsCollection(this, band);
         var cmp = Comparer<object>.Create((a, b) => GridData.Compare(a, b) ?? 0);
         foreach (var g in rows.GroupBy(r => GridData.Format(r.Cells[col].Value, null)).OrderBy(g => g.First().Cells[col].Value, cmp))
         {
@@ -432,15 +430,12 @@ public class UltraGrid : UserControl, ISupportInitialize
     private CellClickAction ClickActionOf(UltraGridColumn col) =>
         col.CellClickAction != CellClickAction.Default ? col.CellClickAction : col.Band.Resolve(o => o.CellClickAction, CellClickAction.Edit);
 
-    // Writes pending edits to the bound data.
     public void UpdateData()
     {
         if (view.IsCurrentCellInEditMode) view.EndEdit();
     }
 
-    #endregion
 
-    #region Activation and selection
 
     internal void ActivateRow(UltraGridRow row, UltraGridColumn column, bool byUser)
     {
@@ -494,7 +489,6 @@ public class UltraGrid : UserControl, ISupportInitialize
         view.FirstDisplayedScrollingRowIndex = Math.Max(0, Math.Min(view.RowCount - 1, first + lines));
     }
 
-    // The element under a point of the grid, carrying the row and cell there.
     internal UIElement ElementAt(Point p)
     {
         SyncIfPending();
@@ -521,9 +515,7 @@ public class UltraGrid : UserControl, ISupportInitialize
 
     internal void RaisePrintPreview(CancelablePrintPreviewEventArgs e) { InitializePrintPreview?.Invoke(this, e); }
 
-    #endregion
 
-    #region Display
 
     internal Appearance WireRepaint(Appearance a) { if (a != null) a.Changed = () => view.Invalidate(); return a; }
 
@@ -541,6 +533,18 @@ public class UltraGrid : UserControl, ISupportInitialize
     {
         base.OnHandleCreated(e);
         if (syncPending) BeginInvoke((MethodInvoker)SyncNow);
+    }
+
+    protected override void OnGotFocus(EventArgs e)
+    {
+        base.OnGotFocus(e);
+        view.Focus();
+    }
+
+    protected override void Dispose(bool disposing)
+    {
+        if (disposing && rootList is IBindingList bl) bl.ListChanged -= OnListChanged;
+        base.Dispose(disposing);
     }
 
     public override void Refresh()
@@ -993,7 +997,8 @@ public class UltraGrid : UserControl, ISupportInitialize
         if (col.DataType == typeof(bool))
         {
             e.PaintBackground(e.ClipBounds, selected);
-            var box = new Rectangle(e.CellBounds.X + (e.CellBounds.Width - 13) / 2, e.CellBounds.Y + (e.CellBounds.Height - 13) / 2, 13, 13);
+            int pad = e.ColumnIndex == 0 ? Math.Min(item.Depth * 16, Math.Max(0, e.CellBounds.Width - 15)) : 0;
+            var box = new Rectangle(e.CellBounds.X + pad + Math.Max(0, (e.CellBounds.Width - pad - 13) / 2), e.CellBounds.Y + (e.CellBounds.Height - 13) / 2, 13, 13);
             var v = cell.Value;
             ControlPaint.DrawCheckBox(e.Graphics, box, (v is bool b && b ? ButtonState.Checked : ButtonState.Normal) | (CanEdit(cell) ? ButtonState.Flat : ButtonState.Inactive));
             e.Handled = true;
@@ -1074,7 +1079,6 @@ public class UltraGrid : UserControl, ISupportInitialize
         list.Focus();
     }
 
-    #endregion
 
     // The DataGridView that draws the grid; Enter outside editing goes to the grid's KeyDown.
     private sealed class GridView : DataGridView

@@ -18,7 +18,6 @@ public enum AlphaBlendMode { Default, Disabled, Standard }
 public enum EditorWithComboValueSource { Default, CheckedItems }
 public enum ItemCheckArea { Default, Item }
 
-// Colours, font and alignment of a grid part, a tab control or a summary.
 public class Appearance
 {
     private Color backColor, backColor2, borderColor, borderColor3DBase, foreColor;
@@ -90,14 +89,12 @@ public class FontData
     }
 }
 
-// A list of choices for a grid cell: stored value and shown text.
 public class ValueList
 {
     public ValueList() { ValueListItems = new ValueListItemsCollection(); }
     public ValueListItemsCollection ValueListItems { get; }
     public int MaxDropDownItems { get; set; } = 8;
 
-    // The shown text of the item holding this value, or null when none does.
     internal string TextOf(object value)
     {
         foreach (ValueListItem i in ValueListItems)
@@ -145,7 +142,6 @@ public class UIElement
     // The row or cell the user can select here, or null over headers and empty space.
     public object SelectableItem { get; }
 
-    // The element at a point of the control's client area.
     public UIElement ElementFromPoint(Point point) => Locate == null ? this : Locate(point);
 
     internal Func<Point, UIElement> Locate;
@@ -160,7 +156,6 @@ public class UIElement
     }
 }
 
-// Event data for a change of one of a control's properties.
 public class PropertyChangedEventArgs : EventArgs
 {
     public PropertyChangedEventArgs(PropChangeInfo changeInfo) { ChangeInfo = changeInfo; }

@@ -20,6 +20,11 @@ namespace Microsoft.Office.Interop.Word
         wdBorderBottom = -3
     }
 
+    public enum WdColor
+    {
+        wdColorBlack = 0
+    }
+
     /// <summary>Line widths in eighths of a point.</summary>
     public enum WdLineWidth
     {
@@ -214,16 +219,16 @@ namespace Microsoft.Office.Interop.Word
         }
 
         /// <summary>An RGB colour as Word takes it: red in the low byte.</summary>
-        public int Color
+        public WdColor Color
         {
             get
             {
                 string hex = Element().Color?.Value;
                 if (hex == null || hex == "auto") return 0;
                 int rgb = Convert.ToInt32(hex, 16);
-                return ((rgb >> 16) & 0xFF) | (rgb & 0xFF00) | ((rgb & 0xFF) << 16);
+                return (WdColor)(((rgb >> 16) & 0xFF) | (rgb & 0xFF00) | ((rgb & 0xFF) << 16));
             }
-            set => Element().Color = string.Format("{0:X2}{1:X2}{2:X2}", value & 0xFF, (value >> 8) & 0xFF, (value >> 16) & 0xFF);
+            set => Element().Color = string.Format("{0:X2}{1:X2}{2:X2}", (int)value & 0xFF, ((int)value >> 8) & 0xFF, ((int)value >> 16) & 0xFF);
         }
     }
 }

@@ -1,0 +1,119 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmRTFFind
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.lblFind = New System.Windows.Forms.Label()
+        Me.txtFind = New System.Windows.Forms.TextBox()
+        Me.chkMatchCase = New System.Windows.Forms.CheckBox()
+        Me.chkWholeWord = New System.Windows.Forms.CheckBox()
+        Me.btnFindNext = New System.Windows.Forms.Button()
+        Me.btnClose = New System.Windows.Forms.Button()
+        Me.SuspendLayout()
+        '
+        'lblFind
+        '
+        Me.lblFind.AutoSize = True
+        Me.lblFind.Location = New System.Drawing.Point(9, 15)
+        Me.lblFind.Name = "lblFind"
+        Me.lblFind.Size = New System.Drawing.Size(59, 13)
+        Me.lblFind.TabIndex = 0
+        Me.lblFind.Text = "Find what:"
+        '
+        'txtFind
+        '
+        Me.txtFind.Location = New System.Drawing.Point(80, 12)
+        Me.txtFind.Name = "txtFind"
+        Me.txtFind.Size = New System.Drawing.Size(220, 22)
+        Me.txtFind.TabIndex = 1
+        '
+        'chkMatchCase
+        '
+        Me.chkMatchCase.AutoSize = True
+        Me.chkMatchCase.Location = New System.Drawing.Point(80, 42)
+        Me.chkMatchCase.Name = "chkMatchCase"
+        Me.chkMatchCase.Size = New System.Drawing.Size(83, 17)
+        Me.chkMatchCase.TabIndex = 2
+        Me.chkMatchCase.Text = "Match case"
+        Me.chkMatchCase.UseVisualStyleBackColor = True
+        '
+        'chkWholeWord
+        '
+        Me.chkWholeWord.AutoSize = True
+        Me.chkWholeWord.Location = New System.Drawing.Point(80, 65)
+        Me.chkWholeWord.Name = "chkWholeWord"
+        Me.chkWholeWord.Size = New System.Drawing.Size(120, 17)
+        Me.chkWholeWord.TabIndex = 3
+        Me.chkWholeWord.Text = "Match whole word"
+        Me.chkWholeWord.UseVisualStyleBackColor = True
+        '
+        'btnFindNext
+        '
+        Me.btnFindNext.Location = New System.Drawing.Point(310, 11)
+        Me.btnFindNext.Name = "btnFindNext"
+        Me.btnFindNext.Size = New System.Drawing.Size(75, 23)
+        Me.btnFindNext.TabIndex = 4
+        Me.btnFindNext.Text = "Find Next"
+        Me.btnFindNext.UseVisualStyleBackColor = True
+        '
+        'btnClose
+        '
+        Me.btnClose.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.btnClose.Location = New System.Drawing.Point(310, 40)
+        Me.btnClose.Name = "btnClose"
+        Me.btnClose.Size = New System.Drawing.Size(75, 23)
+        Me.btnClose.TabIndex = 5
+        Me.btnClose.Text = "Close"
+        Me.btnClose.UseVisualStyleBackColor = True
+        '
+        'frmRTFFind
+        '
+        Me.AcceptButton = Me.btnFindNext
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.CancelButton = Me.btnClose
+        Me.ClientSize = New System.Drawing.Size(395, 92)
+        Me.Controls.Add(Me.btnClose)
+        Me.Controls.Add(Me.btnFindNext)
+        Me.Controls.Add(Me.chkWholeWord)
+        Me.Controls.Add(Me.chkMatchCase)
+        Me.Controls.Add(Me.txtFind)
+        Me.Controls.Add(Me.lblFind)
+        Me.Font = New System.Drawing.Font("Segoe UI", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "frmRTFFind"
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Text = "Find"
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents lblFind As System.Windows.Forms.Label
+    Friend WithEvents txtFind As System.Windows.Forms.TextBox
+    Friend WithEvents chkMatchCase As System.Windows.Forms.CheckBox
+    Friend WithEvents chkWholeWord As System.Windows.Forms.CheckBox
+    Friend WithEvents btnFindNext As System.Windows.Forms.Button
+    Friend WithEvents btnClose As System.Windows.Forms.Button
+End Class
