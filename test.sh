@@ -5,6 +5,10 @@ set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
 db/start.sh
+# A PDF printer (CUPS-PDF, writing to ~/PDF) so that print jobs have a printer.
+pgrep -x cupsd >/dev/null || cupsd
+lpstat -p PDF >/dev/null 2>&1 || lpadmin -p PDF -E -v cups-pdf:/ -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd 2>/dev/null
+lpadmin -d PDF
 stubs/DeviceStandIn/start.sh
 trap stubs/DeviceStandIn/stop.sh EXIT
 xvfb-run -a dotnet test Suite.sln "$@"

@@ -209,6 +209,17 @@ BEGIN
   DELETE c FROM Contact_Details c WHERE c.SysRef = SysRef;
 END //
 
+-- The list viewer's search (BRIVOBEXFrmViewTable) over contact details: SpecificFilter is the
+-- record's table (all tables when empty), Filter a LIKE pattern on description, value and comments,
+-- Top the most rows listed, newest first.
+CREATE PROCEDURE sp_ContactDetail_View(IN SpecificFilter VARCHAR(100), IN Filter VARCHAR(1000), IN Top INT, IN ValidDate DATETIME)
+BEGIN
+  SELECT c.SysRef, c.FK_TableRef, c.FK_SysRef, c.Description, c.Value, c.Comments FROM Contact_Details c
+  WHERE (IFNULL(SpecificFilter, '') = '' OR c.FK_TableRef = SpecificFilter)
+    AND (c.Description LIKE Filter OR c.Value LIKE Filter OR c.Comments LIKE Filter)
+  ORDER BY c.SysRef DESC LIMIT Top;
+END //
+
 -- Documents
 CREATE PROCEDURE sp_Documents_FindFor_FK(IN FK_SysRef INT, IN FK_TableRef VARCHAR(100))
 BEGIN

@@ -14,36 +14,36 @@ Public Class BRIVOBEXActiveXScriptControl
 
         ' Both parts are function arguments, so VBScript evaluates TruePart and FalsePart before
         ' the test. An error in the unused part still fails.
-        sc.AddCode("Function IIF(Expression,TruePart,FalsePart) " & _
-                    "    If Expression Then " & _
-                    "        IIF=TruePart " & _
-                    "    Else " & _
-                    "        IIF=FalsePart " & _
-                    "    End IF " & _
+        sc.AddCode("Function IIF(Expression,TruePart,FalsePart) " & vbCrLf & _
+                    "    If Expression Then " & vbCrLf & _
+                    "        IIF=TruePart " & vbCrLf & _
+                    "    Else " & vbCrLf & _
+                    "        IIF=FalsePart " & vbCrLf & _
+                    "    End IF " & vbCrLf & _
                     "End Function")
 
         ' Null, Empty and whitespace-only strings all count as missing.
-        sc.AddCode("Function NVL(InputValue,ValueIfEmpty) " & _
-                    "    If IsNull(InputValue) Then " & _
-                    "        NVL=ValueIfEmpty " & _
-                    "    Else " & _
-                    "        If IsEmpty(InputValue) Then " & _
-                    "            NVL=ValueIfEmpty " & _
-                    "        Else " & _
-                    "            If Trim(InputValue)="""" Then " & _
-                    "                NVL=ValueIfEmpty " & _
-                    "            Else " & _
-                    "                NVL=InputValue " & _
-                    "            End IF " & _
-                    "        End IF " & _
-                    "    End IF " & _
+        sc.AddCode("Function NVL(InputValue,ValueIfEmpty) " & vbCrLf & _
+                    "    If IsNull(InputValue) Then " & vbCrLf & _
+                    "        NVL=ValueIfEmpty " & vbCrLf & _
+                    "    Else " & vbCrLf & _
+                    "        If IsEmpty(InputValue) Then " & vbCrLf & _
+                    "            NVL=ValueIfEmpty " & vbCrLf & _
+                    "        Else " & vbCrLf & _
+                    "            If Trim(InputValue)="""" Then " & vbCrLf & _
+                    "                NVL=ValueIfEmpty " & vbCrLf & _
+                    "            Else " & vbCrLf & _
+                    "                NVL=InputValue " & vbCrLf & _
+                    "            End IF " & vbCrLf & _
+                    "        End IF " & vbCrLf & _
+                    "    End IF " & vbCrLf & _
                     "End Function")
 
 
         sc.AddCode("Dim SUM_total ")
-        sc.AddCode("Set SUM_total = 0")
+        sc.AddCode("SUM_total = 0")
         sc.AddCode("Dim SUM_count ")
-        sc.AddCode("Set SUM_count = 0")
+        sc.AddCode("SUM_count = 0")
         ' Null or blank entries add 0, and the others are converted with CDbl. For example,
         ' SUM(Array(1,"",2.5)) = 3.5. An empty array (UBound -1) gives 0.
         sc.AddCode("Function SUM(ArrayOfValues) " & vbCrLf & _
@@ -56,12 +56,12 @@ Public Class BRIVOBEXActiveXScriptControl
                     "End Function")
         ' With "42", 5, "0" this gives "00042". Longer input is cut from the left, so "123456", 4
         ' gives "3456".
-        sc.AddCode("Function PadLeft(InputString,TotalWidth,PaddingChar) " & _
-                    "  PadLeft = RIGHT(String(TotalWidth, PaddingChar) & InputString, TotalWidth) " & _
+        sc.AddCode("Function PadLeft(InputString,TotalWidth,PaddingChar) " & vbCrLf & _
+                    "  PadLeft = RIGHT(String(TotalWidth, PaddingChar) & InputString, TotalWidth) " & vbCrLf & _
                     "End Function")
         ' With "ab", 4, "*" this gives "ab**". Longer input keeps its first TotalWidth characters.
-        sc.AddCode("Function PadRight(InputString,TotalWidth,PaddingChar) " & _
-                    "  PadRight = LEFT(InputString & String(TotalWidth, PaddingChar), TotalWidth) " & _
+        sc.AddCode("Function PadRight(InputString,TotalWidth,PaddingChar) " & vbCrLf & _
+                    "  PadRight = LEFT(InputString & String(TotalWidth, PaddingChar), TotalWidth) " & vbCrLf & _
                     "End Function")
 
         sc.AddCode("Dim GetRegexMatch_regEx ")
@@ -135,20 +135,24 @@ Public Class BRIVOBEXActiveXScriptControl
             inValue = ""
         End If
 
-        ' Double quotes are stripped because string values are written into the script inside
-        ' "..." and an inner quote would end the literal.
-        inValue = RalnoTor.BRIVOBEXBaseClass.RemoveChars(inValue.ToString, False, True, True, False).Replace("""", "")
+        ' Dates and numbers keep their type for the Select Case below; any other value is written
+        ' as text.
+        If Not (TypeOf inValue Is Date OrElse (IsNumeric(inValue) AndAlso Not TypeOf inValue Is String)) Then
+            ' Double quotes are stripped because string values are written into the script inside
+            ' "..." and an inner quote would end the literal.
+            inValue = RalnoTor.BRIVOBEXBaseClass.RemoveChars(inValue.ToString, False, True, True, False).Replace("""", "")
 
-        Try
-            ' Line breaks become spaces because each value is added as a single-line assignment
-            ' statement, and a break would split it.
-            inValue = Replace(CStr(inValue), Chr(13) & Chr(10), " ")
-            inValue = Replace(CStr(inValue), vbLf, " ")
-            If inValue Is Nothing Then
-                inValue = ""
-            End If
-        Catch ex As Exception
-        End Try
+            Try
+                ' Line breaks become spaces because each value is added as a single-line assignment
+                ' statement, and a break would split it.
+                inValue = Replace(CStr(inValue), Chr(13) & Chr(10), " ")
+                inValue = Replace(CStr(inValue), vbLf, " ")
+                If inValue Is Nothing Then
+                    inValue = ""
+                End If
+            Catch ex As Exception
+            End Try
+        End If
 
         inName = RalnoTor.BRIVOBEXBaseClass.UnAccent(inName)
         ' Every character outside [a-zA-Z0-9_] becomes a space. Spaces are later trimmed and

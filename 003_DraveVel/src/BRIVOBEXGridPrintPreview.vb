@@ -17,6 +17,13 @@ Public Class BRIVOBEXGridPrintPreview
     End Sub
 
     Private Sub BRIVOBEXGridPrintPreview_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        ' Pages are laid out on the printer's paper, so without a printer there is nothing to show
+        ' (and Mono's preview control, left with a document it cannot lay out, keeps the window from
+        ' closing).
+        If PreviewCtrl.Document IsNot Nothing AndAlso System.Drawing.Printing.PrinterSettings.InstalledPrinters.Count = 0 Then
+            PreviewCtrl.Document = Nothing
+            MessageBox.Show("No printer is installed, so there are no pages to preview.", "Print Preview", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        End If
         If PreviewCtrl.Document IsNot Nothing Then
             PreviewCtrl.Document.DefaultPageSettings.Landscape = mLandscape
             PreviewCtrl.InvalidatePreview()

@@ -248,6 +248,9 @@ Public Class BRIVOBEXOutlookAutomation
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
+        If inBoxFolder Is Nothing Then
+            Throw New ArgumentException("The store '" & inPSTName & "' has no folder '" & inFolderName & "'.")
+        End If
 
         inBoxMsgs = inBoxFolder.Items
 
@@ -288,7 +291,7 @@ Public Class BRIVOBEXOutlookAutomation
         Next
 
         '// Remove the pst file from the profile and view.
-        objOL.RemoveStore(inBoxFolder)
+        objOL.RemoveStore(inBoxFolders)
         objOL = Nothing
         inBoxMsgs = Nothing
         inBoxMsg = Nothing

@@ -53,6 +53,8 @@ Public Class BRIVOBEXToolStripRenderer_Light
     ''' is 51, later selected paints take the first branch.
     ''' </summary>
     Private Sub RenderItem(ByVal e As System.Windows.Forms.ToolStripItemRenderEventArgs)
+        ' An item laid out with no width or height has nothing to paint (a gradient brush refuses it).
+        If e.Item.Width <= 0 OrElse e.Item.Height <= 0 Then Exit Sub
         If e.Item.Selected And e.Item.ForeColor = Color.FromArgb(51, 51, 51) Then
             Dim Bounds As Rectangle = New Rectangle(Point.Empty, e.Item.Size)
             ' "Is GetType(...)" matches the exact type only, so subclasses such as
@@ -170,6 +172,7 @@ Public Class BRIVOBEXToolStripRenderer_Light
         ' Only the size of AffectedBounds is used, so the fill always starts at the strip's
         ' origin.
         Dim Bounds As Rectangle = New Rectangle(Point.Empty, e.AffectedBounds.Size)
+        If Bounds.Width <= 0 OrElse Bounds.Height <= 0 Then Exit Sub
         Dim colorBegin, colorEnd As Color
         colorBegin = Color.FromArgb(241, 241, 241)
                 colorEnd = Color.FromArgb(241, 241, 241)

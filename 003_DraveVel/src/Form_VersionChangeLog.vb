@@ -9,15 +9,17 @@ Public Class Form_VersionChangeLog
         webVersionUpgrades.Visible = False
         txtVersionUpgrades.Visible = False
 
-        Dim strPath As String = System.IO.Path.GetDirectoryName(Application.ExecutablePath)
+        ' The application's folder (the program's, or a test host's application base), where the log
+        ' ships beside the library.
+        Dim strPath As String = AppDomain.CurrentDomain.BaseDirectory
 
         ' The HTML log wins when both exist.
-        If File.Exists(strPath & "\ChangeLog.html") Then
-            strPath = strPath & "\ChangeLog.html"
+        If File.Exists(Path.Combine(strPath, "ChangeLog.html")) Then
+            strPath = Path.Combine(strPath, "ChangeLog.html")
             webVersionUpgrades.Visible = True
             webVersionUpgrades.Navigate(strPath)
         Else
-            strPath = strPath & "\ChangeLog.txt"
+            strPath = Path.Combine(strPath, "ChangeLog.txt")
             txtVersionUpgrades.Visible = True
             Try
                 Dim fs As New FileStream(strPath, FileMode.Open, FileAccess.Read)

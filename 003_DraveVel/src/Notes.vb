@@ -329,7 +329,7 @@ Public Class Notes
             Case "TEXT"
                 strType = "text.gif"
             Case "IMAGE"
-                strType = "image.png"
+                strType = "Image.png"
             Case "PATH"
                 strType = "path.gif"
             Case "PDF"

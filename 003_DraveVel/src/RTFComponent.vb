@@ -95,7 +95,7 @@ Public Class RTFComponent
         End Set
     End Property
 
-    Private Sub NewToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub NewToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles mnuitmNew.Click
         ' replace RichTextBox masked textbox, clear file name
         ' check if content has been modified because rich text boxes do not always raise
         ' the textchanged event when the text is changed
@@ -118,7 +118,7 @@ Public Class RTFComponent
         Me.Text = "Editor: " & "New Document"
     End Sub
 
-    Private Sub OpenToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub OpenToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles mnuitmOpen.Click
         ' open file - use open file dialog, rich textbox loadfile method
 
         If rtbDoc.Modified = True Then
@@ -203,7 +203,7 @@ Public Class RTFComponent
 
     End Sub
 
-    Private Sub SaveToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub SaveToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles mnuitmSave.Click
         'Save file, use filename in caption bar
         Dim FileExtension As String
 
@@ -219,6 +219,7 @@ Public Class RTFComponent
             'All other file extensions are stored as plain text
             If FileExtension = ".RTF" Then
                 rtbDoc.SaveFile(currentFile)
+                rtbDoc.Modified = False
             Else
                 ' write file as text
                 Dim fileWriter As System.IO.StreamWriter
@@ -239,7 +240,7 @@ Public Class RTFComponent
         End If
     End Sub
 
-    Private Sub SaveAsToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub SaveAsToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles mnuitmSaveAs.Click
         'display save file dialog
         'allowing user to select name and location of file to be saved
 
@@ -296,7 +297,7 @@ Public Class RTFComponent
         End If
     End Sub
 
-    Private Sub SelectAllToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub SelectAllToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles ToolStripMenuItem23.Click
         ' select all the text in the document
 
         Try
@@ -518,7 +519,7 @@ Public Class RTFComponent
 
     Private Sub FindAndReplaceToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles ToolStripMenuItem22.Click
         ' display the find and replace dialog box
-        Dim MyReplace As New frmRTFReplace()
+        Dim MyReplace As New frmRTFReplace(rtbDoc)
         MyReplace.Show()
     End Sub
 
@@ -579,7 +580,7 @@ Public Class RTFComponent
 
     ' the following routines are used to call the toolbar subs referencing their
     ' menu item counterparts. Doing this helps reduce redundant code
-    Private Sub tbrSave_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub tbrSave_Click(sender As System.Object, e As System.EventArgs) Handles btnSave.Click
         SaveToolStripMenuItem_Click(Me, e)
     End Sub
 
@@ -587,7 +588,7 @@ Public Class RTFComponent
         OpenToolStripMenuItem_Click(Me, e)
     End Sub
 
-    Private Sub tbrNew_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub tbrNew_Click(sender As System.Object, e As System.EventArgs) Handles btnNew.Click
         NewToolStripMenuItem_Click(Me, e)
     End Sub
 

@@ -46,14 +46,14 @@ Public Class Scroller
                     Dim t As TimeSpan
                     t = dat.Subtract(startdate)
                     lblTimer.Visible = True
-                    lblTimer.Text = "Timer: " & t.Seconds.ToString & "." & t.Milliseconds.ToString & " seconds!"
+                    lblTimer.Text = "Timer: " & Fix(t.TotalSeconds).ToString & "." & t.Milliseconds.ToString("000") & " seconds!"
                 ElseIf Not ready Then
                     ready = True
                     Dim dat As DateTime = DateTime.Now
                     Dim t As TimeSpan
                     t = dat.Subtract(startdate)
                     lblTimer.Visible = True
-                    lblTimer.Text = "Timer: " & t.Seconds.ToString & "." & t.Milliseconds.ToString & " seconds!"
+                    lblTimer.Text = "Timer: " & Fix(t.TotalSeconds).ToString & "." & t.Milliseconds.ToString("000") & " seconds!"
                 End If
             End If
         End If

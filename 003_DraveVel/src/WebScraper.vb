@@ -43,7 +43,11 @@ Public Class WebScraper
     Private Sub btnScrape_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnScrape.Click
         Me.btnScrape.Enabled = False
 
-        Me.txtContent.Text = readHtmlPage(Me.txtURL.Text)
+        Try
+            Me.txtContent.Text = readHtmlPage(Me.txtURL.Text)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Web Scraper", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
 
         Me.btnScrape.Enabled = True
     End Sub

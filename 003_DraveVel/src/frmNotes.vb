@@ -205,7 +205,12 @@ Public Class frmNotes
         End If
         rtfNote.PrintDialog1.Document = rtfNote.PrintDocument1
         If rtfNote.PrintDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-            rtfNote.PrintDocument1.Print()
+            Try
+                rtfNote.PrintDocument1.Print()
+            Catch ex As Exception
+                ' e.g. no printer installed
+                MessageBox.Show("The note could not be printed: " & ex.Message, "Notes", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Try
         End If
     End Sub
 

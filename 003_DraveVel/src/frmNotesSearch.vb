@@ -183,9 +183,7 @@ Public Class frmNotesSearch
                     Dim sysRef As Integer = CInt(GridRow.Cells("Sysref").Value)
                     Dim objNotesDetail As New frmNotes(sysRef, RalnoTor.ObjectStatus.Browsing, Nothing, Me, "")
                     Try
-                        ' If this form has no parent form, the exception is swallowed and the note
-                        ' window is not shown.
-                        objNotesDetail.MdiParent = Me.ParentForm.MdiParent
+                        objNotesDetail.MdiParent = Me.MdiParent
                         objNotesDetail.Show()
                     Catch ex As Exception
                         'Do Nothing
@@ -199,8 +197,10 @@ Public Class frmNotesSearch
                     Dim args As Object()
                     ' First try the parameterless constructor, then one taking i + 1 arguments
                     ' that are all Nothing. For example, when i = 2, args has three elements. The
-                    ' loop stops at the first one that constructs.
-                    While True
+                    ' loop stops at the first one that constructs, or after the longest constructor;
+                    ' then the late-bound mLoad below fails and says so.
+                    Dim maxArgs As Integer = mType.GetConstructors().Max(Function(c) c.GetParameters().Length)
+                    While i <= maxArgs
                         ReDim args(i)
                         Try
                             instance = Activator.CreateInstance(mType)

@@ -1,50 +1,19 @@
 ''' <summary>
-''' Find and replace window of the RTF editor. RTFComponent opens it without naming its editor,
-''' so the editor is then taken from the active window (see FindEditor).
+''' Find and replace window of the RTF editor, on the editor's rich text box.
 ''' </summary>
 Public Class frmRTFReplace
     Private rtbTarget As RichTextBox
 
-    Public Sub New(Optional ByVal inRichTextBox As RichTextBox = Nothing)
+    Public Sub New(ByVal inRichTextBox As RichTextBox)
 
         ' This call is required by the designer.
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
         rtbTarget = inRichTextBox
-        If rtbTarget Is Nothing Then rtbTarget = FindEditor()
-        If rtbTarget IsNot Nothing Then
-            Me.Owner = rtbTarget.FindForm()
-            If rtbTarget.SelectionLength > 0 Then txtFind.Text = rtbTarget.SelectedText
-        End If
+        Me.Owner = rtbTarget.FindForm()
+        If rtbTarget.SelectionLength > 0 Then txtFind.Text = rtbTarget.SelectedText
     End Sub
-
-    ''' <summary>
-    ''' The rich text box that has the focus in the active window (or its active MDI child), else
-    ''' the first RichTextBoxPrintCtrl in that window. Nothing when there is none.
-    ''' </summary>
-    Private Shared Function FindEditor() As RichTextBox
-        Dim frmActive As Form = Form.ActiveForm
-        If frmActive Is Nothing AndAlso Application.OpenForms.Count > 0 Then frmActive = Application.OpenForms(Application.OpenForms.Count - 1)
-        If frmActive Is Nothing Then Return Nothing
-        If frmActive.ActiveMdiChild IsNot Nothing Then frmActive = frmActive.ActiveMdiChild
-
-        Dim ctlActive As Control = frmActive.ActiveControl
-        While TypeOf ctlActive Is ContainerControl
-            ctlActive = CType(ctlActive, ContainerControl).ActiveControl
-        End While
-        If TypeOf ctlActive Is RichTextBox Then Return CType(ctlActive, RichTextBox)
-        Return FirstEditorIn(frmActive)
-    End Function
-
-    Private Shared Function FirstEditorIn(ByVal inParent As Control) As RichTextBox
-        For Each ctlChild As Control In inParent.Controls
-            If TypeOf ctlChild Is ExtendedRichTextBox.RichTextBoxPrintCtrl Then Return CType(ctlChild, RichTextBox)
-            Dim rtbFound As RichTextBox = FirstEditorIn(ctlChild)
-            If rtbFound IsNot Nothing Then Return rtbFound
-        Next
-        Return Nothing
-    End Function
 
     Private Function GetFindOptions() As RichTextBoxFinds
         GetFindOptions = RichTextBoxFinds.None
@@ -54,13 +23,9 @@ Public Class frmRTFReplace
 
     ''' <summary>
     ''' Searches from the end of the current selection, wrapping once to the start. The text found
-    ''' is selected. Returns False, after saying so, when there is nothing to search or no match.
+    ''' is selected. Returns False when there is no match (after saying so) or no text to find.
     ''' </summary>
     Private Function FindNext() As Boolean
-        If rtbTarget Is Nothing Then
-            MessageBox.Show("There is no document to search.", "RTE - Replace", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            Return False
-        End If
         If txtFind.Text = "" Then Return False
 
         Dim startAt As Integer = rtbTarget.SelectionStart + rtbTarget.SelectionLength
@@ -83,7 +48,7 @@ Public Class frmRTFReplace
     ''' A read-only document (the note in browse mode) is not changed.
     ''' </summary>
     Private Function CanReplace() As Boolean
-        If rtbTarget Is Nothing OrElse txtFind.Text = "" Then Return False
+        If txtFind.Text = "" Then Return False
         If rtbTarget.ReadOnly Then
             MessageBox.Show("The document is read-only.", "RTE - Replace", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Return False

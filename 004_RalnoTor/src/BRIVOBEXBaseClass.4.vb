@@ -106,7 +106,7 @@ Partial Public Class BRIVOBEXBaseClass
     Public Shared Function ConvertMSGtoEML(ByVal inMSGPath As String, ByRef outErrorMsg As String, Optional ByVal inEMLOutputFolder As String = "", Optional ByVal inKeepOriginalMSG As Boolean = True) As String
         outErrorMsg = ""
         Dim outFileName As String = ""
-        Dim tmpAttPath As String = System.IO.Path.GetDirectoryName(Process.GetCurrentProcess.MainModule.FileName) & "\" & "EMLConvertTempFiles\"
+        Dim tmpAttPath As String = System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "EMLConvertTempFiles\")
         System.IO.Directory.CreateDirectory(tmpAttPath)
         If inEMLOutputFolder = "" Then
             inEMLOutputFolder = System.IO.Path.GetDirectoryName(inMSGPath)
@@ -198,19 +198,19 @@ Partial Public Class BRIVOBEXBaseClass
             System.Windows.Forms.Application.DoEvents()
 
             If inKeepOriginalMSG = False Then
-                My.Computer.FileSystem.DeleteFile(inMSGPath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                My.Computer.FileSystem.DeleteFile(inMSGPath)
             End If
             ' This deletes every file in the temp folder, not just the ones this call created. It
             ' also removes files left there by another conversion running at the same time.
             For Each FilePathAndName As String In My.Computer.FileSystem.GetFiles(tmpAttPath)
-                My.Computer.FileSystem.DeleteFile(FilePathAndName, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                My.Computer.FileSystem.DeleteFile(FilePathAndName)
             Next
             System.Windows.Forms.Application.DoEvents()
 
         Catch ex As Exception
             outErrorMsg = ex.Message
             For Each FilePathAndName As String In My.Computer.FileSystem.GetFiles(tmpAttPath)
-                My.Computer.FileSystem.DeleteFile(FilePathAndName, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                My.Computer.FileSystem.DeleteFile(FilePathAndName)
             Next
         End Try
 

@@ -13,12 +13,12 @@ Public Class BRIVOBEXScriptControl
     sc = New MSScriptControl.ScriptControl()
     sc.Language = "VBScript"
     sc.AllowUI = False
-    sc.AddCode("Function IIF(Expression,TruePart,FalsePart)     If Expression Then         IIF=TruePart     Else         IIF=FalsePart     End IF End Function")
-    sc.AddCode("Function NVL(InputValue,ValueIfEmpty)     If IsNull(InputValue) Then         NVL=ValueIfEmpty     Else         If IsEmpty(InputValue) Then             NVL=ValueIfEmpty         Else             If Trim(InputValue)="""" Then                 NVL=ValueIfEmpty             Else                 NVL=InputValue             End IF         End IF     End IF End Function")
+    sc.AddCode("Function IIF(Expression,TruePart,FalsePart)" + vbNewLine + "    If Expression Then" + vbNewLine + "        IIF=TruePart" + vbNewLine + "    Else" + vbNewLine + "        IIF=FalsePart" + vbNewLine + "    End IF" + vbNewLine + "End Function")
+    sc.AddCode("Function NVL(InputValue,ValueIfEmpty)" + vbNewLine + "    If IsNull(InputValue) Then" + vbNewLine + "        NVL=ValueIfEmpty" + vbNewLine + "    Else" + vbNewLine + "        If IsEmpty(InputValue) Then" + vbNewLine + "            NVL=ValueIfEmpty" + vbNewLine + "        Else" + vbNewLine + "            If Trim(InputValue)="""" Then" + vbNewLine + "                NVL=ValueIfEmpty" + vbNewLine + "            Else" + vbNewLine + "                NVL=InputValue" + vbNewLine + "            End IF" + vbNewLine + "        End IF" + vbNewLine + "    End IF" + vbNewLine + "End Function")
     sc.AddCode("Dim SUM_total ")
-    sc.AddCode("Set SUM_total = 0")
+    sc.AddCode("SUM_total = 0")
     sc.AddCode("Dim SUM_count ")
-    sc.AddCode("Set SUM_count = 0")
+    sc.AddCode("SUM_count = 0")
     sc.AddCode("Function SUM(ArrayOfValues) " + vbNewLine +
     "    SUM_total = 0 " + vbNewLine +
     "    For SUM_count = 0 to UBound(ArrayOfValues) " + vbNewLine +
@@ -27,8 +27,8 @@ Public Class BRIVOBEXScriptControl
     "    " + vbNewLine +
     "    SUM = SUM_total " + vbNewLine +
     "End Function")
-    sc.AddCode("Function PadLeft(InputString,TotalWidth,PaddingChar)   PadLeft = RIGHT(String(TotalWidth, PaddingChar) & InputString, TotalWidth) End Function")
-    sc.AddCode("Function PadRight(InputString,TotalWidth,PaddingChar)   PadRight = LEFT(InputString & String(TotalWidth, PaddingChar), TotalWidth) End Function")
+    sc.AddCode("Function PadLeft(InputString,TotalWidth,PaddingChar)" + vbNewLine + "  PadLeft = RIGHT(String(TotalWidth, PaddingChar) & InputString, TotalWidth)" + vbNewLine + "End Function")
+    sc.AddCode("Function PadRight(InputString,TotalWidth,PaddingChar)" + vbNewLine + "  PadRight = LEFT(InputString & String(TotalWidth, PaddingChar), TotalWidth)" + vbNewLine + "End Function")
     sc.AddCode("Dim GetRegexMatch_regEx ")
     sc.AddCode("Set GetRegexMatch_regEx = New RegExp ")
     sc.AddCode("Dim GetRegexMatch_CurrentMatch ")
@@ -83,19 +83,22 @@ Public Class BRIVOBEXScriptControl
     If inValue Is Nothing Then
       inValue = ""
     End If
-    inValue = BRIVOBEXBaseClass.RemoveChars(inValue.ToString, False, True, True, True).Replace("""", "")
+    ' Dates and numbers keep their type for the Select Case below; any other value is written as text.
+    If Not (TypeOf inValue Is Date OrElse (IsNumeric(inValue) AndAlso Not TypeOf inValue Is String)) Then
+      inValue = BRIVOBEXBaseClass.RemoveChars(inValue.ToString, False, True, True, True).Replace("""", "")
 
-    Try
-      inValue = Replace(inValue, vbNewLine, " ")
-      inValue = Replace(inValue, vbLf, " ")
+      Try
+        inValue = Replace(inValue, vbNewLine, " ")
+        inValue = Replace(inValue, vbLf, " ")
 
-      If inValue Is Nothing Then
-        inValue = ""
-      End If
+        If inValue Is Nothing Then
+          inValue = ""
+        End If
 
-    Catch ex As Exception
+      Catch ex As Exception
 
-    End Try
+      End Try
+    End If
 
     inName = System.Text.RegularExpressions.Regex.Replace(inName, "[^a-zA-Z0-9_]", " ")
 

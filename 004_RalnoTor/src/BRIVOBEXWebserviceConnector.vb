@@ -25,7 +25,7 @@ Public Class BRIVOBEXWebserviceConnector
                 inURL += "?wsdl"
             End If
 
-            If String_Contains(_Url, "HTTP", False) Then
+            If String_Contains(inURL, "HTTP", False) Then
 
                 _WebService = True
                 If Not System.Configuration.ConfigurationManager.AppSettings("OverrideSSLSecurity") Is Nothing Then
@@ -62,7 +62,7 @@ Public Class BRIVOBEXWebserviceConnector
                 inURL += "?wsdl"
             End If
 
-            If String_Contains(_Url, "HTTP", False) Then
+            If String_Contains(inURL, "HTTP", False) Then
                 _WebService = True
             Else
 

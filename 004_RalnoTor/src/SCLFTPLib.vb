@@ -55,7 +55,6 @@ Public Class SCLFTPLib
             request.Credentials = New NetworkCredential(inUsername, inPassword)
 
             request.ContentLength = inFile.Length
-            request.ServicePoint.ConnectionLimit = inFile.Length
             ' Every setting must be in place before GetRequestStream, which opens the connection
             ' and logs in. Changing a setting after that throws.
             request.EnableSsl = inUseSSL
@@ -142,7 +141,6 @@ Public Class SCLFTPLib
             request.Credentials = New NetworkCredential(inUsername, inPassword)
 
             request.ContentLength = inFile.Length
-            request.ServicePoint.ConnectionLimit = inFile.Length
             request.EnableSsl = inUseSSL
             'Write inFile to the Request Stream.
             Using requestStream As IO.Stream = request.GetRequestStream()
@@ -247,9 +245,8 @@ Public Class SCLFTPLib
             request.Method = System.Net.WebRequestMethods.Ftp.DownloadFile
             request.UsePassive = inUsePassive
             request.KeepAlive = inKeepAlive
-            ' This is ASCII transfer mode, so the server may translate line endings. The local
-            ' copy can differ byte for byte from the server copy.
-            request.UseBinary = False
+            ' Binary mode, so the local copy is the server's byte for byte.
+            request.UseBinary = True
             request.Credentials = New NetworkCredential(inUsername, inPassword)
             request.EnableSsl = inUseSSL
 
@@ -580,6 +577,7 @@ Public Class SCLFTPLib
                 sTarget = inServer & "/" & inFolder
             End If
 
+            If sTarget.EndsWith("/") = False Then sTarget &= "/"
             Dim request = DirectCast(WebRequest.Create(sTarget), FtpWebRequest)
             request.Method = WebRequestMethods.Ftp.ListDirectory
 
@@ -596,9 +594,7 @@ Public Class SCLFTPLib
             ' The loop ends when Peek reports end of stream. An empty listing gives an empty table
             ' that still has its DirectoryName column.
             Do While (responseReader.Peek() >= 0)
-                ' Each stored value starts with Environment.NewLine, so a listed entry "reports"
-                ' is stored as a line break followed by "reports", not as the bare name.
-                dt.Rows.Add(Environment.NewLine & responseReader.ReadLine)
+                dt.Rows.Add(responseReader.ReadLine)
             Loop
 
             responseReader.Close()
@@ -653,9 +649,7 @@ Public Class SCLFTPLib
             dt.Columns.Add("DirectoryName", GetType(System.String))
 
             Do While (responseReader.Peek() >= 0)
-                ' Each stored value starts with Environment.NewLine, as in the shorter overload,
-                ' so callers receive the name with a leading line break.
-                dt.Rows.Add(Environment.NewLine & responseReader.ReadLine)
+                dt.Rows.Add(responseReader.ReadLine)
             Loop
 
             responseReader.Close()
@@ -699,6 +693,7 @@ Public Class SCLFTPLib
             End If
 
             'Get a list of files in the folder
+            If sTarget.EndsWith("/") = False Then sTarget &= "/"
             Dim request = DirectCast(WebRequest.Create(sTarget), FtpWebRequest)
             request.Method = WebRequestMethods.Ftp.ListDirectory
 
@@ -767,6 +762,7 @@ Public Class SCLFTPLib
             End If
 
             'Get a list of files in the folder
+            If sTarget.EndsWith("/") = False Then sTarget &= "/"
             Dim request = DirectCast(WebRequest.Create(sTarget), FtpWebRequest)
             request.Method = WebRequestMethods.Ftp.ListDirectory
 

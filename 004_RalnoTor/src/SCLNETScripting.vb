@@ -76,17 +76,20 @@ Public Class SCLNETScripting
 			inValue = ""
 		End If
 
-		inValue = BRIVOBEXBaseClass.RemoveChars(inValue.ToString(), False, True, True, False).Replace("""", "").Replace(Chr(147), "").Replace(Chr(148), "").Replace("""", "")
+		' Dates and numbers keep their type for the Select Case below; any other value is written as text.
+		If Not (TypeOf inValue Is Date OrElse (IsNumeric(inValue) AndAlso Not TypeOf inValue Is String)) Then
+			inValue = BRIVOBEXBaseClass.RemoveChars(inValue.ToString(), False, True, True, False).Replace("""", "").Replace(Chr(147), "").Replace(Chr(148), "").Replace("""", "")
 
-		Try
-			inValue = Replace(inValue, vbCrLf, " ")
-			inValue = Replace(inValue, vbLf, " ")
-			If inValue Is Nothing Then
-				inValue = ""
-			End If
-		Catch ex As Exception
+			Try
+				inValue = Replace(inValue, vbCrLf, " ")
+				inValue = Replace(inValue, vbLf, " ")
+				If inValue Is Nothing Then
+					inValue = ""
+				End If
+			Catch ex As Exception
 
-		End Try
+			End Try
+		End If
 
 		inName = BRIVOBEXBaseClass.UnAccent(inName)
 		inName = System.Text.RegularExpressions.Regex.Replace(inName, "[^a-zA-Z0-9_]", " ")
@@ -144,9 +147,9 @@ Public Class SCLNETScripting
 								End If
 							Case GetType(DateTime)
 								If inValue.ToString().Contains("_|_") = True Then
-									sbObjects.Append("DateTime " & inName.Trim().Replace(" ", "_") & " = DateTime.Parse(""" & inValue.ToString.Split("_")(0) & """);" & vbCrLf)
+									sbObjects.Append("System.DateTime " & inName.Trim().Replace(" ", "_") & " = System.DateTime.Parse(""" & inValue.ToString.Split("_")(0) & """);" & vbCrLf)
 								Else
-									sbObjects.Append("DateTime " & inName.Trim().Replace(" ", "_") & " = DateTime.Parse(""" & inValue.ToString() & """);" & vbCrLf)
+									sbObjects.Append("System.DateTime " & inName.Trim().Replace(" ", "_") & " = System.DateTime.Parse(""" & inValue.ToString() & """);" & vbCrLf)
 								End If
 							Case GetType(Date)
 								If inValue.ToString().Contains("_|_") = True Then
@@ -156,9 +159,9 @@ Public Class SCLNETScripting
 								End If
 							Case Else
 								If inValue.ToString().Contains("_|_") = True Then
-									sbObjects.Append("var " & inName.Trim().Replace(" ", "_") & " = " & inValue.ToString.Split("_")(0) & ";" & vbCrLf)
+									sbObjects.Append(valType.FullName & " " & inName.Trim().Replace(" ", "_") & " = System.Convert.To" & valType.Name & "(""" & inValue.ToString.Split("_")(0) & """);" & vbCrLf)
 								Else
-									sbObjects.Append("var " & inName.Trim().Replace(" ", "_") & " = " & inValue.ToString() & ";" & vbCrLf)
+									sbObjects.Append(valType.FullName & " " & inName.Trim().Replace(" ", "_") & " = System.Convert.To" & valType.Name & "(""" & inValue.ToString() & """);" & vbCrLf)
 								End If
 						End Select
 				End Select
@@ -178,6 +181,8 @@ Public Class SCLNETScripting
 		Dim csProvider As New CSharpCodeProvider()
 
 		Dim compilerParams As New System.CodeDom.Compiler.CompilerParameters()
+		' System.dll holds System.Text.RegularExpressions, which the generated code imports.
+		compilerParams.ReferencedAssemblies.Add("System.dll")
 		Dim results As System.CodeDom.Compiler.CompilerResults = Nothing
 
 		Dim compiledObject As Object = Nothing
@@ -226,7 +231,7 @@ Public Class SCLNETScripting
 
 		End Select
 
-		If results.Errors.Count > 0 Then
+		If results.Errors.HasErrors Then
 			Dim compileError As String = ""
 			For Each err As System.CodeDom.Compiler.CompilerError In results.Errors
 				compileError += ("- (line:" & (err.Line - lineCounter).ToString() & ",col:" & err.Column.ToString() & ") " & err.ErrorText & vbCrLf)

@@ -1,12 +1,11 @@
-// Stand-in for Microsoft.Reporting.WinForms (ReportViewer's LocalReport, ReportPageSettings, Warning,
-// CreateStreamCallback, ReportDataSource and the ReportViewer control). Only what DraveVel's ReportPrinter
-// calls, plus the control to place on a form. No report renderer can be had here: Render produces no page
-// and says so in a warning, and the control shows nothing.
-using System.Collections.Generic;
+// Stand-in for Microsoft.Reporting.WinForms (ReportViewer's LocalReport, ReportPageSettings, Warning and
+// CreateStreamCallback). Only what DraveVel's ReportPrinter calls. No report renderer can be had here:
+// Render gives one blank EMF page of the size the device info asks for, and says so in a warning.
 using System.Drawing.Printing;
+using System.Globalization;
 using System.IO;
 using System.Text;
-using System.Windows.Forms;
+using System.Xml.Linq;
 
 namespace Microsoft.Reporting.WinForms
 {
@@ -38,43 +37,31 @@ namespace Microsoft.Reporting.WinForms
         public bool IsLandscape { get; }
     }
 
-    public class ReportDataSource
-    {
-        public ReportDataSource(string name, object value)
-        {
-            Name = name;
-            Value = value;
-        }
-
-        public string Name { get; set; }
-
-        public object Value { get; set; }
-    }
-
     public class LocalReport
     {
-        public string ReportPath { get; set; }
-
-        public IList<ReportDataSource> DataSources { get; } = new List<ReportDataSource>();
-
         /// <summary>With no report definition to read: A4 portrait with 1 inch margins (hundredths of an inch).</summary>
         public ReportPageSettings GetDefaultPageSettings() =>
             new ReportPageSettings(new PaperSize("A4", 827, 1169), new Margins(100, 100, 100, 100), false);
 
-        /// <summary>No renderer here: no page stream is asked for, and a warning tells why.</summary>
+        /// <summary>One blank page, an EMF of PageWidth x PageHeight (inches) from the device info.</summary>
         public void Render(string format, string deviceInfo, CreateStreamCallback createStream, out Warning[] warnings)
         {
-            warnings = new[] { new Warning("No report renderer is available here; nothing was rendered (" + format + ").") };
+            var info = XElement.Parse(deviceInfo);
+            int width = ToPixels((string)info.Element("PageWidth")), height = ToPixels((string)info.Element("PageHeight"));
+            var writer = new BinaryWriter(createStream("Page1", "emf", null, "image/emf", true));
+            // EMR_HEADER: bounds (pixels at 96 dpi), frame (0.01 mm), " EMF", version, bytes, records,
+            // handles, reserved, description, palette, reference device in pixels and in millimetres.
+            foreach (int value in new[] { 1, 88, 0, 0, width - 1, height - 1, 0, 0, width * 2540 / 96 - 1, height * 2540 / 96 - 1,
+                                          0x464D4520, 0x10000, 88 + 20, 2, 1, 0, 0, 0, width, height, width * 254 / 960, height * 254 / 960 })
+                writer.Write(value);
+            // EMR_EOF.
+            foreach (int value in new[] { 14, 20, 0, 16, 20 })
+                writer.Write(value);
+            writer.Flush();
+            warnings = new[] { new Warning("No report renderer is available here; a blank page was rendered (" + format + ").") };
         }
-    }
 
-    /// <summary>The report viewer control: it can be placed on a form, and shows nothing.</summary>
-    public class ReportViewer : UserControl
-    {
-        public LocalReport LocalReport { get; } = new LocalReport();
-
-        public void RefreshReport()
-        {
-        }
+        static int ToPixels(string inches) =>
+            (int)(double.Parse(inches.Replace("in", ""), CultureInfo.InvariantCulture) * 96);
     }
 }

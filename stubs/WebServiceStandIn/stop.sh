@@ -1,0 +1,7 @@
+#!/usr/bin/env bash
+# Stops the web service stand-in that start.sh started.
+here=$(cd "$(dirname "$0")" && pwd)
+pidfile=$(cd "$here/../.." && pwd)/.run/WebServiceStandIn.pid
+[ -f "$pidfile" ] && kill "$(cat "$pidfile")" 2>/dev/null
+rm -f "$pidfile"
+exit 0

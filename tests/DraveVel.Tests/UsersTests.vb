@@ -1,0 +1,408 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Security.Principal
+Imports System.Threading
+Imports DraveVel
+Imports RalnoTor
+Imports Xunit
+
+' L1-L6: logging in, one's password, users, roles and rights, the permission tree, rights on forms,
+' the forced log-off and the maintenance lock, against MariaDB.
+Public Class UsersTests
+
+    ' L1: the right password logs in and records the login; the refused paths say why and return Retry.
+    <Fact>
+    Public Sub LoginAcceptsTheRightPasswordOnly()
+        Dim known As User = NewUser("secret")
+        Dim refused = {Login(known.UserName, "wrong"), Login("nobody_" & Guid.NewGuid().ToString("N"), "secret"), Login("", "")}
+        ' A known name, then an unknown one with the first user's password: the first user is not kept.
+        Dim afterKnown As String = Login(known.UserName, "", "nobody_" & Guid.NewGuid().ToString("N"), "secret")
+
+        Assert.Equal({"Retry: Incorrect Password!", "Retry: User Name does not exist!", "Retry: User Name does not exist!"}, refused)
+        Assert.Equal("Retry: User Name does not exist!", afterKnown)
+        Assert.True(IsDBNull(UserRow(known.SysRef)("LastLoginDate")))
+
+        Assert.Equal("OK: ", Login(known.UserName, "secret"))
+        Assert.Equal(known.SysRef, LoggedUser.CurrentUser.SysRef)
+        Assert.True(CBool(UserRow(known.SysRef)("Online")))
+        Assert.False(IsDBNull(UserRow(known.SysRef)("LastLoginDate")))
+    End Sub
+
+    ' L1: auto-login takes the Windows account's name (after the domain) without a password.
+    <Fact>
+    Public Sub AutoLoginTakesTheAccountName()
+        Dim known As User = NewUser("secret")
+        Dim principal As IPrincipal = Thread.CurrentPrincipal
+        Try
+            Thread.CurrentPrincipal = New GenericPrincipal(New GenericIdentity("DOMAIN\" & known.UserName), Nothing)
+            Using form As New LoginForm(True)
+                form.Show()
+                Assert.Equal(DialogResult.OK, form.DialogResult)
+            End Using
+            Thread.CurrentPrincipal = New GenericPrincipal(New GenericIdentity("DOMAIN\nobody_" & Guid.NewGuid().ToString("N")), Nothing)
+            Using form As New LoginForm(True)
+                form.Show()
+                Assert.Equal(DialogResult.Cancel, form.DialogResult)
+            End Using
+        Finally
+            Thread.CurrentPrincipal = principal
+        End Try
+        Assert.Equal(known.SysRef, LoggedUser.CurrentUser.SysRef)
+        Assert.False(IsDBNull(UserRow(known.SysRef)("LastLoginDate")))
+    End Sub
+
+    ' L1, L6: the maintenance lock file closes the login form when it shows, and stops a login under way.
+    <Fact>
+    Public Sub LockFileStopsTheLogin()
+        Dim known As User = NewUser("secret")
+        Try
+            File.WriteAllText("Lock.Lock", "")
+            Assert.True(BRIVOBEXBaseClass.isLocked())
+            Dim dialogs As New UserDialogs()
+            Dim shown As String = ""
+            dialogs.Answers.Enqueue(New Action(Of Form)(Sub(f)
+                                                            shown = Control(Of Label)(f, "lblMessage").Text
+                                                            f.Close()
+                                                        End Sub))
+            Using form As New LoginForm()
+                dialogs.Run(Sub() form.Show())
+                Assert.False(form.Visible)
+            End Using
+            Assert.Contains("Technical Maintenence", shown)
+            File.Delete("Lock.Lock")
+
+            Using form As New LoginForm()
+                form.Show()
+                Control(Of TextBox)(form, "UsernameTextBox").Text = known.UserName
+                Control(Of TextBox)(form, "PasswordTextBox").Text = "secret"
+                form.ValidateChildren()
+                File.WriteAllText("Lock.Lock", "")
+                Control(Of Button)(form, "OK").PerformClick()
+                Assert.False(form.Visible)
+                Assert.Equal(DialogResult.Cancel, form.DialogResult)
+            End Using
+            Assert.True(IsDBNull(UserRow(known.SysRef)("LastLoginDate")))
+        Finally
+            File.Delete("Lock.Lock")
+            Application.DoEvents()
+        End Try
+        Assert.False(BRIVOBEXBaseClass.isLocked())
+    End Sub
+
+    ' L2: one's own password changes, twice in a session; a wrong, blank or unconfirmed one is refused.
+    <Fact>
+    Public Sub PasswordIsChanged()
+        Dim known As User = NewUser("old")
+        Assert.True(LoggedUser.CurrentUser.ExistsByName(known.UserName))
+
+        Assert.Equal("Current Password entered is incorrect!", ChangePassword("bad", "new1", "new1"))
+        Assert.Equal("Please enter the new password!", ChangePassword("old", " ", " "))
+        Assert.Equal("New password field does not match the confirm password field!", ChangePassword("old", "new1", "new2"))
+        Assert.Equal("old", UserRow(known.SysRef)("PassWord"))
+
+        Assert.Equal("OK", ChangePassword("old", "new1", "new1"))
+        Assert.Equal("OK", ChangePassword("new1", "new2", "new2"))
+        Assert.Equal("new2", UserRow(known.SysRef)("PassWord"))
+    End Sub
+
+    ' L3: a user is created, edited and deleted from the explorer's Users list.
+    <Fact>
+    Public Sub UsersAreCreatedEditedAndDeleted()
+        Dim name As String = "l3_" & Guid.NewGuid().ToString("N").Substring(0, 10)
+        Using explorer As New UserExplorer(False)
+            explorer.Show()
+            Dim dialogs As New UserDialogs()
+            dialogs.Answers.Enqueue(New Action(Of Form)(Sub(f) Submit(f, "btnSubmit", "txtName", name, "txtFullName", "Created", "txtPassword", "pw")))
+            dialogs.Run(Sub() Control(Of ToolStripButton)(explorer, "tsBtnInsert").PerformClick())
+            Dim created As DataRow = UserByName(name)
+            Assert.Equal("Created", created("FullName"))
+            Assert.Equal("pw", created("PassWord"))
+
+            ' The same name again is refused.
+            dialogs.Answers.Enqueue(New Action(Of Form)(Sub(f) Submit(f, "btnSubmit", "txtName", name, "txtFullName", "Twice", "txtPassword", "pw")))
+            dialogs.Run(Sub() Control(Of ToolStripButton)(explorer, "tsBtnInsert").PerformClick())
+            Assert.Contains("That username already exists!", dialogs.Messages)
+
+            SelectRow(explorer, "UserName", name)
+            dialogs.Answers.Enqueue(New Action(Of Form)(Sub(f) Submit(f, "btnSubmit", "txtFullName", "Edited")))
+            dialogs.Run(Sub() Control(Of ToolStripButton)(explorer, "tsBtnModify").PerformClick())
+            Assert.Equal("Edited", UserByName(name)("FullName"))
+
+            SelectRow(explorer, "UserName", name)
+            dialogs.Answers.Enqueue("Yes")
+            dialogs.Run(Sub() Control(Of ToolStripButton)(explorer, "tsBtnRemove").PerformClick())
+            Assert.Null(UserByName(name))
+            Assert.Equal(-1, CInt(Control(Of TreeView)(explorer, "TreeView").SelectedNode.Name))
+        End Using
+    End Sub
+
+    ' L3: a role is created, edited and deleted in the role-centric view; a user is given a role.
+    <Fact>
+    Public Sub RolesAreAdministeredAndAssigned()
+        Dim desc As String = "L3 role " & Guid.NewGuid().ToString("N").Substring(0, 10)
+        Dim member As User = NewUser("pw")
+        Using explorer As New UserExplorer(False)
+            explorer.Show()
+            Control(Of ToolStripMenuItem)(explorer, "RoleCentricToolStripMenuItem").PerformClick()
+            Dim dialogs As New UserDialogs()
+            dialogs.Answers.Enqueue(New Action(Of Form)(Sub(f) Submit(f, "btnSubmit", "txtDesc", desc)))
+            dialogs.Run(Sub() Control(Of ToolStripButton)(explorer, "tsBtnInsert").PerformClick())
+            Dim role As Integer = RoleId(desc)
+            Assert.True(role > 0)
+
+            SelectRow(explorer, "RoleDescription", desc)
+            dialogs.Answers.Enqueue(New Action(Of Form)(Sub(f) Submit(f, "btnSubmit", "txtDesc", desc & " edited")))
+            dialogs.Run(Sub() Control(Of ToolStripButton)(explorer, "tsBtnModify").PerformClick())
+            desc &= " edited"
+            Assert.Equal(role, RoleId(desc))
+
+            ' User centric: the member's node, Insert assigns the chosen role.
+            Control(Of ToolStripMenuItem)(explorer, "UserCentricToolStripMenuItem").PerformClick()
+            SelectNode(explorer, member.SysRef)
+            dialogs.Answers.Enqueue(New Action(Of Form)(Sub(f)
+                                                            Control(Of ComboBox)(f, "cmbSelect").SelectedValue = role
+                                                            Control(Of Button)(f, "btnSubmit").PerformClick()
+                                                        End Sub))
+            dialogs.Run(Sub() Control(Of ToolStripButton)(explorer, "tsBtnInsert").PerformClick())
+            Dim loaded As New User(False)
+            Assert.True(loaded.Load(member.SysRef, Nothing, False))
+            Assert.Equal(desc, loaded.RoleDesc)
+
+            Control(Of ToolStripMenuItem)(explorer, "RoleCentricToolStripMenuItem").PerformClick()
+            SelectRow(explorer, "RoleDescription", desc)
+            dialogs.Answers.Enqueue("Yes")
+            dialogs.Run(Sub() Control(Of ToolStripButton)(explorer, "tsBtnRemove").PerformClick())
+            Assert.Equal(0, RoleId(desc))
+        End Using
+    End Sub
+
+    ' L3: a click on a role's Allow cell writes the right at once.
+    <Fact>
+    Public Sub RightIsToggledInTheGrid()
+        Dim role As UserRole = NewRole()
+        Dim functionId As String = "L3_" & Guid.NewGuid().ToString("N").Substring(0, 10)
+        Assert.False(role.GetUserRoleRights("Root", functionId, "L3 toggled right"))
+        Using explorer As New UserExplorer(False)
+            explorer.Show()
+            Control(Of ToolStripMenuItem)(explorer, "RoleCentricToolStripMenuItem").PerformClick()
+            SelectNode(explorer, role.SysRef)
+            Dim grid As BRIVOBEXBaseGrid = Control(Of BRIVOBEXBaseGrid)(explorer, "BrivobexBaseGrid")
+            Dim row = grid.Grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow)().Single(Function(r) r.Cells("FunctionID").Value = functionId)
+            Dim click As MethodInfo = GetType(UserExplorer).GetMethod("BrivobexBaseGrid_BRIVOBEXGridSingleClick", BindingFlags.Instance Or BindingFlags.NonPublic)
+
+            click.Invoke(explorer, {row, row.Cells("Allow"), New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
+            Assert.True(role.GetUserRoleRights("Root", functionId))
+            click.Invoke(explorer, {row, row.Cells("Allow"), New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
+            Assert.False(role.GetUserRoleRights("Root", functionId))
+        End Using
+    End Sub
+
+    ' L4: the permission tree shows the functions under Root, with their sub-functions.
+    <Fact>
+    Public Sub PermissionTreeShowsTheFunctions()
+        Dim parent As String = "L4_" & Guid.NewGuid().ToString("N").Substring(0, 10)
+        Dim role As UserRole = NewRole()
+        role.GetUserRoleRights(parent, "Child", "L4 child")
+        Using form As New UserPermissions()
+            Dim tree As TreeView = Control(Of TreeView)(form, "TreeView1")
+            Dim root As TreeNode = tree.Nodes("Root")
+            Assert.Equal("L4 child", root.Nodes(parent).Nodes("Child").Text)
+        End Using
+    End Sub
+
+    ' L5: a form's New/Edit buttons follow the rights: an unknown right is registered and denied,
+    ' a granted one allows; per-user rights likewise; SetPermissions enables the items it is given.
+    <Fact>
+    Public Sub FormButtonsFollowTheRights()
+        Dim role As UserRole = NewRole()
+        Dim member As User = NewUser("pw")
+        member.InsertRoleForUser(role.SysRef)
+        Assert.True(LoggedUser.CurrentUser.ExistsByName(member.UserName))
+        Using form As New RightsForm()
+            form.Show()
+            form.Activated_()
+            Assert.False(form.Items("New").Visible)
+            Assert.False(form.Items("Edit").Visible)
+
+            role.LoadFunctions()
+            Dim granted As UserFunctions = role.Functions.Single(Function(f) f.FunctionID = form.Name).SubFunctions.Single(Function(f) f.FunctionID = "New")
+            granted.UpdateUserRoleFuncMem(granted.MembershipSysRef, True)
+            form.Activated_()
+            Assert.True(form.Items("New").Visible)
+            Assert.False(form.Items("Edit").Visible)
+
+            form.Items("Edit").Enabled = False
+            form.SetPermissions(form.Items(0).Owner, form.Name)
+            Assert.True(form.Items("Edit").Enabled)
+        End Using
+
+        Dim userFunction As String = "L5_" & Guid.NewGuid().ToString("N").Substring(0, 10)
+        Assert.False(BRIVOBEXBaseForm.GetRoleRights("Root", userFunction, "L5 per user", True))
+        member.LoadFunctions()
+        Dim own As UserFunctions = member.Functions.Single(Function(f) f.FunctionID = userFunction)
+        own.UpdateUserRoleFuncMem(own.MembershipSysRef, True)
+        Assert.True(BRIVOBEXBaseForm.GetRoleRights("Root", userFunction, "L5 per user", True))
+    End Sub
+
+    ' L6: the forced log-off counts down and closes the application at zero.
+    <Fact>
+    Public Sub ForcedLogOffClosesAtZero()
+        Using form As New ForceLogOff()
+            Control(Of Label)(form, "lblCountdown").Text = "2"
+            form.Show()
+            Dim until As Date = Now.AddSeconds(10)
+            Do While form.Visible AndAlso Now < until
+                Application.DoEvents()
+                Thread.Sleep(50)
+            Loop
+            Assert.False(form.Visible)
+            Assert.Equal("0", Control(Of Label)(form, "lblCountdown").Text)
+        End Using
+        Application.DoEvents()
+    End Sub
+
+#Region "Helpers"
+
+    ''' <summary>A form with a tool strip named ToolStrip, as callers' forms have.</summary>
+    Private Class RightsForm
+        Inherits BRIVOBEXBaseForm
+
+        Public ReadOnly Items As ToolStripItemCollection
+
+        Public Sub New()
+            Dim strip As New ToolStrip() With {.Name = "ToolStrip"}
+            strip.Items.Add(New ToolStripButton("New") With {.Name = "New"})
+            strip.Items.Add(New ToolStripButton("Edit") With {.Name = "Edit"})
+            Controls.Add(strip)
+            Items = strip.Items
+            Name = "L5Form_" & Guid.NewGuid().ToString("N").Substring(0, 10)
+        End Sub
+
+        Public Sub Activated_()
+            OnActivated(EventArgs.Empty)
+        End Sub
+    End Class
+
+    ''' <summary>Logs in through the form: each pair of name and password is typed and checked as
+    ''' the user leaves the box; an empty password leaves it untyped. Gives the dialog result and any
+    ''' message shown.</summary>
+    Private Shared Function Login(ParamArray namesAndPasswords() As String) As String
+        Dim dialogs As New UserDialogs()
+        Using form As New LoginForm()
+            dialogs.Run(Sub()
+                            form.Show()
+                            For i As Integer = 0 To namesAndPasswords.Length - 1 Step 2
+                                Control(Of TextBox)(form, "UsernameTextBox").Text = namesAndPasswords(i)
+                                Control(Of TextBox)(form, "PasswordTextBox").Text = namesAndPasswords(i + 1)
+                                form.ValidateChildren()
+                            Next
+                            Control(Of Button)(form, "OK").PerformClick()
+                            Application.DoEvents()
+                        End Sub)
+            Return form.DialogResult.ToString() & ": " & String.Join(" ", dialogs.Messages)
+        End Using
+    End Function
+
+    ''' <summary>Submits frmChangePassword for the logged user; gives "OK" or the message shown.</summary>
+    Private Shared Function ChangePassword(oldPassword As String, newPassword As String, confirm As String) As String
+        Dim dialogs As New UserDialogs()
+        Using form As New frmChangePassword()
+            dialogs.Run(Sub()
+                            form.Show()
+                            Submit(form, "btnSubmit", "txtOldPassword", oldPassword, "txtNewPassword", newPassword, "txtConfirmPassword", confirm)
+                        End Sub)
+            Return If(form.DialogResult = DialogResult.OK, "OK", String.Join(" ", dialogs.Messages))
+        End Using
+    End Function
+
+    ''' <summary>Fills the named boxes of a form and clicks its button.</summary>
+    Private Shared Sub Submit(form As Form, button As String, ParamArray boxesAndTexts() As String)
+        For i As Integer = 0 To boxesAndTexts.Length - 1 Step 2
+            Control(Of Control)(form, boxesAndTexts(i)).Text = boxesAndTexts(i + 1)
+        Next
+        Control(Of Button)(form, button).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    Private Shared Sub SelectNode(explorer As UserExplorer, sysRef As Integer)
+        Dim tree As TreeView = Control(Of TreeView)(explorer, "TreeView")
+        tree.SelectedNode = tree.Nodes.Find(sysRef.ToString(), True).Single()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Makes the row of the list whose column holds the value the grid's active row.</summary>
+    Private Shared Sub SelectRow(explorer As UserExplorer, column As String, value As String)
+        Dim grid As BRIVOBEXBaseGrid = Control(Of BRIVOBEXBaseGrid)(explorer, "BrivobexBaseGrid")
+        grid.Grid.ActiveRow = grid.Grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow)().Single(Function(r) r.Cells(column).Value = value)
+    End Sub
+
+    ''' <summary>A designer control of a form (a Friend member of DraveVel).</summary>
+    Private Shared Function Control(Of T)(form As Object, name As String) As T
+        Return CType(form.GetType().GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(form), T)
+    End Function
+
+    Private Shared Function NewUser(password As String) As User
+        Dim user As New User(False) With {.UserName = "u_" & Guid.NewGuid().ToString("N").Substring(0, 12), .FullName = "Test User", .Password = password}
+        user.Insert()
+        Return user
+    End Function
+
+    Private Shared Function NewRole() As UserRole
+        Dim role As New UserRole() With {.RoleDescription = "Role " & Guid.NewGuid().ToString("N")}
+        role.Insert()
+        Return role
+    End Function
+
+    Private Shared Function UserRow(sysRef As Integer) As DataRow
+        Return BRIVOBEXBaseClass.GetList2("SELECT * FROM Users WHERE SysRef = " & sysRef).Rows(0)
+    End Function
+
+    Private Shared Function UserByName(name As String) As DataRow
+        Dim rows As DataTable = BRIVOBEXBaseClass.GetList2("SELECT * FROM Users WHERE UserName = '" & name & "'")
+        Return If(rows.Rows.Count = 0, Nothing, rows.Rows(0))
+    End Function
+
+    Private Shared Function RoleId(desc As String) As Integer
+        Return CInt(BRIVOBEXBaseClass.GetSQLSingleValue("SELECT COALESCE(MAX(SysRef), 0) FROM UserRoles WHERE RoleDescription = '" & desc & "'"))
+    End Function
+
+#End Region
+
+End Class
+
+''' <summary>
+''' Answers the modal dialogs an action opens, from a timer on the test's thread: a message box is
+''' read into Messages and answered with the next queued button text (else OK); any other form gets
+''' the next queued Action(Of Form), or is closed.
+''' </summary>
+Friend Class UserDialogs
+    Public ReadOnly Answers As New Queue(Of Object)
+    Public ReadOnly Messages As New List(Of String)
+
+    Public Sub Run(action As Action)
+        Dim seen As New HashSet(Of Form)
+        Using timer As New Windows.Forms.Timer() With {.Interval = 100}
+            AddHandler timer.Tick, Sub()
+                                       Dim dialog As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso Not seen.Contains(f))
+                                       If dialog Is Nothing Then Return
+                                       seen.Add(dialog)
+                                       dialog.BeginInvoke(New Action(Sub() Reply(dialog)))
+                                   End Sub
+            timer.Start()
+            action()
+        End Using
+    End Sub
+
+    Private Sub Reply(dialog As Form)
+        Dim text As FieldInfo = dialog.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
+        If text IsNot Nothing Then
+            Messages.Add(CStr(text.GetValue(dialog)))
+            Dim button As String = If(Answers.Count > 0 AndAlso TypeOf Answers.Peek() Is String, CStr(Answers.Dequeue()), "OK")
+            dialog.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = button).PerformClick()
+        ElseIf Answers.Count > 0 AndAlso TypeOf Answers.Peek() Is Action(Of Form) Then
+            CType(Answers.Dequeue(), Action(Of Form))(dialog)
+        Else
+            dialog.Close()
+        End If
+    End Sub
+End Class
