@@ -406,11 +406,10 @@ namespace MeapInstaller
             if (timeZoneDetectionEnabled)
             {
                 lblSfDectectTimeZoneMessage.Visible = true;
-                // Takes the nine characters after the opening bracket of the local display name
-                // and converts UTC to GMT. For "(UTC+01:00) Amsterdam" this gives "GMT+01:00",
-                // which is then matched against differenceTime. Display names shorter than ten
-                // characters make Substring throw.
-                populateTimeZoneList(localZone.DisplayName.Substring(1, 9).Replace("UTC","GMT"), cbTimeZoneListIndiSf);
+                // The local zone's standard offset, e.g. "GMT+01:00", is matched against
+                // differenceTime. (Mended: it was cut out of the display name, which only Windows
+                // writes as "(UTC+01:00) Amsterdam"; elsewhere, e.g. "CET", Substring threw.)
+                populateTimeZoneList(LocalGmtOffset(localZone), cbTimeZoneListIndiSf);
                 BtnDetectTimeZone.Text = "Reset timezone";
             }
             else
@@ -419,6 +418,15 @@ namespace MeapInstaller
                 BtnDetectTimeZone.Text = "Detect timezone";
                 lblSfDectectTimeZoneMessage.Visible = false;
             }
+        }
+
+        /// <summary>
+        /// The zone's standard offset written as the timezone data file's differenceTime,
+        /// e.g. "GMT+01:00" or "GMT-05:00".
+        /// </summary>
+        private static string LocalGmtOffset(TimeZoneInfo zone)
+        {
+            return "GMT" + (zone.BaseUtcOffset < TimeSpan.Zero ? "-" : "+") + zone.BaseUtcOffset.ToString(@"hh\:mm");
         }
 
         private void LinkDownloadCSVSampleSfBatch_Click(object sender, EventArgs e)
@@ -451,7 +459,7 @@ namespace MeapInstaller
                 lblMFPTimezoneMessage.Visible = true;
                 // Uses the same offset extraction as the ScanFront detection, applied to the MFP
                 // combo box.
-                populateTimeZoneList(localZone.DisplayName.Substring(1, 9).Replace("UTC", "GMT"), cbTimeZoneMFP);
+                populateTimeZoneList(LocalGmtOffset(localZone), cbTimeZoneMFP);
                 btnDetectTimeZoneMFP.Text = "Reset timezone";
             }
             else

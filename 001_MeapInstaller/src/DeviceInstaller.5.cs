@@ -285,7 +285,7 @@ namespace MeapInstaller
         private void openZipFile_Click(object sender, EventArgs e)
         {
             // No file dialog is offered until verifyFiles reports zero problems.
-            if (verifyFiles(saveMsgs:true, ignoreDevice:false).Count == 0)
+            if (verifyFiles(isLicense: true, isInstallation: false).Count == 0)
             {
                 try
                 {
