@@ -10,5 +10,7 @@ pgrep -x cupsd >/dev/null || cupsd
 lpstat -p PDF >/dev/null 2>&1 || lpadmin -p PDF -E -v cups-pdf:/ -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd 2>/dev/null
 lpadmin -d PDF
 stubs/DeviceStandIn/start.sh
-trap stubs/DeviceStandIn/stop.sh EXIT
+stubs/WebServiceStandIn/start.sh
+stubs/ftp/start.sh
+trap 'stubs/DeviceStandIn/stop.sh; stubs/WebServiceStandIn/stop.sh; stubs/ftp/stop.sh' EXIT
 xvfb-run -a dotnet test Suite.sln "$@"

@@ -101,10 +101,10 @@ Public Class BRIVOBEXComboBox
 
 
     Protected Overrides Sub OnKeyDown(ByVal e As System.Windows.Forms.KeyEventArgs)
-        ' Enter is checked before RdOnly, so it moves focus on even when read-only. SendWait
-        ' blocks until the Tab is processed.
+        ' Enter is checked before RdOnly, so it moves focus on even when read-only. The Tab is
+        ' queued for the message loop, which moves focus on.
         If e.KeyCode = Keys.Enter Then
-            System.Windows.Forms.SendKeys.SendWait("{TAB}") : e.Handled = True
+            System.Windows.Forms.SendKeys.Send("{TAB}") : e.Handled = True
         ElseIf RdOnly = True Then
             e.Handled = True
         Else

@@ -334,7 +334,7 @@ Public Class BRIVOBEXDocumentViewer
             If BtnImg <> "" Then
                 Try
                     btnOpenDocument.Image = System.Drawing.Image.FromFile(
-                        Application.StartupPath + "\Resources\" + BtnImg)
+                        System.IO.Path.Combine(Application.StartupPath, "Resources", BtnImg))
                 Catch ex As Exception
 
                 End Try
@@ -494,14 +494,12 @@ Public Class BRIVOBEXDocumentViewer
         Try
 
             With objBRIVOBEXDocument
-                If isFileOpenOrReadOnly(inPath) = True Then
-                    MessageBox.Show("The Document is still open in the background." + vbCrLf + "Please close the document and press OK to continue..", "Cannot Access Document", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    ' Polls without pausing and blocks this thread until the file can be opened
-                    ' exclusively, that is, until whatever application holds it lets it go.
-                    While isFileOpenOrReadOnly(inPath) = True
-                        'Do nothing until file is open or it has been updated.
-                    End While
-                End If
+                ' Asked again while the file stays locked; Cancel gives up the save.
+                While isFileOpenOrReadOnly(inPath) = True
+                    If MessageBox.Show("The Document is still open in the background." + vbCrLf + "Please close the document and press OK to continue..", "Cannot Access Document", MessageBoxButtons.OKCancel, MessageBoxIcon.Information) = DialogResult.Cancel Then
+                        Return False
+                    End If
+                End While
 
                 .Summary = inSummary
                 .Blob = System.IO.File.ReadAllBytes(inPath)
@@ -541,12 +539,11 @@ Public Class BRIVOBEXDocumentViewer
         Try
 
             With objBRIVOBEXDocument
-                If isFileOpenOrReadOnly(_FilePath) = True Then
-                    MessageBox.Show("The Document is still open in the background." + vbCrLf + "Please close the document and press OK to continue..", "Cannot Access Document", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    While isFileOpenOrReadOnly(_FilePath) = True
-                        'Do nothing until file is open or it has been updated.
-                    End While
-                End If
+                While isFileOpenOrReadOnly(_FilePath) = True
+                    If MessageBox.Show("The Document is still open in the background." + vbCrLf + "Please close the document and press OK to continue..", "Cannot Access Document", MessageBoxButtons.OKCancel, MessageBoxIcon.Information) = DialogResult.Cancel Then
+                        Return False
+                    End If
+                End While
 
                 .Summary = inSummary
                 .Blob = System.IO.File.ReadAllBytes(_FilePath)
@@ -590,11 +587,11 @@ Public Class BRIVOBEXDocumentViewer
     ''' </summary>
     Public Function isFileOpenOrReadOnly(ByVal inFile As String) As Boolean
         Try
-            If (CStr(System.IO.File.GetAttributes(inFile)) & 1) <> 1 Then
+            If (System.IO.File.GetAttributes(inFile) And IO.FileAttributes.ReadOnly) <> IO.FileAttributes.ReadOnly Then
                 'File Is Not Read Only.
                 Using s As System.IO.FileStream =
                     New System.IO.FileStream(inFile,
-                        System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.Read, System.IO.FileShare.None)
+                        System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.None)
                     Try
                         s.ReadByte()
                         Return False

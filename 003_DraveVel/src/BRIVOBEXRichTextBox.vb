@@ -187,7 +187,13 @@ Public Class BRIVOBEXRichTextBox
             ' The caret goes to the end so the colour applies only to the new text. The old colour
             ' is restored for later appends.
             Me.SelectionStart = Me.Text.Length
-            Dim OldColor As Color = Me.SelectionColor
+            Dim OldColor As Color = Me.ForeColor
+            Try
+                OldColor = Me.SelectionColor
+            Catch ex As NullReferenceException
+                ' Mono's RichTextBox cannot read the colour at the very end just after text was
+                ' removed above; the box's own colour stands in.
+            End Try
             Me.SelectionColor = inColor
             ' The ending must match the separator that BRIVOBEXGetLineCount counts: one Lf, or two
             ' when double-spaced.

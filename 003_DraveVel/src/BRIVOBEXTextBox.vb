@@ -254,9 +254,11 @@ Public Class BRIVOBEXTextBox
                 If AcceptsReturn = True Or Multiline = True Then
                     MyBase.OnKeyDown(e)
                 Else
-                    ' SendWait queues a Tab so focus moves to the next control in tab order.
-                    ' Setting Handled keeps the Enter from reaching the base control.
-                    Windows.Forms.SendKeys.SendWait("{TAB}")
+                    ' Send queues a Tab for the message loop, which moves focus to the next control
+                    ' in tab order (as the other controls here do; Mono's SendWait hands the Tab
+                    ' to DoEvents, which does not move focus). Setting Handled keeps the Enter
+                    ' from reaching the base control.
+                    Windows.Forms.SendKeys.Send("{TAB}")
                     e.Handled = True ' Set Handled to true for the tab key press
                 End If
             Case Asc("A") And My.Computer.Keyboard.CtrlKeyDown

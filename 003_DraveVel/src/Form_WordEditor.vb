@@ -320,12 +320,38 @@ Public Class Form_WordEditor
     Public WithEvents objOutlook As Microsoft.Office.Interop.Outlook.Application
     Public WithEvents objEmail As Microsoft.Office.Interop.Outlook.MailItem
 
+    ''' <summary>
+    ''' Opens a new mail with the shown document attached under its description, e.g.
+    ''' "Offer.docx". The mail's Send and Close events then write the e-mailed audit and close
+    ''' this form.
+    ''' </summary>
+    Private Sub tsbEMail_Click(sender As Object, e As EventArgs) Handles tsbEMail.Click
+        ' Only a stored document that is shown can be e-mailed and audited.
+        If BrivobexDocumentViewer.objBRIVOBEXDocument.SysRef <= 0 OrElse BrivobexDocumentViewer.FilePath = "" Then Exit Sub
+
+        Dim strAttachment As String = BrivobexDocumentViewer.RootPath & BrivobexDocumentViewer.TempFolderName & txtSummary.Text.Trim() & BrivobexDocumentViewer.objBRIVOBEXDocument.FileExtension
+        System.IO.Directory.CreateDirectory(BrivobexDocumentViewer.RootPath & BrivobexDocumentViewer.TempFolderName)
+        If BrivobexDocumentViewer.objBRIVOBEXDocument.Blob Is Nothing Then
+            ' A document kept in a file goes as that file.
+            System.IO.File.Copy(BrivobexDocumentViewer.FilePath, strAttachment, True)
+        Else
+            SaveDocumentToFile(strAttachment)
+        End If
+
+        _MailSent = False
+        objOutlook = CType(BRIVOBEXOutlookAutomation.GetOutlookApp, Microsoft.Office.Interop.Outlook.Application)
+        objEmail = objOutlook.CreateItem(Microsoft.Office.Interop.Outlook.OlItemType.olMailItem)
+        objEmail.Subject = txtSummary.Text.Trim()
+        objEmail.Attachments.Add(strAttachment)
+        objEmail.Display(False)
+    End Sub
+
 
 #Region "EMail Events"
 
     ''' <summary>
-    ''' The close handler relies on _MailSent, which Send sets. Nothing in this class sets it back
-    ''' to False. The form closes in every case, including after a logged error.
+    ''' The close handler relies on _MailSent, which Send sets and tsbEMail_Click clears. The form
+    ''' closes in every case, including after a logged error.
     ''' </summary>
     Private Sub objEmail_Close(ByRef Cancel As Boolean) Handles objEmail.Close
         ' The "Close" event is fired when a sent message has been successfully sent to the Outbox.

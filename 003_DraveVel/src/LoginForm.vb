@@ -60,9 +60,10 @@ Public Class LoginForm
 
         Dim longName As String = Me.UsernameTextBox.Text
         Dim parts() As String = longName.Split(New Char() {CChar("\")})
+        ' A fresh user for each name typed, so a failed lookup keeps nothing of a previous name.
+        LoggedUser.CurrentUser = New User(False)
         LoggedUser.CurrentUser.UserName = parts(parts.Length - 1)
 
-        ' The user name is stored before this check, so it is set even when the lookup fails.
         ' e.Cancel is never set, so focus can still leave an invalid name.
         If LoggedUser.CurrentUser.ExistsByName(parts(parts.Length - 1), Nothing) Then
             Me.ErrorProvider1.SetError(Me.UsernameTextBox, "")

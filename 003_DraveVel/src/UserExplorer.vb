@@ -57,8 +57,9 @@ Public Class UserExplorer
         tsBtnModify.ToolTipText = "Modify the selected Role for this user"
 
 
-        'set the form in 'browsing (UI preventing editing) mode
-        Me.ChangeControlMode(Me, ObjectStatus.OBJECT_STATUS_EDITING, True)
+        'set the form in 'browsing (UI preventing editing) mode: every change is written at once,
+        ' so closing the form has nothing to discard.
+        Me.ChangeControlMode(Me, ObjectStatus.Browsing, True)
 
         ' FillGrid and frmUsers read this flag. It is assigned before RefreshAll loads and shows
         ' the data.
@@ -849,10 +850,11 @@ Public Class UserExplorer
             End Select
             
 
-            ' The tree and lists are reloaded after any dialog, whatever it returned.
+            ' The tree and lists are reloaded after any dialog, whatever it returned; the node
+            ' selected before is selected again when it is still there.
             nSelected = CType(TreeView.SelectedNode.Clone, TreeNode)
             RefreshAll(True)
-            TreeView.SelectedNode = nSelected
+            TreeView.SelectedNode = If(TreeView.Nodes.Find(nSelected.Name, True).FirstOrDefault(), TreeView.SelectedNode)
 
         End If
 
@@ -865,6 +867,9 @@ Public Class UserExplorer
     Private Sub tsBtnRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsBtnRemove.Click
 
         Dim selectedNode As TreeNode
+
+        ' Nothing to remove until a row of the list is active.
+        If Me.BrivobexBaseGrid.Grid.ActiveRow Is Nothing Then Exit Sub
 
         Select Case Me.enumCENT
 
@@ -919,7 +924,7 @@ Public Class UserExplorer
         selectedNode = CType(TreeView.SelectedNode.Clone, TreeNode)
         'populate User Explorer data
         RefreshAll(True)
-        TreeView.SelectedNode = selectedNode
+        TreeView.SelectedNode = If(TreeView.Nodes.Find(selectedNode.Name, True).FirstOrDefault(), TreeView.SelectedNode)
 
     End Sub
 
@@ -927,6 +932,9 @@ Public Class UserExplorer
 
         Dim selectedNode As TreeNode
         Dim bModified As Boolean = False
+
+        ' Nothing to modify until a row of the list is active.
+        If Me.BrivobexBaseGrid.Grid.ActiveRow Is Nothing Then Exit Sub
 
         Select Case Me.enumCENT
 
@@ -972,7 +980,7 @@ Public Class UserExplorer
             selectedNode = CType(TreeView.SelectedNode.Clone, TreeNode)
             'populate User Explorer data
             RefreshAll(True)
-            TreeView.SelectedNode = selectedNode
+            TreeView.SelectedNode = If(TreeView.Nodes.Find(selectedNode.Name, True).FirstOrDefault(), TreeView.SelectedNode)
 
         End If
 

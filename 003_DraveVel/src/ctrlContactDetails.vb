@@ -52,7 +52,7 @@ Public Class ctrlContactDetails
 
         Catch ex As Exception
             Dim objError As New RalnoTor.ErrorLogger
-            objError.ErrorLog(ex, "Subagent: Load", "")
+            objError.ErrorLog(ex, "ContactDetails: Load", "")
         End Try
     End Sub
 

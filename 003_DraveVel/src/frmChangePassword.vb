@@ -43,6 +43,7 @@ Public Class frmChangePassword
 
                     Try
                         objUser.Update()
+                        LoggedUser.CurrentUser.Password = objUser.Password
 
                         ' Reached only after Update returns; if it throws, the dialog stays open.
                         ChangeControlMode(Me, ObjectStatus.Browsing, True)

@@ -72,7 +72,7 @@ Public Class frmUsers
     Private Sub btnSubmit_Click(sender As System.Object, e As System.EventArgs) Handles btnSubmit.Click
         If objStatus = ObjectStatus.Creating Then
 
-            objUser = New User(False)
+            objUser = New User(_HasSubagentFunctionality)
 
             If objUser.ExistsByName(txtName.Text, Nothing) Then
                 MsgBox("That username already exists!")

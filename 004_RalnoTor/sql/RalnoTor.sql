@@ -196,14 +196,15 @@ BEGIN
   SELECT f.* FROM UserFunctions f WHERE f.ParentFunction = ParentFunction AND f.FunctionID = FunctionID;
 END //
 
--- A new function under a parent that is not a function yet also registers the parent at the top.
+-- A new function under a parent that is not a function yet also registers the parent at the top,
+-- under 'Root' (as the code reads an empty parent), so the rights syncs find its grants.
 CREATE PROCEDURE sp_UserFunctions_Insert(IN FunctionDescription VARCHAR(400), IN FunctionID VARCHAR(200), IN ParentFunction VARCHAR(200),
                                          IN PerUser BOOLEAN, IN User_SysRef INT, OUT SysRef INT)
 BEGIN
   IF COALESCE(ParentFunction, '') NOT IN ('', 'Root')
      AND NOT EXISTS (SELECT 1 FROM UserFunctions p WHERE p.FunctionID = ParentFunction AND p.PerUser = PerUser) THEN
     INSERT INTO UserFunctions (FunctionDescription, FunctionID, ParentFunction, PerUser, User_SysRef)
-    VALUES (ParentFunction, ParentFunction, NULL, PerUser, User_SysRef);
+    VALUES (ParentFunction, ParentFunction, 'Root', PerUser, User_SysRef);
   END IF;
   INSERT INTO UserFunctions (FunctionDescription, FunctionID, ParentFunction, PerUser, User_SysRef)
   VALUES (FunctionDescription, FunctionID, ParentFunction, PerUser, User_SysRef);

@@ -28,9 +28,9 @@ Partial Public Class BRIVOBEXBaseClass
         Try
             Dim result As String = ""
             'Usiamo System.Text.RegularExpressions e facciamo delle sostituzioni
-            result = source.Replace("\r", " ")
-            result = result.Replace("\n", " ")
-            result = result.Replace("\t", String.Empty)
+            result = source.Replace(vbCr, " ")
+            result = result.Replace(vbLf, " ")
+            result = result.Replace(vbTab, String.Empty)
             result = Regex.Replace(result, "( )+", " ")
 
             ' head, script and style tags are normalised before the catch-all tag removal, which
@@ -45,14 +45,14 @@ Partial Public Class BRIVOBEXBaseClass
             result = Regex.Replace(result, "<( )*style([^>])*>", "<style>", RegexOptions.IgnoreCase)
             result = Regex.Replace(result, "(<( )*(/)( )*style( )*>)", "</style>", RegexOptions.IgnoreCase)
             result = Regex.Replace(result, "(<style>).*(</style>)", String.Empty, RegexOptions.IgnoreCase)
-            result = Regex.Replace(result, "<( )*td([^>])*>", "\t", RegexOptions.IgnoreCase)
-            result = Regex.Replace(result, "<( )*br( )*>", "\r", RegexOptions.IgnoreCase)
-            result = Regex.Replace(result, "<( )*li( )*>", "\r", RegexOptions.IgnoreCase)
-            result = Regex.Replace(result, "<( )*div([^>])*>", "\r\r", RegexOptions.IgnoreCase)
-            result = Regex.Replace(result, "<( )*tr([^>])*>", "\r\r", RegexOptions.IgnoreCase)
-            result = Regex.Replace(result, "<( )*p([^>])*>", "\r\r", RegexOptions.IgnoreCase)
+            result = Regex.Replace(result, "<( )*td([^>])*>", vbTab, RegexOptions.IgnoreCase)
+            result = Regex.Replace(result, "<( )*br( )*>", vbCr, RegexOptions.IgnoreCase)
+            result = Regex.Replace(result, "<( )*li( )*>", vbCr, RegexOptions.IgnoreCase)
+            result = Regex.Replace(result, "<( )*div([^>])*>", vbCr & vbCr, RegexOptions.IgnoreCase)
+            result = Regex.Replace(result, "<( )*tr([^>])*>", vbCr & vbCr, RegexOptions.IgnoreCase)
+            result = Regex.Replace(result, "<( )*p([^>])*>", vbCr & vbCr, RegexOptions.IgnoreCase)
             result = Regex.Replace(result, "<[^>]*>", String.Empty, RegexOptions.IgnoreCase)
-            result = Regex.Replace(result, " ", " ", RegexOptions.IgnoreCase)
+            result = Regex.Replace(result, "&nbsp;", " ", RegexOptions.IgnoreCase)
             result = Regex.Replace(result, "&bull;", " * ", RegexOptions.IgnoreCase)
             result = Regex.Replace(result, "&lsaquo;", "<", RegexOptions.IgnoreCase)
             result = Regex.Replace(result, "&rsaquo;", ">", RegexOptions.IgnoreCase)
@@ -67,26 +67,26 @@ Partial Public Class BRIVOBEXBaseClass
             ' This must run after the specific entities above. It drops any other entity of 2 to 6
             ' characters between "&" and ";", so "&amp;" vanishes entirely.
             result = Regex.Replace(result, "&(.{2,6});", String.Empty, RegexOptions.IgnoreCase)
-            result = result.Replace("\n", "\r")
-            result = Regex.Replace(result, "(\r)( )+(\r)", "\r\r", RegexOptions.IgnoreCase)
-            result = Regex.Replace(result, "(\t)( )+(\t)", "\t\t", RegexOptions.IgnoreCase)
-            result = Regex.Replace(result, "(\t)( )+(\r)", "\t\r", RegexOptions.IgnoreCase)
-            result = Regex.Replace(result, "(\r)( )+(\t)", "\r\t", RegexOptions.IgnoreCase)
-            result = Regex.Replace(result, "(\r)(\t)+(\r)", "\r\r", RegexOptions.IgnoreCase)
-            result = Regex.Replace(result, "(\r)(\t)+", "\r\t", RegexOptions.IgnoreCase)
+            result = result.Replace(vbLf, vbCr)
+            result = Regex.Replace(result, "(\r)( )+(\r)", vbCr & vbCr, RegexOptions.IgnoreCase)
+            result = Regex.Replace(result, "(\t)( )+(\t)", vbTab & vbTab, RegexOptions.IgnoreCase)
+            result = Regex.Replace(result, "(\t)( )+(\r)", vbTab & vbCr, RegexOptions.IgnoreCase)
+            result = Regex.Replace(result, "(\r)( )+(\t)", vbCr & vbTab, RegexOptions.IgnoreCase)
+            result = Regex.Replace(result, "(\r)(\t)+(\r)", vbCr & vbCr, RegexOptions.IgnoreCase)
+            result = Regex.Replace(result, "(\r)(\t)+", vbCr & vbTab, RegexOptions.IgnoreCase)
 
             'Rimuove TAB multipli
-            Dim lastResult As String = "\r\r\r"
-            Dim tabLastResult As String = "\t\t\t\t\t"
+            Dim lastResult As String = vbCr & vbCr & vbCr
+            Dim tabLastResult As String = vbTab & vbTab & vbTab & vbTab & vbTab
             ' Each pass widens the search pattern by one marker and shrinks matching runs back to
             ' the allowed length. The loop bound is computed once from the length at loop start.
             ' For example, five markers become four in pass 0, and those four become two in pass
             ' 1.
             For i As Integer = 0 To result.Length - 1
-                result = result.Replace(lastResult, "\r\r")
-                result = result.Replace(tabLastResult, "\t\t\t\t")
-                lastResult += "\r"
-                tabLastResult += "\t"
+                result = result.Replace(lastResult, vbCr & vbCr)
+                result = result.Replace(tabLastResult, vbTab & vbTab & vbTab & vbTab)
+                lastResult += vbCr
+                tabLastResult += vbTab
             Next
 
             Return result

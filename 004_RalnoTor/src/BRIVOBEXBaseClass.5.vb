@@ -202,7 +202,7 @@ Partial Public Class BRIVOBEXBaseClass
 
     Public Shared Sub TranslateControl(ByRef inControl As Object, inLanguage As String, ByRef dtTexts As DataTable, intranslationpath As String, inUpdateXMLwithNewValues As Boolean)
 
-        Dim sTypeNamesWithNoRecursion As String = "|SYSTEM.WINDOWS.FORMS.TEXTBOX|DRAVEVEL.SCLTEXTBOX|DRAVEVEL.SCLNUMBOX|DRAVEVEL.SCLNUMBERBOX|SYSTEM.WINDOWS.FORMS.COMBOBOX|DRAVEVEL.SCLCOMBOBOX|SYSTEM.WINDOWS.FORMS.TOOLSTRIP|SYSTEM.WINDOWS.FORMS.STATUSSTRIP|SYSTEM.WINDOWS.FORMS.MENUSTRIP|SYSTEM.WINDOWS.FORMS.PROGRESSBAR|DRAVEVEL.SCLPROGRESSBAR|"
+        Dim sTypeNamesWithNoRecursion As String = "|SYSTEM.WINDOWS.FORMS.TEXTBOX|DRAVEVEL.BRIVOBEXTEXTBOX|DRAVEVEL.BRIVOBEXNUMBOX|DRAVEVEL.BRIVOBEXNUMBERBOX|SYSTEM.WINDOWS.FORMS.COMBOBOX|DRAVEVEL.BRIVOBEXCOMBOBOX|SYSTEM.WINDOWS.FORMS.TOOLSTRIP|SYSTEM.WINDOWS.FORMS.STATUSSTRIP|SYSTEM.WINDOWS.FORMS.MENUSTRIP|SYSTEM.WINDOWS.FORMS.PROGRESSBAR|DRAVEVEL.SCLPROGRESSBAR|"
         Dim cTypeName As String = ""
 
         ' English is the base language, so nothing is translated.
@@ -210,7 +210,7 @@ Partial Public Class BRIVOBEXBaseClass
 
         Try
             ' When no path is given, localisation.xml in the executable's folder is used.
-            If intranslationpath = "" Then intranslationpath = Path.Combine(Path.GetDirectoryName(System.Diagnostics.Process.GetCurrentProcess.MainModule.FileName), "localisation.xml")
+            If intranslationpath = "" Then intranslationpath = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "localisation.xml")
             'Recuperer les textes dans DTTexts  par language
             If dtTexts Is Nothing Then dtTexts = Translate_GetDtTexts(inLanguage, intranslationpath)
 
@@ -225,7 +225,7 @@ Partial Public Class BRIVOBEXBaseClass
             ' Translate special Objects
             cTypeName = inControl.GetType.ToString.ToUpper
             Try
-                If cTypeName = "DRAVEVEL.SCLTABCONTROL" Then
+                If cTypeName = "DRAVEVEL.BRIVOBEXTABCONTROL" Then
                     ' Tab pages and explorer bar groups are reached through Tabs and Groups, not
                     ' Controls, so they are translated here.
                     For Each cTabPage In inControl.Tabs

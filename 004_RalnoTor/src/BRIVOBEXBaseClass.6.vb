@@ -13,7 +13,7 @@ Partial Public Class BRIVOBEXBaseClass
             If intranslationpath = "" Then
                 ' With no path given, the table is read from localisation.xml beside the
                 ' running executable.
-                intranslationpath = Path.Combine(Path.GetDirectoryName(System.Diagnostics.Process.GetCurrentProcess.MainModule.FileName), "localisation.xml")
+                intranslationpath = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "localisation.xml")
             End If
 
             If inDtTexts Is Nothing Then
@@ -96,14 +96,14 @@ Partial Public Class BRIVOBEXBaseClass
                         Try
                             ' The Text of these boxes is not looked up; only their hint is
                             ' handled further down.
-                            If ObjectTypeName = "DRAVEVEL.SCLTEXTBOX" Then
+                            If ObjectTypeName = "DRAVEVEL.BRIVOBEXTEXTBOX" Then
                                 Translate = True
                             End If
                         Catch ex As Exception
 
                         End Try
                         Try
-                            If ObjectTypeName = "DRAVEVEL.SCLINTELLISENSEBOX" Then
+                            If ObjectTypeName = "DRAVEVEL.BRIVOBEXINTELLISENSEBOX" Then
                                 Translate = True
                             End If
                         Catch ex As Exception
@@ -231,7 +231,7 @@ Partial Public Class BRIVOBEXBaseClass
             Try
                 ' Hints are handled in their own Try, so a failure in the text lookup above
                 ' does not stop them.
-                If ObjectTypeName = "DRAVEVEL.SCLTEXTBOX" Or ObjectTypeName = "DRAVEVEL.SCLINTELLISENSEBOX" Then
+                If ObjectTypeName = "DRAVEVEL.BRIVOBEXTEXTBOX" Or ObjectTypeName = "DRAVEVEL.BRIVOBEXINTELLISENSEBOX" Then
                     Dim Translate As Boolean = False
                     Try
                         Translate = inObj.Tag = "DONOTTRANSLATE"
@@ -293,11 +293,11 @@ Partial Public Class BRIVOBEXBaseClass
                     Try
                         ' Mirroring is set only on types outside this list. Adding a new
                         ' control type here is the way to keep its layout unmirrored.
-                        If ObjectTypeName <> "DRAVEVEL.SCLBUTTON" And ObjectTypeName <> "SYSTEM.WINDOWS.FORMS.LABEL" And ObjectTypeName <> "DRAVEVEL.SCLBASEGRID" _
+                        If ObjectTypeName <> "DRAVEVEL.BRIVOBEXBUTTON" And ObjectTypeName <> "SYSTEM.WINDOWS.FORMS.LABEL" And ObjectTypeName <> "DRAVEVEL.BRIVOBEXBASEGRID" _
                        And ObjectTypeName <> "SYSTEM.WINDOWS.FORMS.TOOLSTRIP" And ObjectTypeName <> "INFRAGISTICS.WIN.ULTRAWINGRID.ULTRAGRID" _
                        And ObjectTypeName <> "SYSTEM.WINDOWS.FORMS.PANEL" And ObjectTypeName <> "SYSTEM.WINDOWS.FORMS.PICTUREBOX" _
                        And ObjectTypeName <> "SYSTEM.WINDOWS.FORMS.BUTTON" And ObjectTypeName <> "SYSTEM.WINDOWS.FORMS.TEXTBOX" _
-                       And ObjectTypeName <> "SYSTEM.WINDOWS.CONTROLS.TEXTBLOCK" And ObjectTypeName <> "DRAVEVEL.SCLTABCONTROL" _
+                       And ObjectTypeName <> "SYSTEM.WINDOWS.CONTROLS.TEXTBLOCK" And ObjectTypeName <> "DRAVEVEL.BRIVOBEXTABCONTROL" _
                        And ObjectTypeName <> "INFRAGISTICS.WIN.ULTRAWINTABCONTROL.ULTRATAB" _
                        And ObjectTypeName <> "INFRAGISTICS.WIN.ULTRAWINTABCONTROL.ULTRATABSHAREDCONTROLSPAGE" _
                        And ObjectTypeName <> "INFRAGISTICS.WIN.ULTRAWINTABCONTROL.ULTRATABPAGECONTROL" _
@@ -305,25 +305,25 @@ Partial Public Class BRIVOBEXBaseClass
                        And ObjectTypeName <> "INFRAGISTICS.WIN.ULTRAWINEXPLORERBAR.ULTRAEXPLORERBARGROUP" _
                        And ObjectTypeName <> "INFRAGISTICS.WIN.ULTRAWINEXPLORERBAR.ULTRAEXPLORERBARCONTAINERCONTROL" _
                        And ObjectTypeName <> "INFRAGISTICS.WIN.ULTRAWINPROGRESSBAR.ULTRAPROGRESSBAR" _
-                       And ObjectTypeName <> "DRAVEVEL.SCLRADIOBUTTON" _
+                       And ObjectTypeName <> "DRAVEVEL.BRIVOBEXRADIOBUTTON" _
                        And ObjectTypeName <> "SYSTEM.WINDOWS.FORMS.NUMERICUPDOWN" _
                        And ObjectTypeName <> "SYSTEM.WINDOWS.FORMS.UPDOWNBASE+UPDOWNBUTTONS" _
                        And ObjectTypeName <> "SYSTEM.WINDOWS.FORMS.UPDOWNBASE+UPDOWNEDIT" _
-                       And ObjectTypeName <> "DRAVEVEL.SCLCOMBOBOX" _
-                       And ObjectTypeName <> "DRAVEVEL.SCLCHECKBOX" _
+                       And ObjectTypeName <> "DRAVEVEL.BRIVOBEXCOMBOBOX" _
+                       And ObjectTypeName <> "DRAVEVEL.BRIVOBEXCHECKBOX" _
                        And ObjectTypeName <> "SYSTEM.WINDOWS.FORMS.GROUPBOX" _
-                       And ObjectTypeName <> "DRAVEVEL.SCLTEXTBOX" _
-                       And ObjectTypeName <> "DRAVEVEL.SCLNUMBOX" _
-                       And ObjectTypeName <> "DRAVEVEL.SCLNUMBERBOX" _
-                       And ObjectTypeName <> "DRAVEVEL.SCLDATEBOX" _
-                       And ObjectTypeName <> "DRAVEVEL.SCLINTELLISENSEBOX" _
+                       And ObjectTypeName <> "DRAVEVEL.BRIVOBEXTEXTBOX" _
+                       And ObjectTypeName <> "DRAVEVEL.BRIVOBEXNUMBOX" _
+                       And ObjectTypeName <> "DRAVEVEL.BRIVOBEXNUMBERBOX" _
+                       And ObjectTypeName <> "DRAVEVEL.BRIVOBEXDATEBOX" _
+                       And ObjectTypeName <> "DRAVEVEL.BRIVOBEXINTELLISENSEBOX" _
                        And ObjectTypeName <> "DRAVEVEL.SCLPROGRESSBAR" _
                        And ObjectTypeName <> "INFRAGISTICS.WIN.ULTRAWINTREE.ULTRATREE" _
                        And ObjectTypeName <> "TALVOLIASCANSTATION.CTRLWEBSERVICESETUP" _
                        And ObjectTypeName <> "SCANSTATION.CTRLWEBSERVICESETUP" _
-                       And ObjectTypeName <> "DRAVEVEL.SCLPANEL" _
-                       And ObjectTypeName <> "DRAVEVEL.SCLLABEL" _
-                       And ObjectTypeName <> "DRAVEVEL.SCLSTATUSSTRIP" _
+                       And ObjectTypeName <> "DRAVEVEL.BRIVOBEXPANEL" _
+                       And ObjectTypeName <> "DRAVEVEL.BRIVOBEXLABEL" _
+                       And ObjectTypeName <> "DRAVEVEL.BRIVOBEXSTATUSSTRIP" _
                        And ObjectTypeName <> "SYSTEM.WINDOWS.FORMS.RADIOBUTTON" _
                        And Not ObjectTypeName.StartsWith("GDPICTURE12.THUMBNAILEX") _
                        And Not ObjectTypeName.StartsWith("GDPICTURE14.THUMBNAILEX") _
@@ -348,7 +348,7 @@ Partial Public Class BRIVOBEXBaseClass
 
                     End Try
                     ' tab control  has to be handled different
-                    If ObjectTypeName = "DRAVEVEL.SCLTABCONTROL" Then
+                    If ObjectTypeName = "DRAVEVEL.BRIVOBEXTABCONTROL" Then
                         Try
                             If IsLanguageRightToLeft(inLanguage) Then
                                 ' A tab control swaps between Top_Left and Top_Right in both

@@ -30,7 +30,7 @@ Partial Public Class BRIVOBEXBaseClass
         Dim returnString As String = CStr(inStringToTranslate)
         If inLanguage <> "English" Then
             ' Make sure translation path is set
-            If intranslationpath = "" Then intranslationpath = Path.Combine(Path.GetDirectoryName(System.Diagnostics.Process.GetCurrentProcess.MainModule.FileName), "localisation.xml")
+            If intranslationpath = "" Then intranslationpath = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "localisation.xml")
             ' Read dtTexts data only when string is called to be translated the first time, or when intranslation is new
             If inDtTexts Is Nothing Then inDtTexts = BRIVOBEXBaseClass.Translate_GetDtTexts(inLanguage, intranslationpath)
 
@@ -64,7 +64,7 @@ Partial Public Class BRIVOBEXBaseClass
 
 
         ' Load dtTexts
-        If intranslationpath = "" Then intranslationpath = Path.Combine(Path.GetDirectoryName(System.Diagnostics.Process.GetCurrentProcess.MainModule.FileName), "localisation.xml")
+        If intranslationpath = "" Then intranslationpath = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "localisation.xml")
         ' The folder is created first so the WriteXml calls below can create the file.
         If Not Directory.Exists(Path.GetDirectoryName(intranslationpath)) Then Directory.CreateDirectory(Path.GetDirectoryName(intranslationpath))
         dtTexts.TableName = "localisation"

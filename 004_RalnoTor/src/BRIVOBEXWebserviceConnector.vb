@@ -1117,6 +1117,7 @@ Public Class BRIVOBEXWebserviceConnector
 
             Dim sr_Reader As New StreamReader(l_Response.GetResponseStream(), System.Text.Encoding.UTF8)
             Dim s_Response As String = sr_Reader.ReadToEnd()
+            l_Response.Close()
 
             Dim lst_params As New List(Of Parameter)
 

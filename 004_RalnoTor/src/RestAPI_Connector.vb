@@ -145,6 +145,7 @@ Public Class RestAPI_Connector
                 responseStream = httpResponse.GetResponseStream()
                 streamReader = New StreamReader(responseStream)
                 Dim json = streamReader.ReadToEnd()
+                httpResponse.Close()
 
                 Try
                     If _CallerObject IsNot Nothing Then
@@ -307,6 +308,7 @@ Public Class RestAPI_Connector
                 responseStream = httpResponse.GetResponseStream()
                 streamReader = New StreamReader(responseStream)
                 Dim json = streamReader.ReadToEnd()
+                httpResponse.Close()
 
                 Try
                     If _CallerObject IsNot Nothing Then

@@ -229,7 +229,7 @@ Public Class UserFunctions
         FunctionID = tmpRow("FunctionID")
         ' A null or empty parent is stored as "Root", so a later Insert sends "Root" and not an
         ' empty string.
-        ParentFunction = IIf(tmpRow("ParentFunction") Is DBNull.Value Or tmpRow("ParentFunction") = "", "Root", tmpRow("ParentFunction"))
+        ParentFunction = IIf(tmpRow("ParentFunction") Is DBNull.Value OrElse tmpRow("ParentFunction") = "", "Root", tmpRow("ParentFunction"))
         ' A null PerUser reads as False, so such rows take the role path.
         Me.PerUser = IIf(tmpRow("PerUser") Is DBNull.Value, False, tmpRow("PerUser"))
         ' The node's own PerUser picks the sub-list procedure, so a role function can have

@@ -264,6 +264,7 @@ Public Class UserRole
             cErr.ErrorLog(ex, "UserRole: Insert")
         End Try
 
+        Return mSysRef
 
     End Function
     Public Function Update() As Integer

@@ -1,6 +1,7 @@
 // Stand-in for one Canon ScanFront scanner (a device that can't be had): the JSON API that
 // ScanFrontLib's ScanFrontAPI calls (/connect, /getbaseinfo, /setbaseinfo, /getserialnumber,
-// /getcounter, /rebootdevice, /disconnect). It stores the settings it is sent and answers with them.
+// /getcounter, /rebootdevice, /disconnect). It stores the settings it is sent and answers with them,
+// and shows them as JSON on /standin/state.
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -41,7 +42,13 @@ namespace DeviceStandIn
             string path = context.Request.Url.AbsolutePath;
             var query = context.Request.QueryString;
             JObject reply;
-            if (path == "/connect")
+            if (path == "/standin/state")
+            {
+                // What the scanner holds now, for tries and tests (needs no connection).
+                reply = new JObject { ["reboots"] = reboots, ["serialnumber"] = serialNumber };
+                reply.Merge(settings);
+            }
+            else if (path == "/connect")
             {
                 // A new connection replaces the previous one, whose id is no longer valid.
                 connectionId = Guid.NewGuid().ToString("N").Substring(0, 8);

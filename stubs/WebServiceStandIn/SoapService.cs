@@ -67,7 +67,7 @@ namespace WebServiceStandIn
                         Reply(context, op, Run(call, "SPName", CommandType.StoredProcedure).ExecuteDataSet());
                         break;
                     case "GenericInsertUpdate_SP":
-                        Reply(context, op, Run(call, "SPName", CommandType.StoredProcedure).ExecuteObject());
+                        Reply(context, op, Run(call, "SPName", CommandType.StoredProcedure).ExecuteObject(), typeof(object));
                         break;
                     case "GenericQuery_InLine":
                         Reply(context, op, Run(call, "inQuery", CommandType.Text).ExecuteDataSet());
@@ -153,15 +153,15 @@ namespace WebServiceStandIn
         static XmlElement Child(XmlElement parent, string localName)
             => parent.ChildNodes.OfType<XmlElement>().FirstOrDefault(e => e.LocalName == localName);
 
-        /// <summary>The &lt;op&gt;Response element with its &lt;op&gt;Result, written as XmlSerializer writes the result's type.</summary>
-        static void Reply(HttpListenerContext context, string op, object result)
+        /// <summary>The &lt;op&gt;Response element with its &lt;op&gt;Result, written as XmlSerializer writes the declared type.</summary>
+        static void Reply(HttpListenerContext context, string op, object result, Type type = null)
         {
             Envelope(context, 200, w =>
             {
                 w.WriteStartElement(op + "Response", Ns);
                 if (result != null)
                 {
-                    Type type = result is DataSet ? typeof(DataSet) : result is DataTable ? typeof(DataTable) : result is string || result is int ? result.GetType() : typeof(object);
+                    type = type ?? result.GetType();
                     var namespaces = new XmlSerializerNamespaces();
                     namespaces.Add("", Ns);
                     new XmlSerializer(type, new XmlRootAttribute(op + "Result") { Namespace = Ns }).Serialize(w, result, namespaces);

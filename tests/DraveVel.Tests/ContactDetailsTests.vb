@@ -33,8 +33,11 @@ Public Class ContactDetailsTests
                                                             style = Part(Of ComboBox)(f, "cmbDesc").DropDownStyle
                                                             RunHandler(f, "btnCancel_Click")
                                                         End Sub))
+            dialogs.Answers.Enqueue("Yes")
             dialogs.Run(Sub() RunHandler(contacts, "btnNew_Click"))
             Assert.Equal(ComboBoxStyle.DropDownList, style)
+            Assert.Equal("Are you sure you want to close without saving?", dialogs.Messages.Single())
+            dialogs.Messages.Clear()
             Assert.Equal(0, grid.Rows.Count)
 
             AllowNewHeadings(True)

@@ -17,11 +17,13 @@ Public Class NotesTests
     Public Sub NoteIsAddedListedEditedKeptInHistoryAndDeleted()
         LogInAdmin()
         Dim fk As Integer = New Random().Next(100000, 999999)
-        Using host As New Form With {.Text = "Client"}
+        Using host As New BRIVOBEXBaseForm With {.Text = "Client"}
             Dim notes As New ctrlNotes With {.NoteType = "TEXT"}
             host.Controls.Add(notes)
             host.Show()
             notes.RefreshNotes(fk, "CLIENT")
+            notes.ChangeStatus(RalnoTor.ObjectStatus.Browse)
+            Assert.True(Part(Of Button)(notes, "btnDelete").Visible)
             Dim grid = Part(Of BRIVOBEXBaseGrid)(notes, "grdNotes").Grid
             Assert.Equal(0, grid.Rows.Count)
 

@@ -65,9 +65,10 @@ Friend Module RecordsUi
 End Module
 
 ''' <summary>
-''' Answers the modal dialogs opened while an action runs, from a timer of the same thread. A
-''' message box is read into Messages and answered with the next queued button text it has (else
-''' OK); a file dialog gets the next queued path; any other form the next queued Action(Of Form).
+''' Answers the modal dialogs opened while an action runs, from a timer of the same thread. A file
+''' dialog gets the next queued path; a message box's text goes to Messages. A dialog then gets the
+''' next queued button text it has, else a message box OK (or its first button), else another form
+''' the next queued Action(Of Form); any other is closed.
 ''' </summary>
 Friend Class RecordDialogs
     Public ReadOnly Answers As New Queue(Of Object)
@@ -78,7 +79,7 @@ Friend Class RecordDialogs
         Using timer As New Timer With {.Interval = 100}
             AddHandler timer.Tick,
                 Sub()
-                    Dim dialog As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso Not seen.Contains(f))
+                    Dim dialog As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso f.IsHandleCreated AndAlso Not seen.Contains(f))
                     If dialog Is Nothing Then Return
                     seen.Add(dialog)
                     dialog.BeginInvoke(New Action(
@@ -104,19 +105,21 @@ Friend Class RecordDialogs
             ' Mono's file dialog: the file name box is the last plain combo box.
             dialog.Controls.OfType(Of ComboBox)().Last(Function(c) c.GetType() Is GetType(ComboBox)).Text = CStr(Answers.Dequeue())
             fileButton.PerformClick()
-        ElseIf text IsNot Nothing Then
-            Messages.Add(CStr(text.GetValue(dialog)))
+        Else
+            If text IsNot Nothing Then Messages.Add(CStr(text.GetValue(dialog)))
             Dim choice As Button = Nothing
             If Answers.Count > 0 AndAlso TypeOf Answers.Peek() Is String Then
                 choice = buttons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = CStr(Answers.Peek()))
                 If choice IsNot Nothing Then Answers.Dequeue()
             End If
-            If choice Is Nothing Then choice = buttons.First(Function(b) b.Text.Replace("&", "") = "OK")
-            choice.PerformClick()
-        ElseIf Answers.Count > 0 AndAlso TypeOf Answers.Peek() Is Action(Of Form) Then
-            CType(Answers.Dequeue(), Action(Of Form))(dialog)
-        Else
-            dialog.Close()
+            If choice Is Nothing AndAlso text IsNot Nothing Then choice = If(buttons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "OK"), buttons.First())
+            If choice IsNot Nothing Then
+                choice.PerformClick()
+            ElseIf Answers.Count > 0 AndAlso TypeOf Answers.Peek() Is Action(Of Form) Then
+                CType(Answers.Dequeue(), Action(Of Form))(dialog)
+            Else
+                dialog.Close()
+            End If
         End If
     End Sub
 End Class

@@ -64,8 +64,11 @@ Public Class UsersTests
                                                             shown = Control(Of Label)(f, "lblMessage").Text
                                                             f.Close()
                                                         End Sub))
+            ' Application.Exit posts one quit message each time: DoEvents takes it, or it would end the
+            ' next modal dialog of the tests.
             Using form As New LoginForm()
                 dialogs.Run(Sub() form.Show())
+                Application.DoEvents()
                 Assert.False(form.Visible)
             End Using
             Assert.Contains("Technical Maintenence", shown)
@@ -78,13 +81,13 @@ Public Class UsersTests
                 form.ValidateChildren()
                 File.WriteAllText("Lock.Lock", "")
                 Control(Of Button)(form, "OK").PerformClick()
+                Application.DoEvents()
                 Assert.False(form.Visible)
                 Assert.Equal(DialogResult.Cancel, form.DialogResult)
             End Using
             Assert.True(IsDBNull(UserRow(known.SysRef)("LastLoginDate")))
         Finally
             File.Delete("Lock.Lock")
-            Application.DoEvents()
         End Try
         Assert.False(BRIVOBEXBaseClass.isLocked())
     End Sub
@@ -111,6 +114,11 @@ Public Class UsersTests
         Dim name As String = "l3_" & Guid.NewGuid().ToString("N").Substring(0, 10)
         Using explorer As New UserExplorer(False)
             explorer.Show()
+            ' Remove and Modify wait for a row of the list to be active.
+            Assert.Null(Control(Of BRIVOBEXBaseGrid)(explorer, "BrivobexBaseGrid").Grid.ActiveRow)
+            Control(Of ToolStripButton)(explorer, "tsBtnRemove").PerformClick()
+            Control(Of ToolStripButton)(explorer, "tsBtnModify").PerformClick()
+
             Dim dialogs As New UserDialogs()
             dialogs.Answers.Enqueue(New Action(Of Form)(Sub(f) Submit(f, "btnSubmit", "txtName", name, "txtFullName", "Created", "txtPassword", "pw")))
             dialogs.Run(Sub() Control(Of ToolStripButton)(explorer, "tsBtnInsert").PerformClick())
@@ -119,7 +127,11 @@ Public Class UsersTests
             Assert.Equal("pw", created("PassWord"))
 
             ' The same name again is refused.
-            dialogs.Answers.Enqueue(New Action(Of Form)(Sub(f) Submit(f, "btnSubmit", "txtName", name, "txtFullName", "Twice", "txtPassword", "pw")))
+            dialogs.Answers.Enqueue(New Action(Of Form)(Sub(f)
+                                                            Submit(f, "btnSubmit", "txtName", name, "txtFullName", "Twice", "txtPassword", "pw")
+                                                            Control(Of Button)(f, "btnCancel").PerformClick()
+                                                        End Sub))
+            dialogs.Answers.Enqueue("Yes")
             dialogs.Run(Sub() Control(Of ToolStripButton)(explorer, "tsBtnInsert").PerformClick())
             Assert.Contains("That username already exists!", dialogs.Messages)
 
@@ -167,6 +179,8 @@ Public Class UsersTests
             Dim loaded As New User(False)
             Assert.True(loaded.Load(member.SysRef, Nothing, False))
             Assert.Equal(desc, loaded.RoleDesc)
+            Assert.Equal(member.SysRef.ToString(), Control(Of TreeView)(explorer, "TreeView").SelectedNode.Name)
+            Assert.NotNull(Control(Of TreeView)(explorer, "TreeView").SelectedNode.TreeView)
 
             Control(Of ToolStripMenuItem)(explorer, "RoleCentricToolStripMenuItem").PerformClick()
             SelectRow(explorer, "RoleDescription", desc)
@@ -284,8 +298,7 @@ Public Class UsersTests
     End Class
 
     ''' <summary>Logs in through the form: each pair of name and password is typed and checked as
-    ''' the user leaves the box; an empty password leaves it untyped. Gives the dialog result and any
-    ''' message shown.</summary>
+    ''' the user leaves the boxes, then OK is clicked. Gives the dialog result and any message shown.</summary>
     Private Shared Function Login(ParamArray namesAndPasswords() As String) As String
         Dim dialogs As New UserDialogs()
         Using form As New LoginForm()
@@ -372,7 +385,7 @@ End Class
 
 ''' <summary>
 ''' Answers the modal dialogs an action opens, from a timer on the test's thread: a message box is
-''' read into Messages and answered with the next queued button text (else OK); any other form gets
+''' read into Messages and answered with the next queued button text it has (else OK); any other form gets
 ''' the next queued Action(Of Form), or is closed.
 ''' </summary>
 Friend Class UserDialogs
@@ -397,8 +410,10 @@ Friend Class UserDialogs
         Dim text As FieldInfo = dialog.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
         If text IsNot Nothing Then
             Messages.Add(CStr(text.GetValue(dialog)))
-            Dim button As String = If(Answers.Count > 0 AndAlso TypeOf Answers.Peek() Is String, CStr(Answers.Dequeue()), "OK")
-            dialog.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = button).PerformClick()
+            Dim buttons = dialog.Controls.OfType(Of Button)()
+            Dim choice As Button = buttons.FirstOrDefault(Function(b) Answers.Count > 0 AndAlso b.Text.Replace("&", "") = TryCast(Answers.Peek(), String))
+            If choice IsNot Nothing Then Answers.Dequeue() Else choice = buttons.First(Function(b) b.Text = "OK")
+            choice.PerformClick()
         ElseIf Answers.Count > 0 AndAlso TypeOf Answers.Peek() Is Action(Of Form) Then
             CType(Answers.Dequeue(), Action(Of Form))(dialog)
         Else

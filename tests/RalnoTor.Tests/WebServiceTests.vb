@@ -45,7 +45,9 @@ Public Class WebServiceTests
         Assert.True(JObject.Parse(got)("Table").Count() > 0)
 
         Dim refused = Assert.Throws(Of WebException)(Function() rest.ExecuteCall_GET(Api, "GetList", Nothing, New List(Of String) From {"SQL=sp_UserRoles_getList"}, "routing", "wrong"))
-        Assert.Equal(HttpStatusCode.Unauthorized, CType(refused.Response, HttpWebResponse).StatusCode)
+        Using response = CType(refused.Response, HttpWebResponse)
+            Assert.Equal(HttpStatusCode.Unauthorized, response.StatusCode)
+        End Using
     End Sub
 
     <Fact>

@@ -1,0 +1,188 @@
+Imports System.Reflection
+Imports DraveVel
+Imports Infragistics.Win.UltraWinGrid
+Imports Xunit
+
+' L14: the base grid over the Infragistics stand-in: row count, summaries, grouping, expand and
+' collapse, filtering, the exports, print, moving rows and drop-down cells.
+Public Class BaseGridTests
+
+    <Fact>
+    Public Sub GridCountsSumsGroupsAndFiltersTheRows()
+        Dim grid As BRIVOBEXBaseGrid = ShowGrid(Sales())
+        Try
+            Assert.Equal("4 rows", Member(Of ToolStripItem)(grid, "lblRecCount").Text)
+            grid.AddSummaryField("Amount")
+            Assert.Equal(65.5D, grid.Grid.DisplayLayout.Bands(0).Summaries("Amount").Value)
+
+            ' Grouping on, then the Region header dropped into the group-by box.
+            Member(Of ToolStripItem)(grid, "btnGroupData").PerformClick()
+            DropIntoGroupByBox(grid, "Region")
+            Dim groups = grid.Grid.Rows.Cast(Of UltraGridGroupByRow)()
+            Assert.Equal({"East", "North", "South"}, groups.Select(Function(g) CStr(g.Value)))
+            Member(Of ToolStripItem)(grid, "btnCollapseAll").PerformClick()
+            Assert.All(groups, Sub(g) Assert.False(g.Expanded))
+            Member(Of ToolStripItem)(grid, "btnExpandAll").PerformClick()
+            Assert.All(groups, Sub(g) Assert.True(g.Expanded))
+            Member(Of ToolStripItem)(grid, "btnGroupData").PerformClick()
+            Assert.Equal(4, grid.Grid.Rows.Count)
+
+            ' Filters on, "North" typed into the filter row under Region; filters off shows all again.
+            Member(Of ToolStripItem)(grid, "btnEnableFiltering").PerformClick()
+            Pump()
+            View(grid)(1, 0).Value = "North"
+            Assert.Equal({1, 3}, Shown(grid))
+            Member(Of ToolStripItem)(grid, "btnEnableFiltering").PerformClick()
+            Assert.Equal({1, 2, 3, 4}, Shown(grid))
+        Finally
+            grid.FindForm().Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub GridExportsPdfExcelAndCsvFiles()
+        Dim grid As BRIVOBEXBaseGrid = ShowGrid(Sales())
+        Try
+            Dim pdf As String = NewTempPath("sales"), xlsx As String = NewTempPath("sales.xlsx"), csv As String = NewTempPath("sales")
+            Dim answers As New ModalAnswers() With {.Button = "No"}
+            For Each export In {New With {.Button = "btnPDFExport", .File = pdf},
+                                New With {.Button = "btnExcelExport", .File = xlsx},
+                                New With {.Button = "btnCSVExport", .File = csv}}
+                answers.Files.Enqueue(export.File)
+                answers.Run(Sub() Member(Of ToolStripItem)(grid, export.Button).PerformClick())
+            Next
+            Assert.Equal({"The data has been saved as " & pdf & ".pdf.",
+                          "The data has been saved as " & xlsx & ".",
+                          "The data has been saved as " & csv & ".csv."},
+                         answers.Messages.Select(Function(m) m.Split(CChar(vbCr))(0)))
+
+            Assert.StartsWith("%PDF-", IO.File.ReadAllText(pdf & ".pdf"))
+            Dim sheet = New NPOI.XSSF.UserModel.XSSFWorkbook(xlsx).GetSheetAt(0)
+            Assert.Equal("Region", sheet.GetRow(0).GetCell(1).StringCellValue)
+            Assert.Equal("South", sheet.GetRow(2).GetCell(1).StringCellValue)
+            Assert.Equal(20, sheet.GetRow(2).GetCell(2).NumericCellValue)
+            Assert.Equal({"SysRef,Region,Amount", "1,North,10.5", "2,South,20", "3,North,30", "4,East,5"}, IO.File.ReadAllLines(csv & ".csv"))
+        Finally
+            grid.FindForm().Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CsvExportWithoutAFileNameAsksToRetry()
+        Dim grid As BRIVOBEXBaseGrid = ShowGrid(Sales())
+        Try
+            Dim answers As New ModalAnswers() With {.Button = "Cancel"}
+            answers.Run(Sub() Member(Of ToolStripItem)(grid, "btnCSVExport").PerformClick())
+            Assert.Equal({"You did not specify a filename. Retry?"}, answers.Messages)
+        Finally
+            grid.FindForm().Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PrintShowsThePreviewOfTheGridsDocument()
+        Dim grid As BRIVOBEXBaseGrid = ShowGrid(Sales())
+        Try
+            Dim document As UltraGridPrintDocument = Nothing
+            Dim answers As New ModalAnswers() With {.Answer = Sub(preview)
+                                                                   document = CType(Member(Of PrintPreviewControl)(preview, "PreviewCtrl").Document, UltraGridPrintDocument)
+                                                                   preview.Close()
+                                                               End Sub}
+            answers.Run(Sub() Member(Of ToolStripItem)(grid, "btnGridPrint").PerformClick())
+            Assert.Same(grid.Grid, document.Grid)
+            Assert.Equal("Page [Page #] of [Total Pages]", document.Footer.TextCenter)
+            Assert.Equal(1, document.FitWidthToPages)
+        Finally
+            grid.FindForm().Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DraggedRowsMoveToTheRowTheyAreDroppedOn()
+        Dim grid As BRIVOBEXBaseGrid = ShowGrid(Sales())
+        Try
+            grid.AllowDragToMoveRow = True
+            grid.Grid.Rows(3).Selected = True
+            Dim target As Rectangle = View(grid).GetCellDisplayRectangle(0, 0, False)
+            Dim at As Point = View(grid).PointToScreen(New Point(target.X + 5, target.Y + 5))
+            Raise(grid.Grid, "OnDragDrop", New DragEventArgs(New DataObject(grid.Grid.Selected.Rows), 0, at.X, at.Y, DragDropEffects.Move, DragDropEffects.Move))
+            Assert.Equal({4, 1, 2, 3}, grid.Grid.Rows.Cast(Of UltraGridRow)().Select(Function(r) CInt(r.Cells("SysRef").Value)))
+        Finally
+            grid.FindForm().Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DropDownCellTakesTheValuePickedFromItsList()
+        Dim regions As New DataTable()
+        regions.Columns.Add("Code")
+        regions.Columns.Add("Name")
+        regions.Rows.Add("N", "North")
+        regions.Rows.Add("S", "South")
+        Dim data As New DataTable()
+        data.Columns.Add("SysRef", GetType(Integer))
+        data.Columns.Add("Region")
+        data.Rows.Add(1, "N")
+        data.Rows.Add(2, "X")
+        Dim grid As BRIVOBEXBaseGrid = ShowGrid(data)
+        Try
+            Dim region As UltraGridColumn = grid.Grid.DisplayLayout.Bands(0).Columns("Region")
+            grid.SetCellOrColumnAsDropdown(region, regions, "Code", "Name", False)
+            ' A value that is not in the list is cleared.
+            Assert.Equal(DBNull.Value, data.Rows(1)("Region"))
+            Assert.Equal("North", grid.Grid.Rows(0).Cells("Region").Text)
+
+            ' Enter on the cell opens the list: "South" typed into its filter, Enter picks it.
+            View(grid).CurrentCell = View(grid)(1, 0)
+            Dim answers As New ModalAnswers() With {.Answer = Sub(list)
+                                                                   Dim filter As BRIVOBEXTextBox = Member(Of BRIVOBEXTextBox)(list, "txtFilterGrid")
+                                                                   filter.Text = "South"
+                                                                   Raise(filter, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+                                                                   Raise(CType(list, BRIVOBEXFrmViewTable).BrivobexBaseGrid1.Grid, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+                                                               End Sub}
+            answers.Run(Sub() Raise(grid.Grid, "OnKeyDown", New KeyEventArgs(Keys.Enter)))
+            Assert.Equal("S", data.Rows(0)("Region"))
+        Finally
+            grid.FindForm().Close()
+        End Try
+    End Sub
+
+    Private Shared Function Sales() As DataTable
+        Dim table As New DataTable("Sales")
+        table.Columns.Add("SysRef", GetType(Integer))
+        table.Columns.Add("Region", GetType(String))
+        table.Columns.Add("Amount", GetType(Decimal))
+        table.Rows.Add(1, "North", 10.5D)
+        table.Rows.Add(2, "South", 20D)
+        table.Rows.Add(3, "North", 30D)
+        table.Rows.Add(4, "East", 5D)
+        Return table
+    End Function
+
+    Private Shared Function ShowGrid(ByVal data As Object) As BRIVOBEXBaseGrid
+        Dim form As New Form() With {.Width = 800, .Height = 500}
+        Dim grid As New BRIVOBEXBaseGrid() With {.Dock = DockStyle.Fill, .DisplayRowCount = True, .DisplayExpandCollapseButtons = True, .DisplayPrintButton = True}
+        form.Controls.Add(grid)
+        form.Show()
+        grid.DataSource = data
+        Pump()
+        Return grid
+    End Function
+
+    ''' <summary>The stand-in grid's view: the DataGridView the rows are shown in.</summary>
+    Private Shared Function View(ByVal grid As BRIVOBEXBaseGrid) As DataGridView
+        Return grid.Grid.Controls.OfType(Of DataGridView)().Single()
+    End Function
+
+    Private Shared Function Shown(ByVal grid As BRIVOBEXBaseGrid) As IEnumerable(Of Integer)
+        Return grid.Grid.Rows.Cast(Of UltraGridRow)().Where(Function(r) Not r.Hidden).Select(Function(r) CInt(r.Cells("SysRef").Value)).ToArray()
+    End Function
+
+    ''' <summary>A column header dropped into the grid's group-by box.</summary>
+    Private Shared Sub DropIntoGroupByBox(ByVal grid As BRIVOBEXBaseGrid, ByVal column As String)
+        Dim box As FlowLayoutPanel = grid.Grid.Controls.OfType(Of FlowLayoutPanel)().Single()
+        Raise(box, "OnDragDrop", New DragEventArgs(New DataObject("Infragistics.GroupByColumn", column), 0, 0, 0, DragDropEffects.Move, DragDropEffects.Move))
+        Pump()
+    End Sub
+
+End Class

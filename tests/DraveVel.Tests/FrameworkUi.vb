@@ -1,0 +1,161 @@
+Imports System.Reflection
+Imports System.Runtime.InteropServices
+Imports Xunit
+
+' The tests share one display and the library's shared state: one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Drives the framework's forms and controls as a user does: real key presses on the display,
+''' clicks on their buttons and menu items, and answers to the modal windows they open.
+''' </summary>
+Friend Module FrameworkUi
+    Private Const Members As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
+
+    Public Const Control_L As Integer = &HFFE3, Shift_L As Integer = &HFFE1, Enter As Integer = &HFF0D
+
+    <DllImport("libX11.so.6")> Private Function XOpenDisplay(ByVal name As IntPtr) As IntPtr
+    End Function
+    <DllImport("libX11.so.6")> Private Function XKeysymToKeycode(ByVal display As IntPtr, ByVal keysym As IntPtr) As Byte
+    End Function
+    <DllImport("libX11.so.6")> Private Function XFlush(ByVal display As IntPtr) As Integer
+    End Function
+    <DllImport("libX11.so.6")> Private Function XSetInputFocus(ByVal display As IntPtr, ByVal window As IntPtr, ByVal revertTo As Integer, ByVal time As IntPtr) As Integer
+    End Function
+    <DllImport("libXtst.so.6")> Private Function XTestFakeKeyEvent(ByVal display As IntPtr, ByVal keycode As UInteger, ByVal isPress As Boolean, ByVal delay As IntPtr) As Integer
+    End Function
+
+    Private display As IntPtr
+
+    ''' <summary>Presses the keys (X keysyms; a letter is its lower-case code) together, as a user's chord, into the active window.</summary>
+    Public Sub Press(ByVal window As Form, ParamArray keysyms() As Integer)
+        window.Activate()
+        Pump()
+        Send(window, keysyms)
+        Pump()
+    End Sub
+
+    ''' <summary>
+    ''' As Press, leaving the keys to the window's own message loop (a modal one preprocesses dialog
+    ''' keys such as Tab, which Application.DoEvents does not).
+    ''' </summary>
+    Public Sub Send(ByVal window As Form, ParamArray keysyms() As Integer)
+        If display = IntPtr.Zero Then display = XOpenDisplay(IntPtr.Zero)
+        ' No window manager runs here to give the active window the keyboard: it is given here.
+        XSetInputFocus(display, window.Handle, 1, IntPtr.Zero)
+        For Each k As Integer In keysyms
+            XTestFakeKeyEvent(display, XKeysymToKeycode(display, New IntPtr(k)), True, IntPtr.Zero)
+        Next
+        For Each k As Integer In keysyms.Reverse()
+            XTestFakeKeyEvent(display, XKeysymToKeycode(display, New IntPtr(k)), False, IntPtr.Zero)
+        Next
+        XFlush(display)
+    End Sub
+
+    ''' <summary>Lets the window system deliver what is pending.</summary>
+    Public Sub Pump(Optional ByVal milliseconds As Integer = 300)
+        Dim until As Date = Now.AddMilliseconds(milliseconds)
+        Do
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop While Now < until
+    End Sub
+
+    ''' <summary>A designer control or field of a form or control (Friend members of DraveVel).</summary>
+    Public Function Member(Of T)(ByVal owner As Object, ByVal name As String) As T
+        Dim type As Type = owner.GetType()
+        Do While type IsNot Nothing
+            Dim p As PropertyInfo = type.GetProperty(name, Members Or BindingFlags.DeclaredOnly)
+            If p IsNot Nothing Then Return CType(p.GetValue(owner), T)
+            Dim f As FieldInfo = type.GetField(name, Members Or BindingFlags.DeclaredOnly)
+            If f IsNot Nothing Then Return CType(f.GetValue(owner), T)
+            type = type.BaseType
+        Loop
+        Throw New MissingMemberException(owner.GetType().Name, name)
+    End Function
+
+    ''' <summary>An input event of a control, as the window system raises it.</summary>
+    Public Sub Raise(ByVal target As Control, ByVal method As String, ByVal args As EventArgs)
+        Try
+            target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {args.GetType()}, Nothing).Invoke(target, {args})
+        Catch ex As TargetInvocationException
+            Throw ex.InnerException
+        End Try
+        Pump(100)
+    End Sub
+
+    Public Function LastOpen(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T)().LastOrDefault()
+    End Function
+
+    Public Function NewTempPath(ByVal name As String) As String
+        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "framework-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(folder)
+        Return IO.Path.Combine(folder, name)
+    End Function
+End Module
+
+''' <summary>
+''' Answers the modal windows an action opens, from a timer on the test's thread: a file dialog gets
+''' the next queued path (Cancel when none is left), a message box is read into Messages and
+''' answered with Button when it has it (else its first button), any other form goes to Answer
+''' (closed when Answer is unset).
+''' </summary>
+Friend Class ModalAnswers
+    Public ReadOnly Files As New Queue(Of String)
+    Public ReadOnly Messages As New List(Of String)
+    Public Button As String = "OK"
+    Public Answer As Action(Of Form)
+
+    Public Sub Run(ByVal action As Action)
+        Dim seen As New HashSet(Of Form)
+        Using timer As New Timer With {.Interval = 100}
+            AddHandler timer.Tick,
+                Sub()
+                    Dim dialog As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not seen.Contains(f))
+                    If dialog Is Nothing Then Return
+                    seen.Add(dialog)
+                    dialog.BeginInvoke(New Action(Sub() Reply(dialog)))
+                End Sub
+            timer.Start()
+            Try
+                action()
+            Catch ex As Exception When failure IsNot Nothing
+                ' The answer's failure below explains this one.
+            End Try
+        End Using
+        If failure IsNot Nothing Then Throw New Exception("Answering a dialog failed", failure)
+    End Sub
+
+    Private failure As Exception
+
+    Private Sub Reply(ByVal dialog As Form)
+        Dim buttons As List(Of Button) = dialog.Controls.OfType(Of Button)().ToList()
+        Dim save As Button = buttons.FirstOrDefault(Function(b) b.Text = "Save" OrElse b.Text = "Open")
+        Dim text As FieldInfo = dialog.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
+        If save IsNot Nothing Then
+            ' Mono's file dialog: the file name box is the last plain combo box.
+            If Files.Count = 0 Then
+                buttons.First(Function(b) b.Text = "Cancel").PerformClick()
+            Else
+                dialog.Controls.OfType(Of ComboBox)().Last(Function(c) c.GetType() Is GetType(ComboBox)).Text = Files.Dequeue()
+                save.PerformClick()
+            End If
+        ElseIf text IsNot Nothing Then
+            Messages.Add(CStr(text.GetValue(dialog)))
+            Dim pick As Button = buttons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = Button)
+            If pick Is Nothing Then pick = buttons.First()
+            pick.PerformClick()
+        ElseIf Answer IsNot Nothing Then
+            Try
+                Answer(dialog)
+            Catch ex As Exception
+                ' A failed answer would leave the dialog open: it is closed and the failure reported.
+                failure = ex
+                dialog.Close()
+            End Try
+        Else
+            dialog.Close()
+        End If
+    End Sub
+End Class
