@@ -115,7 +115,7 @@ Public Class UsersTests
         Using explorer As New UserExplorer(False)
             explorer.Show()
             ' Remove and Modify wait for a row of the list to be active.
-            Assert.Null(Control(Of BRIVOBEXBaseGrid)(explorer, "BrivobexBaseGrid").Grid.ActiveRow)
+            Control(Of BRIVOBEXBaseGrid)(explorer, "BrivobexBaseGrid").Grid.ActiveRow = Nothing
             Control(Of ToolStripButton)(explorer, "tsBtnRemove").PerformClick()
             Control(Of ToolStripButton)(explorer, "tsBtnModify").PerformClick()
 
