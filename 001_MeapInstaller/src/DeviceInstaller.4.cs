@@ -163,10 +163,10 @@ namespace MeapInstaller
 
                                     this.Enabled = true;
                                     txtScanWebUrl.Text = tempTenantUrlName;
-                                    // A failed connection stops the whole run, and the remaining
-                                    // devices are not attempted. A thrown exception, by contrast,
-                                    // only skips the current device.
-                                    return;
+                                    // The device is kept for a retry and the run goes on with the
+                                    // next one, as when an exception skips a device.
+                                    skippedIPMachines.Add(sfIp);
+                                    continue;
                                 }
                                 settings = await api.GetBaseInfoResult();
                             }
@@ -252,9 +252,9 @@ namespace MeapInstaller
                             {
                                 txtScanFrontInstallationLogs.AppendText(string.Format("SCANFRONT - INFO - Apply Settings to ScanFront") + Environment.NewLine);
                                 JObject set = await api.ExecuteSetBaseInfo(queryString);
-                                // A result other than "1" writes no error to the log, yet the
-                                // device is still counted as installed further down.
-                                if (set["result"].Value<string>() == "1")
+                                // The device answers result 0 on success; a refusal comes back
+                                // as a message without a result, which throws and skips the device.
+                                if (set["result"].Value<string>() == "0")
                                     txtScanFrontInstallationLogs.AppendText(string.Format("SCANFRONT - INFO - Settings applied successfully!") + Environment.NewLine);
                                 await api.DisconnectConnectionResult();
                                 machineType scanFrontMachineType = machineType.scanFrontGen;

@@ -1,4 +1,5 @@
 using System;
+using System.IO;
 using System.Windows.Forms;
 
 namespace MeapInstaller
@@ -14,6 +15,9 @@ namespace MeapInstaller
             // The wizard reads Data and data and writes temp, Downloads and Licenses under the
             // current directory, so that is the program's own folder.
             Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory;
+            // Mono finds time zones as files under TZDIR: Data/zoneinfo holds those of
+            // Data/scanfrontTimeZones.json under their Windows ids, which the wizard looks up.
+            Environment.SetEnvironmentVariable("TZDIR", Path.Combine(Environment.CurrentDirectory, "Data", "zoneinfo"));
             Application.EnableVisualStyles();
             Application.SetCompatibleTextRenderingDefault(false);
             Application.Run(new DeviceInstaller());

@@ -1266,7 +1266,8 @@ namespace ScanFrontLib
                             else
                             {
                                 //Summer Time Is Detected and we get local time zone value and set that value also.
-                                string localTimezoneValue = localTimeZone.DisplayName.Substring(1, 9);
+                                // The local standard offset, e.g. "UTC+01:00" (only Windows' DisplayName starts with it).
+                                string localTimezoneValue = "UTC" + (localTimeZone.BaseUtcOffset < TimeSpan.Zero ? "-" : "+") + localTimeZone.BaseUtcOffset.ToString(@"hh\:mm");
 
                                 //Loop through all the options.
                                 foreach (IWebElement item in xpath_timeZoneValue.Options)
@@ -1913,7 +1914,8 @@ namespace ScanFrontLib
                                             if (xpath_summerTime.Selected)
                                             {
                                                 //Summer Time Is Detected and we get local time zone value and set that value also.
-                                                string localTimezoneValue = localTimeZone.DisplayName.Substring(1, 9);
+                                                // The local standard offset, e.g. "UTC+01:00" (only Windows' DisplayName starts with it).
+                                                string localTimezoneValue = "UTC" + (localTimeZone.BaseUtcOffset < TimeSpan.Zero ? "-" : "+") + localTimeZone.BaseUtcOffset.ToString(@"hh\:mm");
 
                                                 //Loop through all the options.
                                                 foreach (IWebElement item in xpath_timeZoneValue.Options)

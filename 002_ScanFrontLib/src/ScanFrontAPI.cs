@@ -337,17 +337,25 @@ namespace ScanFrontLib
 
             return langCode;
         }
+        /// <summary>
+        /// The scanner's code for a time zone of Data/scanfrontTimeZones.json (given by its id there,
+        /// e.g. "W. Europe Standard Time"), as setbaseinfo's timezone takes it: the id without
+        /// "Standard ", e.g. "W. Europe Time" ("Central Time(Mexico)" for the Mexico zones). A zone
+        /// not in the file gives an empty string, like LanguageToCode.
+        /// </summary>
         public string ConvertTimeZoneToCode(string timezone)
         {
             try
             {
-                // JArray.Parse is given the path text, not the file's contents.
-                JArray compornents = JArray.Parse(System.IO.Path.Combine(Environment.CurrentDirectory, "Data\\scanfrontTimeZones.json"));
-                return "test";
+                JObject compornents = JObject.Parse(System.IO.File.ReadAllText(System.IO.Path.Combine(Environment.CurrentDirectory, "Data", "scanfrontTimeZones.json")));
+                foreach (JToken zone in compornents["countries"])
+                    if ((string)zone["timezone"] == timezone)
+                        return timezone.Replace("Standard ", "").Replace(" (", "(");
+                return string.Empty;
             }
-            catch (Exception)
+            catch (Exception ex)
             {
-                return "ex";
+                return "Error : " + ex.Message;
             }
 
         }

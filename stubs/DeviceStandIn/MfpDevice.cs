@@ -231,7 +231,6 @@ namespace DeviceStandIn
 
         string SetDateTime(Dictionary<string, string> form)
         {
-            Console.WriteLine("DATETIME POST " + string.Join("&", form.Select(p => p.Key + "=" + p.Value)));
             string[] names = { "SYS_DATE_y", "SYS_DATE_m", "SYS_DATE_d", "SYS_TIME_h", "SYS_TIME_m" };
             if (names.Any(n => form.Get(n).Trim().Length > 0))
             {

@@ -8,7 +8,8 @@ run=$(cd "$here/../.." && pwd)/.run
 exe=$here/bin/Debug/net48/DeviceStandIn.exe
 up() { curl -s -o /dev/null --max-time 2 http://127.0.0.2:8000/rps/; }
 up && exit 0
-[ -f "$exe" ] || dotnet build "$here/DeviceStandIn.csproj" -nologo -v q >/dev/null
+# Built each time (a no-op when up to date), so a changed stand-in is the one started.
+dotnet build "$here/DeviceStandIn.csproj" -nologo -v q >/dev/null
 mkdir -p "$run"
 nohup mono "$exe" >"$run/DeviceStandIn.log" 2>&1 &
 echo $! >"$run/DeviceStandIn.pid"

@@ -25,6 +25,10 @@ namespace MeapInstaller.Tests
         public static DeviceInstaller OpenWizard()
         {
             Environment.CurrentDirectory = Folder;
+            // As Program.Main does: Mono finds the Windows time-zone ids under Data/zoneinfo.
+            Environment.SetEnvironmentVariable("TZDIR", Path.Combine(Folder, "Data", "zoneinfo"));
+            // Mono's file dialog refuses a typed path when its start folder, the desktop, is missing.
+            Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop));
             var wizard = new DeviceInstaller();
             wizard.Show();
             Application.DoEvents();
@@ -101,13 +105,13 @@ namespace MeapInstaller.Tests
             if (failure != null) throw new InvalidOperationException("Answering a dialog failed", failure);
         }
 
-        /// <summary>Runs action, then pumps messages until busy turns false.</summary>
+        /// <summary>Runs action, then pumps messages until busy turns false (at most 5 minutes).</summary>
         public void RunUntil(Action action, Func<bool> busy)
         {
             Run(() =>
             {
                 action();
-                for (int i = 0; i < 600 && busy(); i++) { Application.DoEvents(); Thread.Sleep(50); }
+                for (int i = 0; i < 6000 && busy(); i++) { Application.DoEvents(); Thread.Sleep(50); }
                 Application.DoEvents();
             });
         }

@@ -19,11 +19,11 @@ namespace ScanFrontLib.Tests
             Assert.Equal("SF400012", await api.GetSerialNumberResult());
             Assert.Equal(12012, (int)(await api.GetRollerCounterResult())["rollercounter"]);
 
-            JObject set = await api.ExecuteSetBaseInfo("timezone=Amsterdam&summertime=1&day=2&month=3&year=2025&hour=4&minute=5&externalserver=1&serverurl=http://scan2x.test/login.aspx&noreboot=0");
+            JObject set = await api.ExecuteSetBaseInfo("timezone=" + api.ConvertTimeZoneToCode("W. Europe Standard Time") + "&summertime=1&day=2&month=3&year=2025&hour=4&minute=5&externalserver=1&serverurl=http://scan2x.test/login.aspx&noreboot=0");
             Assert.Equal(0, (int)set["result"]);
             JObject info = await api.GetBaseInfoResult();
             Assert.Equal("http://scan2x.test/login.aspx", (string)info["serverurl"]);
-            Assert.Equal("Amsterdam", (string)info["timezone"]);
+            Assert.Equal("W. Europe Time", (string)info["timezone"]);
             Assert.Equal(2025, (int)info["year"]);
 
             Assert.Equal("Error : Invalid parameter names passed.", (string)(await api.ExecuteSetBaseInfo("colour=red"))["message"]);

@@ -31,11 +31,11 @@ namespace ScanFrontLib.Tests
             catch (WebException) { return false; }
         }
 
-        /// <summary>What the MFP stand-in at ip holds now.</summary>
-        public static JObject State(string ip)
+        /// <summary>What the MFP stand-in at ip (or the ScanFront at ip on port 8081) holds now.</summary>
+        public static JObject State(string ip, int port = 8000)
         {
             using (var client = new WebClient())
-                return JObject.Parse(client.DownloadString("http://" + ip + ":8000/standin/state"));
+                return JObject.Parse(client.DownloadString("http://" + ip + ":" + port + "/standin/state"));
         }
 
         /// <summary>A log box as the installer passes it (Invoke needs its handle).</summary>
