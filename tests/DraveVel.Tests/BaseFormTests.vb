@@ -121,7 +121,11 @@ Public Class BaseFormTests
         Dim sent As IO.FileInfo = outbox.GetFiles("*.eml").Where(Function(f) f.LastWriteTime >= before).Single()
         Dim message As String = IO.File.ReadAllText(sent.FullName)
         Assert.Contains("support@localhost", message)
-        Assert.Matches("filename=""?Screenshot_\d{8}_\d{6}\.jpg", message)
+        Dim shot As String = Text.RegularExpressions.Regex.Match(message, "filename=""?(Screenshot_\d{8}_\d{6}\.jpg)").Groups(1).Value
+        ' The screenshot mailed is kept in My Documents\BRIVOBEXScreenShots.
+        Dim kept As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "BRIVOBEXScreenShots", shot)
+        Assert.True(IO.File.Exists(kept))
+        IO.File.Delete(kept)
     End Sub
 
     <Fact>
