@@ -7,6 +7,7 @@ export MONO_IOMAP=all
 db/start.sh
 # A PDF printer (CUPS-PDF, writing to ~/PDF) so that print jobs have a printer.
 pgrep -x cupsd >/dev/null || cupsd
+for _ in $(seq 1 20); do lpstat -r >/dev/null 2>&1 && break; sleep 1; done
 lpstat -p PDF >/dev/null 2>&1 || lpadmin -p PDF -E -v cups-pdf:/ -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd 2>/dev/null
 lpadmin -d PDF
 stubs/DeviceStandIn/start.sh

@@ -36,7 +36,15 @@ Public Class BRIVOBEXGridPrintPreview
             dlgPrint.Document = PreviewCtrl.Document
             dlgPrint.UseEXDialog = True
             If dlgPrint.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-                PreviewCtrl.Document.Print()
+                ' Mono's preview control leaves its own print controller (pages to the screen) on the
+                ' document: the printer's is put in for the print and the preview's back after it.
+                Dim previewController As System.Drawing.Printing.PrintController = PreviewCtrl.Document.PrintController
+                If previewController.IsPreview Then PreviewCtrl.Document.PrintController = New System.Drawing.Printing.StandardPrintController()
+                Try
+                    PreviewCtrl.Document.Print()
+                Finally
+                    PreviewCtrl.Document.PrintController = previewController
+                End Try
             End If
         End Using
     End Sub

@@ -525,8 +525,12 @@ Public Class RTFComponent
 
     Private Sub PreviewToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles ToolStripMenuItem15.Click
         'let user preview document before printing
+        ' Mono's preview leaves its own print controller (pages to the screen) on the document: the
+        ' one it had is put back after the preview, so that Print prints on the printer again.
+        Dim printController As System.Drawing.Printing.PrintController = PrintDocument1.PrintController
         PrintPreviewDialog1.Document = PrintDocument1
         PrintPreviewDialog1.ShowDialog()
+        PrintDocument1.PrintController = printController
     End Sub
 
     Private Sub PrintToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles ToolStripMenuItem16.Click
@@ -649,7 +653,8 @@ Public Class RTFComponent
 
 
         'Check for an additional text block for the RichTexBox
-        If RTFFooter.Length > 0 Then
+        Dim blnRebuilt As Boolean = RTFFooter.Length > 0
+        If blnRebuilt Then
             ' Printing with a footer requires this control to sit exactly four parent levels below
             ' a frmNotes. Any other nesting makes this cast fail before anything is printed.
             CType(rtbDoc.Parent.Parent.Parent.Parent, frmNotes).SetAdditionalInfo()
@@ -674,6 +679,9 @@ Public Class RTFComponent
         ' Print contents of RichTextBox. Store number of characters or lines printed
         ' and then send that value. Fill the page and continue until all
         ' the text is printed.
+        ' libgdiplus places text on the printer in points whatever the page unit, so a printed
+        ' (not previewed) page is drawn in points.
+        If Not PrintDocument1.PrintController.IsPreview Then e.Graphics.PageUnit = GraphicsUnit.Point
         checkPrint = rtbDoc.Print(checkPrint, rtbDoc.TextLength, e)
 
         ' Check for more pages
@@ -683,9 +691,9 @@ Public Class RTFComponent
             e.HasMorePages = False
         End If
 
-        ' The saved text is put back only while a footer remains. The font captured after the
-        ' rebuild is reapplied only if one was read.
-        If RTFFooter.Length > 0 Then
+        ' The saved text is put back after every rebuilt page, also when the footer held only the
+        ' bracketed heading. The font captured after the rebuild is reapplied only if one was read.
+        If blnRebuilt Then
             If Not IsNothing(fntAdditional) Then
                 rtbDoc.Font = fntAdditional
             End If

@@ -23,7 +23,10 @@ Namespace ExtendedRichTextBox
             If charFrom >= lastChar Then Return charTo
 
             Dim strPage As String = strText.Substring(charFrom, lastChar - charFrom)
-            Dim rectPage As New RectangleF(e.MarginBounds.Left, e.MarginBounds.Top, e.MarginBounds.Width, e.MarginBounds.Height)
+            ' The margins are in hundredths of an inch; a page drawn in points (RTFComponent's printed
+            ' pages) takes them in points.
+            Dim k As Single = If(e.Graphics.PageUnit = GraphicsUnit.Point, 0.72F, 1.0F)
+            Dim rectPage As New RectangleF(e.MarginBounds.Left * k, e.MarginBounds.Top * k, e.MarginBounds.Width * k, e.MarginBounds.Height * k)
             Dim charsFitted As Integer
             Dim linesFilled As Integer
 

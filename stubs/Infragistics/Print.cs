@@ -203,8 +203,13 @@ public class UltraGridPrintDocument : PrintDocument
         base.OnPrintPage(e);
         if (Grid == null) { e.HasMorePages = false; return; }
         var font = Grid.DisplayLayout.Appearance.FontData.Apply(Grid.Font);
+        // libgdiplus places text on the printer in points whatever the page unit, so a printed page
+        // is drawn in points (the margins come in hundredths of an inch); a previewed one is not.
+        float k = PrintController.IsPreview ? 1f : 0.72f;
+        if (!PrintController.IsPreview) e.Graphics.PageUnit = GraphicsUnit.Point;
+        var m = e.MarginBounds;
+        var area = RectangleF.FromLTRB(m.Left * k, m.Top * k, m.Right * k, m.Bottom * k);
         var canvas = new GdiCanvas(e.Graphics, font);
-        var area = e.MarginBounds;
         double footer = canvas.LineHeight + 6;
         if (pages == null)
         {

@@ -80,18 +80,25 @@ Public Class BaseGridTests
     End Sub
 
     <Fact>
-    Public Sub PrintShowsThePreviewOfTheGridsDocument()
+    Public Sub PrintPreviewPrintsTheGridOnThePrinter()
         Dim grid As BRIVOBEXBaseGrid = ShowGrid(Sales())
         Try
-            Dim document As UltraGridPrintDocument = Nothing
-            Dim answers As New ModalAnswers() With {.Answer = Sub(preview)
-                                                                   document = CType(Member(Of PrintPreviewControl)(preview, "PreviewCtrl").Document, UltraGridPrintDocument)
-                                                                   preview.Close()
+            ' In the preview, Print... asks the print dialog (OK) and prints; then the preview is closed.
+            Dim answers As New ModalAnswers() With {.Answer = Sub(dialog)
+                                                                   If TypeOf dialog Is BRIVOBEXGridPrintPreview Then
+                                                                       Member(Of ToolStripItem)(dialog, "tsbPrint").PerformClick()
+                                                                       Member(Of ToolStripItem)(dialog, "tsbClose").PerformClick()
+                                                                   Else
+                                                                       dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+                                                                   End If
                                                                End Sub}
-            answers.Run(Sub() Member(Of ToolStripItem)(grid, "btnGridPrint").PerformClick())
-            Assert.Same(grid.Grid, document.Grid)
-            Assert.Equal("Page [Page #] of [Total Pages]", document.Footer.TextCenter)
-            Assert.Equal(1, document.FitWidthToPages)
+            Dim text As String = PrintedText(Sub() answers.Run(Sub() Member(Of ToolStripItem)(grid, "btnGridPrint").PerformClick()),
+                                             Function(t) t.Contains("SysRef") AndAlso t.Contains("East"))
+            Assert.Empty(Application.OpenForms.OfType(Of BRIVOBEXGridPrintPreview)())
+            For Each cell As String In {"Region", "Amount", "North", "10.5", "South", "20", "Page 1 of 1"}
+                Assert.Contains(cell, text)
+            Next
+            Assert.Equal(1, PageCount(text))
         Finally
             grid.FindForm().Close()
         End Try

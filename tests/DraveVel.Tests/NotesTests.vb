@@ -126,6 +126,30 @@ Public Class NotesTests
         End Using
     End Sub
 
+    ' The caller's printing text: a plain one ends the page under the summary, a bracketed one heads
+    ' it instead; either way the note's own text is left as it was.
+    <Theory>
+    <InlineData("Client {0}", "^Printed note {0}\s+Ring on Friday\s+Client {0}\s+$")>
+    <InlineData("[Client {0}]", "^Client {0}\s+Ring on Friday\s+$")>
+    Public Sub ShownNoteIsPrintedWithTheCallersText(ByVal info As String, ByVal page As String)
+        LogInAdmin()
+        Dim fk As Integer = New Random().Next(100000, 999999)
+        Using host As New Form
+            Dim notes As New ctrlNotes With {.AdditionalPrintingInfo = String.Format(info, fk)}
+            host.Controls.Add(notes)
+            host.Show()
+            notes.RefreshNotes(fk, "CLIENT")
+            Using editor As frmNotes = NewText(notes, "Printed note " & fk, "Ring on Friday")
+                Dim dialogs As New RecordDialogs
+                dialogs.Answers.Enqueue("OK")
+                Dim text As String = PrintedText(Sub() dialogs.Run(Sub() RunHandler(editor, "btnPrint_Click")), Function(t) t.Contains("Client " & fk))
+                Assert.Matches(String.Format(page, fk), text)
+                Assert.Equal(1, PageCount(text))
+                Assert.Equal("Ring on Friday", Part(Of RTFComponent)(editor, "rtfNote").RTFTextBox.Text.Trim())
+            End Using
+        End Using
+    End Sub
+
     <Fact>
     Public Sub NoteWithoutSummaryOrUnknownIsRefused()
         LogInAdmin()

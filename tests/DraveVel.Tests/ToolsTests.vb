@@ -43,9 +43,10 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
-    Public Sub ReportPrinterNeedsAPrinter()
-        ' No printer is installed here, and Mono's page settings refuse to give their paper size then.
-        Assert.Throws(Of Printing.InvalidPrinterException)(Sub() Call New ReportPrinter().PrintReport(New LocalReport()))
+    Public Sub ReportPrinterPrintsOnTheDefaultPrinter()
+        ' The renderer's stand-in renders one blank page.
+        Dim text As String = PrintedText(Sub() Call New ReportPrinter().PrintReport(New LocalReport()), Function(t) t.Trim() = "")
+        Assert.Equal(1, PageCount(text))
     End Sub
 
     <Fact>
@@ -232,21 +233,22 @@ Public Class ToolsTests
             Part(Of ToolStripButton)(editor, "btnNew").PerformClick()
             Assert.Equal("", box.Text)
 
-            ' Print: the page routine fills a page and asks for more while text is left.
+            ' Print preview, closed; then Print (the print dialog answered OK) puts the text on pages.
             box.Text = String.Join(vbLf, Enumerable.Range(1, 150).Select(Function(n) "line " & n))
-            Using page As New Bitmap(850, 1100)
-                Dim args As New Printing.PrintPageEventArgs(Graphics.FromImage(page), New Rectangle(100, 100, 650, 900), New Rectangle(0, 0, 850, 1100), New Printing.PageSettings())
-                RunHandler(editor, "PrintDocument1_BeginPrint", Nothing, New Printing.PrintEventArgs())
-                RunHandler(editor, "PrintDocument1_PrintPage", Nothing, args)
-                Assert.True(args.HasMorePages)
-                Assert.NotEqual(Color.White.ToArgb(), Enumerable.Range(100, 40).Select(Function(x) page.GetPixel(x, 108).ToArgb()).Min())
-                Dim pages As Integer = 1
-                Do While args.HasMorePages
-                    RunHandler(editor, "PrintDocument1_PrintPage", Nothing, args)
-                    pages += 1
-                Loop
-                Assert.InRange(pages, 2, 10)
-            End Using
+            Dim previewed As Integer = 0
+            AddHandler Part(Of Printing.PrintDocument)(editor, "PrintDocument1").EndPrint, Sub() previewed += 1
+            dialogs.Answers.Enqueue(New Action(Of Form)(Sub(preview)
+                                                            Pump()
+                                                            preview.Close()
+                                                        End Sub))
+            dialogs.Run(Sub() Part(Of ToolStripMenuItem)(editor, "ToolStripMenuItem15").PerformClick())
+            Assert.Equal(1, previewed)
+            Assert.Empty(Application.OpenForms.OfType(Of PrintPreviewDialog)().Where(Function(f) f.Visible))
+            dialogs.Answers.Enqueue("OK")
+            Dim text As String = PrintedText(Sub() dialogs.Run(Sub() Part(Of ToolStripMenuItem)(editor, "ToolStripMenuItem16").PerformClick()),
+                                             Function(t) t.Contains("line 150"))
+            Assert.Contains("line 1" & vbLf, text)
+            Assert.InRange(PageCount(text), 2, 10)
         End Using
     End Sub
 
