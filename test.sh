@@ -14,4 +14,5 @@ stubs/DeviceStandIn/start.sh
 stubs/WebServiceStandIn/start.sh
 stubs/ftp/start.sh
 trap 'stubs/DeviceStandIn/stop.sh; stubs/WebServiceStandIn/stop.sh; stubs/ftp/stop.sh' EXIT
-xvfb-run -a dotnet test Suite.sln "$@"
+# One test project at a time: they share the display, and the device tests wait on fixed timeouts.
+xvfb-run -a dotnet test Suite.sln -m:1 "$@"
