@@ -22,7 +22,7 @@ Public Class BaseFormTests
             Assert.True(name.ReadOnly)
             Assert.True(amount.brivobexReadOnly)
             Assert.False(save.Enabled)
-            Assert.Equal("Browse Mode", Member(Of ToolStripItem)(form, "lblFormStatus").Text)
+            Assert.Equal("Browse Mode", Part(Of ToolStripItem)(form, "lblFormStatus").Text)
 
             form.ChangeControlMode(form, ObjectStatus.Edit)
             Assert.False(name.ReadOnly)
@@ -34,7 +34,7 @@ Public Class BaseFormTests
 
             Assert.Equal({"old", "new"}, form.dtElements.Rows.Find("txtName").ItemArray.Skip(1))
             Assert.Equal("12.00", form.dtElements.Rows.Find("numAmount")("ChangedTo"))
-            Assert.Equal("Saving...", Member(Of ToolStripItem)(form, "lblFormStatus").Text)
+            Assert.Equal("Saving...", Part(Of ToolStripItem)(form, "lblFormStatus").Text)
             Assert.Equal(ObjectStatus.Saving, modes.Last())
         End Using
     End Sub
@@ -60,8 +60,8 @@ Public Class BaseFormTests
         Assert.True(New ErrorLogger().ErrorLog(New Exception("shown in the log"), detail, ""))
         Using form As New BRIVOBEXBaseForm()
             form.Show()
-            Member(Of ToolStripItem)(form, "ViewErrorLogToolStripMenuItem").PerformClick()
-            Using viewer As BRIVOBEXFrmViewTable = LastOpen(Of BRIVOBEXFrmViewTable)()
+            Part(Of ToolStripItem)(form, "ViewErrorLogToolStripMenuItem").PerformClick()
+            Using viewer As BRIVOBEXFrmViewTable = OpenForm(Of BRIVOBEXFrmViewTable)()
                 Assert.Equal("Error Log", viewer.Text)
                 Dim rows = viewer.BrivobexBaseGrid1.Grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow)()
                 Assert.Equal("shown in the log", rows.Single(Function(r) detail.Equals(r.Cells("ErrorDetail").Value)).Cells("ErrorMessage").Value)
@@ -77,10 +77,10 @@ Public Class BaseFormTests
         Using form As New BRIVOBEXBaseForm()
             form.Show()
             Pump()
-            Dim item As ToolStripItem = Member(Of ToolStripItem)(form, "ViewChangeLogToolStripMenuItem")
+            Dim item As ToolStripItem = Part(Of ToolStripItem)(form, "ViewChangeLogToolStripMenuItem")
             Assert.False(item.Enabled)
             item.PerformClick()
-            Assert.Null(LastOpen(Of Form_VersionChangeLog)())
+            Assert.Null(OpenForm(Of Form_VersionChangeLog)())
         End Using
     End Sub
 
@@ -95,7 +95,7 @@ Public Class BaseFormTests
             ' The JPG is saved, then opened with the desktop's program: Mono refuses to open a data
             ' file that way (it is not a program), so that last step fails here.
             Assert.Throws(Of ComponentModel.Win32Exception)(
-                Sub() answers.Run(Sub() Member(Of ToolStripItem)(form, "ScreenShotToolStripMenuItem").PerformClick()))
+                Sub() answers.Run(Sub() Part(Of ToolStripItem)(form, "ScreenShotToolStripMenuItem").PerformClick()))
             Using shot As New Bitmap(path & ".jpg")
                 Assert.Equal(form.ClientSize, shot.Size)
             End Using
@@ -116,7 +116,7 @@ Public Class BaseFormTests
                                  boxes.First().Text = "support@localhost"
                                  mail.Controls(0).Controls.OfType(Of Button)().Single(Function(b) b.Text = "Send").PerformClick()
                              End Sub
-            answers.Run(Sub() Member(Of ToolStripItem)(form, "ScreenShotEmailToolStripMenuItem").PerformClick())
+            answers.Run(Sub() Part(Of ToolStripItem)(form, "ScreenShotEmailToolStripMenuItem").PerformClick())
         End Using
         Dim sent As IO.FileInfo = outbox.GetFiles("*.eml").Where(Function(f) f.LastWriteTime >= before).Single()
         Dim message As String = IO.File.ReadAllText(sent.FullName)
@@ -136,12 +136,12 @@ Public Class BaseFormTests
         ' (No window manager runs here to minimise the window; it leaves the taskbar for the tray.)
         Assert.False(form.IsDisposed)
         Assert.False(form.ShowInTaskbar)
-        Assert.True(Member(Of NotifyIcon)(form, "NotifyIcon1").Visible)
+        Assert.True(Part(Of NotifyIcon)(form, "NotifyIcon1").Visible)
 
-        Dim tray As ContextMenuStrip = Member(Of ContextMenuStrip)(form, "ContextMenuStrip_NotifyIcon")
+        Dim tray As ContextMenuStrip = Part(Of ContextMenuStrip)(form, "ContextMenuStrip_NotifyIcon")
         tray.Items("OpenToolStripMenuItem").PerformClick()
         Assert.True(form.ShowInTaskbar)
-        Assert.False(Member(Of NotifyIcon)(form, "NotifyIcon1").Visible)
+        Assert.False(Part(Of NotifyIcon)(form, "NotifyIcon1").Visible)
 
         tray.Items("ExitToolStripMenuItem").PerformClick()
         Assert.True(form.IsDisposed)
@@ -160,7 +160,7 @@ Public Class BaseFormTests
             Assert.Equal(1, saved)
 
             Press(form, Control_L, Shift_L, AscW("q"c))
-            Using console As SCLSQLQuery = LastOpen(Of SCLSQLQuery)()
+            Using console As SCLSQLQuery = OpenForm(Of SCLSQLQuery)()
                 Assert.NotNull(console)
             End Using
         End Using

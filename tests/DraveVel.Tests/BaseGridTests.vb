@@ -11,28 +11,28 @@ Public Class BaseGridTests
     Public Sub GridCountsSumsGroupsAndFiltersTheRows()
         Dim grid As BRIVOBEXBaseGrid = ShowGrid(Sales())
         Try
-            Assert.Equal("4 rows", Member(Of ToolStripItem)(grid, "lblRecCount").Text)
+            Assert.Equal("4 rows", Part(Of ToolStripItem)(grid, "lblRecCount").Text)
             grid.AddSummaryField("Amount")
             Assert.Equal(65.5D, grid.Grid.DisplayLayout.Bands(0).Summaries("Amount").Value)
 
             ' Grouping on, then the Region header dropped into the group-by box.
-            Member(Of ToolStripItem)(grid, "btnGroupData").PerformClick()
+            Part(Of ToolStripItem)(grid, "btnGroupData").PerformClick()
             DropIntoGroupByBox(grid, "Region")
             Dim groups = grid.Grid.Rows.Cast(Of UltraGridGroupByRow)()
             Assert.Equal({"East", "North", "South"}, groups.Select(Function(g) CStr(g.Value)))
-            Member(Of ToolStripItem)(grid, "btnCollapseAll").PerformClick()
+            Part(Of ToolStripItem)(grid, "btnCollapseAll").PerformClick()
             Assert.All(groups, Sub(g) Assert.False(g.Expanded))
-            Member(Of ToolStripItem)(grid, "btnExpandAll").PerformClick()
+            Part(Of ToolStripItem)(grid, "btnExpandAll").PerformClick()
             Assert.All(groups, Sub(g) Assert.True(g.Expanded))
-            Member(Of ToolStripItem)(grid, "btnGroupData").PerformClick()
+            Part(Of ToolStripItem)(grid, "btnGroupData").PerformClick()
             Assert.Equal(4, grid.Grid.Rows.Count)
 
             ' Filters on, "North" typed into the filter row under Region; filters off shows all again.
-            Member(Of ToolStripItem)(grid, "btnEnableFiltering").PerformClick()
+            Part(Of ToolStripItem)(grid, "btnEnableFiltering").PerformClick()
             Pump()
             View(grid)(1, 0).Value = "North"
             Assert.Equal({1, 3}, Shown(grid))
-            Member(Of ToolStripItem)(grid, "btnEnableFiltering").PerformClick()
+            Part(Of ToolStripItem)(grid, "btnEnableFiltering").PerformClick()
             Assert.Equal({1, 2, 3, 4}, Shown(grid))
         Finally
             grid.FindForm().Close()
@@ -49,7 +49,7 @@ Public Class BaseGridTests
                                 New With {.Button = "btnExcelExport", .File = xlsx},
                                 New With {.Button = "btnCSVExport", .File = csv}}
                 answers.Files.Enqueue(export.File)
-                answers.Run(Sub() Member(Of ToolStripItem)(grid, export.Button).PerformClick())
+                answers.Run(Sub() Part(Of ToolStripItem)(grid, export.Button).PerformClick())
             Next
             Assert.Equal({"The data has been saved as " & pdf & ".pdf.",
                           "The data has been saved as " & xlsx & ".",
@@ -72,7 +72,7 @@ Public Class BaseGridTests
         Dim grid As BRIVOBEXBaseGrid = ShowGrid(Sales())
         Try
             Dim answers As New ModalAnswers() With {.Button = "Cancel"}
-            answers.Run(Sub() Member(Of ToolStripItem)(grid, "btnCSVExport").PerformClick())
+            answers.Run(Sub() Part(Of ToolStripItem)(grid, "btnCSVExport").PerformClick())
             Assert.Equal({"You did not specify a filename. Retry?"}, answers.Messages)
         Finally
             grid.FindForm().Close()
@@ -86,13 +86,13 @@ Public Class BaseGridTests
             ' In the preview, Print... asks the print dialog (OK) and prints; then the preview is closed.
             Dim answers As New ModalAnswers() With {.Answer = Sub(dialog)
                                                                    If TypeOf dialog Is BRIVOBEXGridPrintPreview Then
-                                                                       Member(Of ToolStripItem)(dialog, "tsbPrint").PerformClick()
-                                                                       Member(Of ToolStripItem)(dialog, "tsbClose").PerformClick()
+                                                                       Part(Of ToolStripItem)(dialog, "tsbPrint").PerformClick()
+                                                                       Part(Of ToolStripItem)(dialog, "tsbClose").PerformClick()
                                                                    Else
                                                                        dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
                                                                    End If
                                                                End Sub}
-            Dim text As String = PrintedText(Sub() answers.Run(Sub() Member(Of ToolStripItem)(grid, "btnGridPrint").PerformClick()),
+            Dim text As String = PrintedText(Sub() answers.Run(Sub() Part(Of ToolStripItem)(grid, "btnGridPrint").PerformClick()),
                                              Function(t) t.Contains("SysRef") AndAlso t.Contains("East"))
             Assert.Empty(Application.OpenForms.OfType(Of BRIVOBEXGridPrintPreview)())
             For Each cell As String In {"Region", "Amount", "North", "10.5", "South", "20", "Page 1 of 1"}
@@ -142,7 +142,7 @@ Public Class BaseGridTests
             ' Enter on the cell opens the list: "South" typed into its filter, Enter picks it.
             View(grid).CurrentCell = View(grid)(1, 0)
             Dim answers As New ModalAnswers() With {.Answer = Sub(list)
-                                                                   Dim filter As BRIVOBEXTextBox = Member(Of BRIVOBEXTextBox)(list, "txtFilterGrid")
+                                                                   Dim filter As BRIVOBEXTextBox = Part(Of BRIVOBEXTextBox)(list, "txtFilterGrid")
                                                                    filter.Text = "South"
                                                                    Raise(filter, "OnKeyDown", New KeyEventArgs(Keys.Enter))
                                                                    Raise(CType(list, BRIVOBEXFrmViewTable).BrivobexBaseGrid1.Grid, "OnKeyDown", New KeyEventArgs(Keys.Enter))

@@ -75,7 +75,7 @@ Public Class ControlTests
         check = New ComponentModel.CancelEventArgs()
         year.BRIVOBEXValidateValue(check)
         Assert.True(check.Cancel)
-        Assert.Equal("Incorrect Year range. Range is between 1800 and 2100.", Member(Of ErrorProvider)(year, "ErrorProvider1").GetError(year.txtNum))
+        Assert.Equal("Incorrect Year range. Range is between 1800 and 2100.", Part(Of ErrorProvider)(year, "ErrorProvider1").GetError(year.txtNum))
     End Sub
 
     <Fact>
@@ -87,11 +87,11 @@ Public Class ControlTests
             amount.brivobexText = "5"
             form.ActiveControl = amount
             Dim answers As New ModalAnswers() With {.Answer = Sub(calculator)
-                                                                   Dim pad As Control = Member(Of UltraCalculator)(calculator, "UltraCalculator1").Controls.OfType(Of TableLayoutPanel)().Single()
+                                                                   Dim pad As Control = Part(Of UltraCalculator)(calculator, "UltraCalculator1").Controls.OfType(Of TableLayoutPanel)().Single()
                                                                    For Each key In {"*", "4", "="}
                                                                        Raise(pad.Controls.OfType(Of Button)().Single(Function(b) b.Text = key), "OnClick", EventArgs.Empty)
                                                                    Next
-                                                                   Member(Of Button)(calculator, "btnAccept").PerformClick()
+                                                                   Part(Of Button)(calculator, "btnAccept").PerformClick()
                                                                End Sub}
             answers.Run(Sub() Press(form, Shift_L, AscW("c"c)))
             Assert.Equal("20.00", amount.Text)
@@ -116,7 +116,7 @@ Public Class ControlTests
         Using form As New Form()
             Dim time As New BRIVOBEXTimebox() With {.Hour = 14, .Minutes = 5, .Seconds = 30}
             form.Controls.Add(time)
-            AfterKeys(form, Member(Of BRIVOBEXNumberBox)(time, "nMin"), &HFF52)
+            AfterKeys(form, Part(Of BRIVOBEXNumberBox)(time, "nMin"), &HFF52)
             Assert.Equal(Date.Today.Add(New TimeSpan(14, 6, 30)), time.GetTime)
         End Using
     End Sub
@@ -164,7 +164,7 @@ Public Class ControlTests
             form.Show()
             text.Select(4, 0)
             text.SelectedText = " [Na"
-            Dim list As ListBox = Member(Of ListBox)(text, "_listBox")
+            Dim list As ListBox = Part(Of ListBox)(text, "_listBox")
             Assert.True(list.Visible)
             list.SelectedIndex = 0
             Raise(list, "OnKeyDown", New KeyEventArgs(Keys.Enter))

@@ -8,11 +8,11 @@ Public Class DialogTests
     <Fact>
     Public Sub InputBoxReturnsWhatWasEntered()
         Using box As New BRIVOBEXInputBox("Your name?")
-            Assert.Equal(DialogResult.OK, Answer(box, Sub() Member(Of BRIVOBEXTextBox)(box, "InputBox").Text = "  Ann  ", "btnOK"))
+            Assert.Equal(DialogResult.OK, Answer(box, Sub() Part(Of BRIVOBEXTextBox)(box, "InputBox").Text = "  Ann  ", "btnOK"))
             Assert.Equal("Ann", box.InputValue)
         End Using
         Using box As New BRIVOBEXInputBox("How many?", 3, False, "INTEGER")
-            Assert.Equal(DialogResult.OK, Answer(box, Sub() Member(Of BRIVOBEXNumberBox)(box, "InputNumBox").brivobexText = "42", "btnOK"))
+            Assert.Equal(DialogResult.OK, Answer(box, Sub() Part(Of BRIVOBEXNumberBox)(box, "InputNumBox").brivobexText = "42", "btnOK"))
             Assert.Equal(42, box.InputValue)
         End Using
         Using box As New BRIVOBEXInputBox("When?", #5/1/2024#, False, "DATE")
@@ -25,7 +25,7 @@ Public Class DialogTests
         roles.Rows.Add(1, "Admin")
         roles.Rows.Add(2, "Clerk")
         Using box As New BRIVOBEXInputBox("Role?", 1, False, "COMBOBOX", roles)
-            Assert.Equal(DialogResult.OK, Answer(box, Sub() Member(Of BRIVOBEXComboBox)(box, "InputComboBox").Text = "Clerk", "btnOK"))
+            Assert.Equal(DialogResult.OK, Answer(box, Sub() Part(Of BRIVOBEXComboBox)(box, "InputComboBox").Text = "Clerk", "btnOK"))
             Assert.Equal(2, box.InputValue)
         End Using
     End Sub
@@ -41,7 +41,7 @@ Public Class DialogTests
     <Fact>
     Public Sub DialogBoxShowsTheMessageInItsColour()
         Using box As New BRIVOBEXDialgBox("Saved.", Color.Green)
-            Dim label As Label = Member(Of Label)(box, "lblMessage")
+            Dim label As Label = Part(Of Label)(box, "lblMessage")
             Assert.Equal(DialogResult.OK, Answer(box, Sub() Assert.Equal(Color.Green, label.ForeColor), "btnOK"))
             Assert.Equal("Saved.", label.Text)
         End Using
@@ -84,7 +84,7 @@ Public Class DialogTests
         Using about As New BRIVOBEXAboutBox()
             Assert.Equal(DialogResult.Cancel, Answer(about, Sub()
                                                                 Assert.StartsWith("About ", about.Text)
-                                                                Assert.Equal("Version " & My.Application.Info.Version.ToString(), Member(Of Label)(about, "LabelVersion").Text)
+                                                                Assert.Equal("Version " & My.Application.Info.Version.ToString(), Part(Of Label)(about, "LabelVersion").Text)
                                                             End Sub, "OKButton"))
         End Using
     End Sub
@@ -94,7 +94,7 @@ Public Class DialogTests
         Dim result As DialogResult
         Dim answers As New ModalAnswers() With {.Answer = Sub(form)
                                                                If inDialog IsNot Nothing Then inDialog()
-                                                               Member(Of Button)(dialog, button).PerformClick()
+                                                               Part(Of Button)(dialog, button).PerformClick()
                                                            End Sub}
         answers.Run(Sub() result = dialog.ShowDialog())
         Return result
@@ -102,7 +102,7 @@ Public Class DialogTests
 
     ''' <summary>Clicks the calculator's pad buttons (they take no focus, so a click is raised on them).</summary>
     Private Shared Sub Push(ByVal calculator As BRIVOBEXCalculator, ParamArray keys() As String)
-        Dim pad As Control = Member(Of UltraCalculator)(calculator, "UltraCalculator1").Controls.OfType(Of TableLayoutPanel)().Single()
+        Dim pad As Control = Part(Of UltraCalculator)(calculator, "UltraCalculator1").Controls.OfType(Of TableLayoutPanel)().Single()
         For Each key In keys
             Raise(pad.Controls.OfType(Of Button)().Single(Function(b) b.Text = key), "OnClick", EventArgs.Empty)
         Next

@@ -10,7 +10,6 @@ Imports Xunit
 ''' clicks on their buttons and menu items, and answers to the modal windows they open.
 ''' </summary>
 Friend Module FrameworkUi
-    Private Const Members As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
 
     Public Const Control_L As Integer = &HFFE3, Shift_L As Integer = &HFFE1, Enter As Integer = &HFF0D
 
@@ -61,18 +60,6 @@ Friend Module FrameworkUi
         Loop While Now < until
     End Sub
 
-    ''' <summary>A designer control or field of a form or control (Friend members of DraveVel).</summary>
-    Public Function Member(Of T)(ByVal owner As Object, ByVal name As String) As T
-        Dim type As Type = owner.GetType()
-        Do While type IsNot Nothing
-            Dim p As PropertyInfo = type.GetProperty(name, Members Or BindingFlags.DeclaredOnly)
-            If p IsNot Nothing Then Return CType(p.GetValue(owner), T)
-            Dim f As FieldInfo = type.GetField(name, Members Or BindingFlags.DeclaredOnly)
-            If f IsNot Nothing Then Return CType(f.GetValue(owner), T)
-            type = type.BaseType
-        Loop
-        Throw New MissingMemberException(owner.GetType().Name, name)
-    End Function
 
     ''' <summary>An input event of a control, as the window system raises it.</summary>
     Public Sub Raise(ByVal target As Control, ByVal method As String, ByVal args As EventArgs)
@@ -84,9 +71,6 @@ Friend Module FrameworkUi
         Pump(100)
     End Sub
 
-    Public Function LastOpen(Of T As Form)() As T
-        Return Application.OpenForms.OfType(Of T)().LastOrDefault()
-    End Function
 
     Public Function NewTempPath(ByVal name As String) As String
         Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "framework-" & Guid.NewGuid().ToString("N"))

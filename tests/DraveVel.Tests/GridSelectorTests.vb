@@ -10,7 +10,7 @@ Public Class GridSelectorTests
             Dim answers As New ModalAnswers() With {.Answer = Sub(form)
                                                                    Tick(selector, 0)
                                                                    Tick(selector, 2)
-                                                                   Member(Of BRIVOBEXButton)(selector, "btnOK").PerformClick()
+                                                                   Part(Of BRIVOBEXButton)(selector, "btnOK").PerformClick()
                                                                End Sub}
             answers.Run(Sub() Assert.Equal(DialogResult.OK, selector.ShowDialog()))
             Assert.Equal({"Apple", "Plum"}, selector.Selected.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("Name"))))
@@ -35,7 +35,7 @@ Public Class GridSelectorTests
         Using selector As New BRIVOBEXGridSelector(Fruit(), True)
             Dim answers As New ModalAnswers() With {.Answer = Sub(form)
                                                                    Tick(selector, 1)
-                                                                   Member(Of BRIVOBEXButton)(selector, "btnCancel").PerformClick()
+                                                                   Part(Of BRIVOBEXButton)(selector, "btnCancel").PerformClick()
                                                                End Sub}
             answers.Run(Sub() Assert.Equal(DialogResult.Cancel, selector.ShowDialog()))
             Assert.Equal(0, selector.Selected.Rows.Count)

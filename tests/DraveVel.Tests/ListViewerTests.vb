@@ -21,14 +21,14 @@ Public Class ListViewerTests
     Public Sub SearchListsTheMatchingRecordsUpToTop()
         Using viewer As New BRIVOBEXFrmViewTable("Contacts", "sp_ContactDetail_View", Nothing, False, "Table", True, FormWindowState.Normal)
             viewer.Show()
-            Member(Of BRIVOBEXTextBox)(viewer, "txtSpecificFilter").Text = table
-            Member(Of BRIVOBEXTextBox)(viewer, "txtFilter").Text = "phone"
-            Member(Of BRIVOBEXButton)(viewer, "btnSearch").PerformClick()
+            Part(Of BRIVOBEXTextBox)(viewer, "txtSpecificFilter").Text = table
+            Part(Of BRIVOBEXTextBox)(viewer, "txtFilter").Text = "phone"
+            Part(Of BRIVOBEXButton)(viewer, "btnSearch").PerformClick()
             Assert.Equal({"Mobile phone", "Phone"}, Column(viewer, "Description"))
             Assert.True(viewer.BrivobexBaseGrid1.Grid.DisplayLayout.Bands(0).Columns("SysRef").Hidden)
 
-            Member(Of BRIVOBEXNumberBox)(viewer, "txtViewTop").brivobexText = "2"
-            Member(Of BRIVOBEXButton)(viewer, "btnShowAll").PerformClick()
+            Part(Of BRIVOBEXNumberBox)(viewer, "txtViewTop").brivobexText = "2"
+            Part(Of BRIVOBEXButton)(viewer, "btnShowAll").PerformClick()
             Assert.Equal({"E-mail", "Mobile phone"}, Column(viewer, "Description"))
         End Using
     End Sub
@@ -37,9 +37,9 @@ Public Class ListViewerTests
     Public Sub QuickFilterAndDoubleClickOpenTheRecordsForm()
         Using viewer As New BRIVOBEXFrmViewTable("Contacts", "sp_ContactDetail_View", New ContactForm(), False, "Table", True, FormWindowState.Normal)
             viewer.Show()
-            Member(Of BRIVOBEXTextBox)(viewer, "txtSpecificFilter").Text = table
-            Member(Of BRIVOBEXButton)(viewer, "btnSearch").PerformClick()
-            Dim quick As BRIVOBEXTextBox = Member(Of BRIVOBEXTextBox)(viewer, "txtFilterGrid")
+            Part(Of BRIVOBEXTextBox)(viewer, "txtSpecificFilter").Text = table
+            Part(Of BRIVOBEXButton)(viewer, "btnSearch").PerformClick()
+            Dim quick As BRIVOBEXTextBox = Part(Of BRIVOBEXTextBox)(viewer, "txtFilterGrid")
             quick.Text = "localhost"
             Dim shown = viewer.BrivobexBaseGrid1.Grid.Rows.Cast(Of UltraGridRow)().Where(Function(r) Not r.Hidden).ToList()
             Assert.Equal("E-mail", shown.Single().Cells("Description").Value)
@@ -47,7 +47,7 @@ Public Class ListViewerTests
             ' Enter in the quick filter goes to the first row left; Enter on it is a double-click.
             Raise(quick, "OnKeyDown", New KeyEventArgs(Keys.Enter))
             Raise(viewer.BrivobexBaseGrid1.Grid, "OnKeyDown", New KeyEventArgs(Keys.Enter))
-            Using record As ContactForm = LastOpen(Of ContactForm)()
+            Using record As ContactForm = OpenForm(Of ContactForm)()
                 Assert.Equal(shown.Single().Cells("SysRef").Value, record.LoadedSysRef)
             End Using
         End Using
@@ -68,8 +68,8 @@ Public Class ListViewerTests
     Public Sub ARecordFormWithoutMLoadIsReported()
         Using viewer As New BRIVOBEXFrmViewTable("Contacts", "sp_ContactDetail_View", New Form(), False, "Table", True, FormWindowState.Normal)
             viewer.Show()
-            Member(Of BRIVOBEXTextBox)(viewer, "txtSpecificFilter").Text = table
-            Member(Of BRIVOBEXButton)(viewer, "btnSearch").PerformClick()
+            Part(Of BRIVOBEXTextBox)(viewer, "txtSpecificFilter").Text = table
+            Part(Of BRIVOBEXButton)(viewer, "btnSearch").PerformClick()
             Dim answers As New ModalAnswers()
             answers.Run(Sub() Raise(viewer.BrivobexBaseGrid1.Grid, "OnKeyDown", New KeyEventArgs(Keys.Enter)))
             Assert.Contains("mLoad", answers.Messages.Single())
@@ -84,8 +84,8 @@ Public Class ListViewerTests
             search.UpdateControl("Contact", Nothing, New BRIVOBEXFrmViewTable("Contacts", "sp_ContactDetail_View", Nothing, True, "Table", True, FormWindowState.Normal))
             Dim changed As Boolean = False
             AddHandler search.SelectedItem_Changed, Sub() changed = True
-            Member(Of BRIVOBEXTextBox)(search, "txtTextBox").Text = table & "@"
-            Member(Of BRIVOBEXButton)(search, "btnFind").PerformClick()
+            Part(Of BRIVOBEXTextBox)(search, "txtTextBox").Text = table & "@"
+            Part(Of BRIVOBEXButton)(search, "btnFind").PerformClick()
             Assert.True(changed)
             Assert.Equal("E-mail", search._SelectedRow("Description"))
             Assert.Equal(CInt(search._SelectedRow("SysRef")), search._SysRef)

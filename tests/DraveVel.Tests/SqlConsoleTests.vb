@@ -11,11 +11,11 @@ Public Class SqlConsoleTests
     Public Sub F5RunsTheQueryAndShowsTheRows()
         Using console As New SCLSQLQuery()
             console.Show()
-            Dim query As BRIVOBEXQueryControl = Member(Of BRIVOBEXQueryControl)(console, "BrivobexQueryControl1")
+            Dim query As BRIVOBEXQueryControl = Part(Of BRIVOBEXQueryControl)(console, "BrivobexQueryControl1")
             Dim answers As New ModalAnswers()
             answers.Run(Sub() Run(console, query, "SELECT UserName, FullName FROM Users WHERE UserName = 'admin'"))
             Assert.Empty(answers.Messages)
-            Dim rows = Member(Of BRIVOBEXBaseGrid)(query, "grdResult").Grid.Rows.Cast(Of UltraGridRow)()
+            Dim rows = Part(Of BRIVOBEXBaseGrid)(query, "grdResult").Grid.Rows.Cast(Of UltraGridRow)()
             Assert.Equal("admin", rows.Single().Cells("UserName").Value)
 
             answers.Run(Sub() Run(console, query, "SELECT * FROM NoSuchTable"))
@@ -31,7 +31,7 @@ Public Class SqlConsoleTests
         Try
             Using console As New SCLSQLQuery()
                 console.Show()
-                Dim query As BRIVOBEXQueryControl = Member(Of BRIVOBEXQueryControl)(console, "BrivobexQueryControl1")
+                Dim query As BRIVOBEXQueryControl = Part(Of BRIVOBEXQueryControl)(console, "BrivobexQueryControl1")
                 Dim answers As New ModalAnswers()
                 answers.Run(Sub() Run(console, query, "INSERT INTO Contact_Details (FK_SysRef, FK_TableRef, Description) VALUES (1, '" & table & "', 'Phone')"))
                 answers.Run(Sub() Run(console, query, "UPDATE Contact_Details SET Value = '2122 3344' WHERE FK_TableRef = '" & table & "'"))
@@ -46,7 +46,7 @@ Public Class SqlConsoleTests
 
     ''' <summary>The text typed into the query box, then F5 pressed there.</summary>
     Private Shared Sub Run(ByVal console As SCLSQLQuery, ByVal query As BRIVOBEXQueryControl, ByVal sql As String)
-        Dim box As BRIVOBEXTextBox = Member(Of BRIVOBEXTextBox)(query, "txtQuery")
+        Dim box As BRIVOBEXTextBox = Part(Of BRIVOBEXTextBox)(query, "txtQuery")
         box.Text = sql
         console.ActiveControl = box
         Raise(box, "OnKeyDown", New KeyEventArgs(Keys.F5))

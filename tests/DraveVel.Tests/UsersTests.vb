@@ -58,10 +58,10 @@ Public Class UsersTests
         Try
             File.WriteAllText("Lock.Lock", "")
             Assert.True(BRIVOBEXBaseClass.isLocked())
-            Dim dialogs As New UserDialogs()
+            Dim dialogs As New RecordDialogs()
             Dim shown As String = ""
             dialogs.Answers.Enqueue(New Action(Of Form)(Sub(f)
-                                                            shown = Control(Of Label)(f, "lblMessage").Text
+                                                            shown = Part(Of Label)(f, "lblMessage").Text
                                                             f.Close()
                                                         End Sub))
             ' Application.Exit posts one quit message each time: DoEvents takes it, or it would end the
@@ -76,11 +76,11 @@ Public Class UsersTests
 
             Using form As New LoginForm()
                 form.Show()
-                Control(Of TextBox)(form, "UsernameTextBox").Text = known.UserName
-                Control(Of TextBox)(form, "PasswordTextBox").Text = "secret"
+                Part(Of TextBox)(form, "UsernameTextBox").Text = known.UserName
+                Part(Of TextBox)(form, "PasswordTextBox").Text = "secret"
                 form.ValidateChildren()
                 File.WriteAllText("Lock.Lock", "")
-                Control(Of Button)(form, "OK").PerformClick()
+                Part(Of Button)(form, "OK").PerformClick()
                 Application.DoEvents()
                 Assert.False(form.Visible)
                 Assert.Equal(DialogResult.Cancel, form.DialogResult)
@@ -115,13 +115,13 @@ Public Class UsersTests
         Using explorer As New UserExplorer(False)
             explorer.Show()
             ' Remove and Modify wait for a row of the list to be active.
-            Control(Of BRIVOBEXBaseGrid)(explorer, "BrivobexBaseGrid").Grid.ActiveRow = Nothing
-            Control(Of ToolStripButton)(explorer, "tsBtnRemove").PerformClick()
-            Control(Of ToolStripButton)(explorer, "tsBtnModify").PerformClick()
+            Part(Of BRIVOBEXBaseGrid)(explorer, "BrivobexBaseGrid").Grid.ActiveRow = Nothing
+            Part(Of ToolStripButton)(explorer, "tsBtnRemove").PerformClick()
+            Part(Of ToolStripButton)(explorer, "tsBtnModify").PerformClick()
 
-            Dim dialogs As New UserDialogs()
+            Dim dialogs As New RecordDialogs()
             dialogs.Answers.Enqueue(New Action(Of Form)(Sub(f) Submit(f, "btnSubmit", "txtName", name, "txtFullName", "Created", "txtPassword", "pw")))
-            dialogs.Run(Sub() Control(Of ToolStripButton)(explorer, "tsBtnInsert").PerformClick())
+            dialogs.Run(Sub() Part(Of ToolStripButton)(explorer, "tsBtnInsert").PerformClick())
             Dim created As DataRow = UserByName(name)
             Assert.Equal("Created", created("FullName"))
             Assert.Equal("pw", created("PassWord"))
@@ -129,22 +129,22 @@ Public Class UsersTests
             ' The same name again is refused.
             dialogs.Answers.Enqueue(New Action(Of Form)(Sub(f)
                                                             Submit(f, "btnSubmit", "txtName", name, "txtFullName", "Twice", "txtPassword", "pw")
-                                                            Control(Of Button)(f, "btnCancel").PerformClick()
+                                                            Part(Of Button)(f, "btnCancel").PerformClick()
                                                         End Sub))
             dialogs.Answers.Enqueue("Yes")
-            dialogs.Run(Sub() Control(Of ToolStripButton)(explorer, "tsBtnInsert").PerformClick())
+            dialogs.Run(Sub() Part(Of ToolStripButton)(explorer, "tsBtnInsert").PerformClick())
             Assert.Contains("That username already exists!", dialogs.Messages)
 
             SelectRow(explorer, "UserName", name)
             dialogs.Answers.Enqueue(New Action(Of Form)(Sub(f) Submit(f, "btnSubmit", "txtFullName", "Edited")))
-            dialogs.Run(Sub() Control(Of ToolStripButton)(explorer, "tsBtnModify").PerformClick())
+            dialogs.Run(Sub() Part(Of ToolStripButton)(explorer, "tsBtnModify").PerformClick())
             Assert.Equal("Edited", UserByName(name)("FullName"))
 
             SelectRow(explorer, "UserName", name)
             dialogs.Answers.Enqueue("Yes")
-            dialogs.Run(Sub() Control(Of ToolStripButton)(explorer, "tsBtnRemove").PerformClick())
+            dialogs.Run(Sub() Part(Of ToolStripButton)(explorer, "tsBtnRemove").PerformClick())
             Assert.Null(UserByName(name))
-            Assert.Equal(-1, CInt(Control(Of TreeView)(explorer, "TreeView").SelectedNode.Name))
+            Assert.Equal(-1, CInt(Part(Of TreeView)(explorer, "TreeView").SelectedNode.Name))
         End Using
     End Sub
 
@@ -155,37 +155,37 @@ Public Class UsersTests
         Dim member As User = NewUser("pw")
         Using explorer As New UserExplorer(False)
             explorer.Show()
-            Control(Of ToolStripMenuItem)(explorer, "RoleCentricToolStripMenuItem").PerformClick()
-            Dim dialogs As New UserDialogs()
+            Part(Of ToolStripMenuItem)(explorer, "RoleCentricToolStripMenuItem").PerformClick()
+            Dim dialogs As New RecordDialogs()
             dialogs.Answers.Enqueue(New Action(Of Form)(Sub(f) Submit(f, "btnSubmit", "txtDesc", desc)))
-            dialogs.Run(Sub() Control(Of ToolStripButton)(explorer, "tsBtnInsert").PerformClick())
+            dialogs.Run(Sub() Part(Of ToolStripButton)(explorer, "tsBtnInsert").PerformClick())
             Dim role As Integer = RoleId(desc)
             Assert.True(role > 0)
 
             SelectRow(explorer, "RoleDescription", desc)
             dialogs.Answers.Enqueue(New Action(Of Form)(Sub(f) Submit(f, "btnSubmit", "txtDesc", desc & " edited")))
-            dialogs.Run(Sub() Control(Of ToolStripButton)(explorer, "tsBtnModify").PerformClick())
+            dialogs.Run(Sub() Part(Of ToolStripButton)(explorer, "tsBtnModify").PerformClick())
             desc &= " edited"
             Assert.Equal(role, RoleId(desc))
 
             ' User centric: the member's node, Insert assigns the chosen role.
-            Control(Of ToolStripMenuItem)(explorer, "UserCentricToolStripMenuItem").PerformClick()
+            Part(Of ToolStripMenuItem)(explorer, "UserCentricToolStripMenuItem").PerformClick()
             SelectNode(explorer, member.SysRef)
             dialogs.Answers.Enqueue(New Action(Of Form)(Sub(f)
-                                                            Control(Of ComboBox)(f, "cmbSelect").SelectedValue = role
-                                                            Control(Of Button)(f, "btnSubmit").PerformClick()
+                                                            Part(Of ComboBox)(f, "cmbSelect").SelectedValue = role
+                                                            Part(Of Button)(f, "btnSubmit").PerformClick()
                                                         End Sub))
-            dialogs.Run(Sub() Control(Of ToolStripButton)(explorer, "tsBtnInsert").PerformClick())
+            dialogs.Run(Sub() Part(Of ToolStripButton)(explorer, "tsBtnInsert").PerformClick())
             Dim loaded As New User(False)
             Assert.True(loaded.Load(member.SysRef, Nothing, False))
             Assert.Equal(desc, loaded.RoleDesc)
-            Assert.Equal(member.SysRef.ToString(), Control(Of TreeView)(explorer, "TreeView").SelectedNode.Name)
-            Assert.NotNull(Control(Of TreeView)(explorer, "TreeView").SelectedNode.TreeView)
+            Assert.Equal(member.SysRef.ToString(), Part(Of TreeView)(explorer, "TreeView").SelectedNode.Name)
+            Assert.NotNull(Part(Of TreeView)(explorer, "TreeView").SelectedNode.TreeView)
 
-            Control(Of ToolStripMenuItem)(explorer, "RoleCentricToolStripMenuItem").PerformClick()
+            Part(Of ToolStripMenuItem)(explorer, "RoleCentricToolStripMenuItem").PerformClick()
             SelectRow(explorer, "RoleDescription", desc)
             dialogs.Answers.Enqueue("Yes")
-            dialogs.Run(Sub() Control(Of ToolStripButton)(explorer, "tsBtnRemove").PerformClick())
+            dialogs.Run(Sub() Part(Of ToolStripButton)(explorer, "tsBtnRemove").PerformClick())
             Assert.Equal(0, RoleId(desc))
         End Using
     End Sub
@@ -198,9 +198,9 @@ Public Class UsersTests
         Assert.False(role.GetUserRoleRights("Root", functionId, "L3 toggled right"))
         Using explorer As New UserExplorer(False)
             explorer.Show()
-            Control(Of ToolStripMenuItem)(explorer, "RoleCentricToolStripMenuItem").PerformClick()
+            Part(Of ToolStripMenuItem)(explorer, "RoleCentricToolStripMenuItem").PerformClick()
             SelectNode(explorer, role.SysRef)
-            Dim grid As BRIVOBEXBaseGrid = Control(Of BRIVOBEXBaseGrid)(explorer, "BrivobexBaseGrid")
+            Dim grid As BRIVOBEXBaseGrid = Part(Of BRIVOBEXBaseGrid)(explorer, "BrivobexBaseGrid")
             Dim row = grid.Grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow)().Single(Function(r) r.Cells("FunctionID").Value = functionId)
             Dim click As MethodInfo = GetType(UserExplorer).GetMethod("BrivobexBaseGrid_BRIVOBEXGridSingleClick", BindingFlags.Instance Or BindingFlags.NonPublic)
 
@@ -218,7 +218,7 @@ Public Class UsersTests
         Dim role As UserRole = NewRole()
         role.GetUserRoleRights(parent, "Child", "L4 child")
         Using form As New UserPermissions()
-            Dim tree As TreeView = Control(Of TreeView)(form, "TreeView1")
+            Dim tree As TreeView = Part(Of TreeView)(form, "TreeView1")
             Dim root As TreeNode = tree.Nodes("Root")
             Assert.Equal("L4 child", root.Nodes(parent).Nodes("Child").Text)
         End Using
@@ -262,7 +262,7 @@ Public Class UsersTests
     <Fact>
     Public Sub ForcedLogOffClosesAtZero()
         Using form As New ForceLogOff()
-            Control(Of Label)(form, "lblCountdown").Text = "2"
+            Part(Of Label)(form, "lblCountdown").Text = "2"
             form.Show()
             Dim until As Date = Now.AddSeconds(10)
             Do While form.Visible AndAlso Now < until
@@ -270,7 +270,7 @@ Public Class UsersTests
                 Thread.Sleep(50)
             Loop
             Assert.False(form.Visible)
-            Assert.Equal("0", Control(Of Label)(form, "lblCountdown").Text)
+            Assert.Equal("0", Part(Of Label)(form, "lblCountdown").Text)
         End Using
         Application.DoEvents()
     End Sub
@@ -300,16 +300,16 @@ Public Class UsersTests
     ''' <summary>Logs in through the form: each pair of name and password is typed and checked as
     ''' the user leaves the boxes, then OK is clicked. Gives the dialog result and any message shown.</summary>
     Private Shared Function Login(ParamArray namesAndPasswords() As String) As String
-        Dim dialogs As New UserDialogs()
+        Dim dialogs As New RecordDialogs()
         Using form As New LoginForm()
             dialogs.Run(Sub()
                             form.Show()
                             For i As Integer = 0 To namesAndPasswords.Length - 1 Step 2
-                                Control(Of TextBox)(form, "UsernameTextBox").Text = namesAndPasswords(i)
-                                Control(Of TextBox)(form, "PasswordTextBox").Text = namesAndPasswords(i + 1)
+                                Part(Of TextBox)(form, "UsernameTextBox").Text = namesAndPasswords(i)
+                                Part(Of TextBox)(form, "PasswordTextBox").Text = namesAndPasswords(i + 1)
                                 form.ValidateChildren()
                             Next
-                            Control(Of Button)(form, "OK").PerformClick()
+                            Part(Of Button)(form, "OK").PerformClick()
                             Application.DoEvents()
                         End Sub)
             Return form.DialogResult.ToString() & ": " & String.Join(" ", dialogs.Messages)
@@ -318,7 +318,7 @@ Public Class UsersTests
 
     ''' <summary>Submits frmChangePassword for the logged user; gives "OK" or the message shown.</summary>
     Private Shared Function ChangePassword(oldPassword As String, newPassword As String, confirm As String) As String
-        Dim dialogs As New UserDialogs()
+        Dim dialogs As New RecordDialogs()
         Using form As New frmChangePassword()
             dialogs.Run(Sub()
                             form.Show()
@@ -331,28 +331,24 @@ Public Class UsersTests
     ''' <summary>Fills the named boxes of a form and clicks its button.</summary>
     Private Shared Sub Submit(form As Form, button As String, ParamArray boxesAndTexts() As String)
         For i As Integer = 0 To boxesAndTexts.Length - 1 Step 2
-            Control(Of Control)(form, boxesAndTexts(i)).Text = boxesAndTexts(i + 1)
+            Part(Of Control)(form, boxesAndTexts(i)).Text = boxesAndTexts(i + 1)
         Next
-        Control(Of Button)(form, button).PerformClick()
+        Part(Of Button)(form, button).PerformClick()
         Application.DoEvents()
     End Sub
 
     Private Shared Sub SelectNode(explorer As UserExplorer, sysRef As Integer)
-        Dim tree As TreeView = Control(Of TreeView)(explorer, "TreeView")
+        Dim tree As TreeView = Part(Of TreeView)(explorer, "TreeView")
         tree.SelectedNode = tree.Nodes.Find(sysRef.ToString(), True).Single()
         Application.DoEvents()
     End Sub
 
     ''' <summary>Makes the row of the list whose column holds the value the grid's active row.</summary>
     Private Shared Sub SelectRow(explorer As UserExplorer, column As String, value As String)
-        Dim grid As BRIVOBEXBaseGrid = Control(Of BRIVOBEXBaseGrid)(explorer, "BrivobexBaseGrid")
+        Dim grid As BRIVOBEXBaseGrid = Part(Of BRIVOBEXBaseGrid)(explorer, "BrivobexBaseGrid")
         grid.Grid.ActiveRow = grid.Grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow)().Single(Function(r) r.Cells(column).Value = value)
     End Sub
 
-    ''' <summary>A designer control of a form (a Friend member of DraveVel).</summary>
-    Private Shared Function Control(Of T)(form As Object, name As String) As T
-        Return CType(form.GetType().GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(form), T)
-    End Function
 
     Private Shared Function NewUser(password As String) As User
         Dim user As New User(False) With {.UserName = "u_" & Guid.NewGuid().ToString("N").Substring(0, 12), .FullName = "Test User", .Password = password}
@@ -383,41 +379,3 @@ Public Class UsersTests
 
 End Class
 
-''' <summary>
-''' Answers the modal dialogs an action opens, from a timer on the test's thread: a message box is
-''' read into Messages and answered with the next queued button text it has (else OK); any other form gets
-''' the next queued Action(Of Form), or is closed.
-''' </summary>
-Friend Class UserDialogs
-    Public ReadOnly Answers As New Queue(Of Object)
-    Public ReadOnly Messages As New List(Of String)
-
-    Public Sub Run(action As Action)
-        Dim seen As New HashSet(Of Form)
-        Using timer As New Windows.Forms.Timer() With {.Interval = 100}
-            AddHandler timer.Tick, Sub()
-                                       Dim dialog As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso Not seen.Contains(f))
-                                       If dialog Is Nothing Then Return
-                                       seen.Add(dialog)
-                                       dialog.BeginInvoke(New Action(Sub() Reply(dialog)))
-                                   End Sub
-            timer.Start()
-            action()
-        End Using
-    End Sub
-
-    Private Sub Reply(dialog As Form)
-        Dim text As FieldInfo = dialog.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
-        If text IsNot Nothing Then
-            Messages.Add(CStr(text.GetValue(dialog)))
-            Dim buttons = dialog.Controls.OfType(Of Button)()
-            Dim choice As Button = buttons.FirstOrDefault(Function(b) Answers.Count > 0 AndAlso b.Text.Replace("&", "") = TryCast(Answers.Peek(), String))
-            If choice IsNot Nothing Then Answers.Dequeue() Else choice = buttons.First(Function(b) b.Text = "OK")
-            choice.PerformClick()
-        ElseIf Answers.Count > 0 AndAlso TypeOf Answers.Peek() Is Action(Of Form) Then
-            CType(Answers.Dequeue(), Action(Of Form))(dialog)
-        Else
-            dialog.Close()
-        End If
-    End Sub
-End Class
