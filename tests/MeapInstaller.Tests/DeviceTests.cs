@@ -92,7 +92,7 @@ namespace MeapInstaller.Tests
             Get<CheckBox>(wizard, "chkMFPUpdateServerUrlOnly").Checked = true;
             string report = Install(wizard, out _, "127.0.0.6", "127.0.0.8");
 
-            Assert.Contains("Installed Devices -\n   127.0.0.6\n   127.0.0.8\n", report.Replace("\r", ""));
+            Assert.True(report.Replace("\r", "").Contains("Installed Devices -\n   127.0.0.6\n   127.0.0.8\n"), report + Get<TextBox>(wizard, "txtLoggingMFP").Text);
             foreach (string ip in new[] { "127.0.0.6", "127.0.0.8" })
             {
                 JObject state = StandInFixture.State(ip);
