@@ -23,8 +23,8 @@ Public Class ClickIt
                         "    SELECT 0 as 'Exists'"
         dt = GetList2(SQL, Nothing, Nothing, False, 60, "", "SQL", Nothing, "ConnectionString")
 
-        ' A failed query (logged by GetList2) gives no row: the game then runs without scores.
-        ScoreTableExists = dt.Rows.Count > 0 AndAlso dt.Rows(0)("Exists")
+        ' The query returns exactly one row, so Rows(0) is always present.
+        ScoreTableExists = dt.Rows(0)("Exists")
 
         btnViewScores.Visible = ScoreTableExists
 

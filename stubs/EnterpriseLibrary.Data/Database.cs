@@ -199,10 +199,28 @@ namespace Microsoft.Practices.EnterpriseLibrary.Data.Sql
             }
         }
 
-        /// <summary>MariaDB has no SELECT TOP n: it becomes LIMIT n.</summary>
+        static readonly Regex IfElse = new Regex(@"^\s*IF\s+(.+?)\s+ELSE\s+(.*?)\s*;?\s*$", RegexOptions.IgnoreCase | RegexOptions.Singleline);
+        static readonly Regex Statement = new Regex(@"\G(SELECT|INSERT|UPDATE|DELETE)\b", RegexOptions.IgnoreCase);
+
+        /// <summary>
+        /// MariaDB has no SELECT TOP n: it becomes LIMIT n. A T-SQL batch "IF condition statement ELSE
+        /// statement" becomes MariaDB's compound "IF condition THEN statement; ELSE statement; END IF".
+        /// </summary>
         protected override string TranslateSql(string query)
         {
-            var match = Top.Match(query ?? "");
+            var match = IfElse.Match(query ?? "");
+            if (match.Success)
+            {
+                // The condition ends where a statement starts outside its parentheses.
+                var body = match.Groups[1].Value;
+                for (int i = 1, depth = 0; i < body.Length; i++)
+                {
+                    depth += body[i] == '(' ? 1 : body[i] == ')' ? -1 : 0;
+                    if (depth == 0 && char.IsWhiteSpace(body[i - 1]) && Statement.IsMatch(body, i))
+                        return "IF " + body.Substring(0, i).Trim() + " THEN " + body.Substring(i) + "; ELSE " + match.Groups[2].Value + "; END IF";
+                }
+            }
+            match = Top.Match(query ?? "");
             return match.Success ? match.Groups[1].Value + match.Groups[3].Value + " LIMIT " + match.Groups[2].Value : query;
         }
     }

@@ -127,8 +127,10 @@ Public Class ToolsTests
     End Function
 
     <Fact>
-    Public Sub ClickItOpensFromTheConsoleAndAGameEnds()
+    Public Sub ClickItOpensFromTheConsoleAndKeepsTheBestScore()
         LogInAdmin()
+        BRIVOBEXBaseClass.DoSQLCmd("DELETE FROM UserScore WHERE User_SysRef = @User", {{"User", DbType.Int32, LoggedUser.CurrentUser.SysRef}})
+        Dim errors As Object = DbValue("SELECT COUNT(*) FROM ErrorLog")
         Dim dialogs As New RecordDialogs()
         Using console As New SCLSQLQuery()
             console.Show()
@@ -137,21 +139,24 @@ Public Class ToolsTests
             dialogs.Run(Sub() RunHandler(queryControl, "txtQuery_KeyDown", Nothing, New KeyEventArgs(Keys.F5)))
         End Using
         Using game As ClickIt = OpenForm(Of ClickIt)()
-            ' The score table's check is T-SQL MariaDB can't run: the game runs without scores.
-            Assert.False(Part(Of Button)(game, "btnViewScores").Visible)
-            Dim mole As PictureBox = Part(Of PictureBox)(game, "PictureBox1")
-            For i As Integer = 1 To 3
-                RunHandler(game, "PictureBox1_Click")
+            Assert.True(Part(Of Button)(game, "btnViewScores").Visible)
+            For Each clicks As Integer In {3, 5}
+                For i As Integer = 1 To clicks
+                    RunHandler(game, "PictureBox1_Click")
+                Next
+                Assert.True(Part(Of Timer)(game, "Timer1").Enabled)
+                ' Thirty seconds on: the next tick ends the game and shows the high scores.
+                GetType(ClickIt).GetField("StartTime", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(game, Date.Now.AddSeconds(-31))
+                dialogs.Run(Sub() RunHandler(game, "Timer1_Tick"))
+                Assert.Equal(clicks & " clicks in 30 seconds", dialogs.Messages.Last().Split(ChrW(13))(0))
+                Using scores As BRIVOBEXFrmViewTable = OpenForm(Of BRIVOBEXFrmViewTable)()
+                    Assert.Equal(clicks, scores.BrivobexBaseGrid1.Grid.Rows(0).Cells("Score").Value)
+                End Using
             Next
-            Assert.Equal("3", Part(Of Label)(game, "lblCount").Text)
-            Assert.True(Part(Of Timer)(game, "Timer1").Enabled)
-
-            ' Thirty seconds on: the next tick ends the game.
-            GetType(ClickIt).GetField("StartTime", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(game, Date.Now.AddSeconds(-31))
-            dialogs.Run(Sub() RunHandler(game, "Timer1_Tick"))
-            Assert.Equal("3 clicks in 30 seconds", dialogs.Messages.Last())
-            Assert.Equal("0", Part(Of Label)(game, "lblCount").Text)
+            Assert.EndsWith("New Personal Best!", dialogs.Messages.Last())
         End Using
+        Assert.Equal(5, DbValue("SELECT Score FROM UserScore WHERE User_SysRef = @User AND Type = 'ClickIt'", "User", LoggedUser.CurrentUser.SysRef))
+        Assert.Equal(errors, DbValue("SELECT COUNT(*) FROM ErrorLog"))
     End Sub
 
     <Fact>
