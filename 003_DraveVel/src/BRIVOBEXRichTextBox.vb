@@ -176,6 +176,8 @@ Public Class BRIVOBEXRichTextBox
             ' The box is writable only for the removal and is always read-only afterwards,
             ' whatever it was before.
             Me.ReadOnly = False
+            ' Mono moves a selection that already starts at 0 only once the old one is dropped.
+            Me.DeselectAll()
             Me.Select(0, StartPoint)
             Me.SelectedText = ""
             Me.ReadOnly = True

@@ -1054,7 +1054,8 @@ public class UltraGrid : UserControl, ISupportInitialize
             if (multi && checkedNow.Any(v => Equals(Convert.ToString(v), Convert.ToString(choices[i].Key)))) ((CheckedListBox)list).SetItemChecked(i, true);
             if (!multi && Equals(Convert.ToString(choices[i].Key), Convert.ToString(current))) list.SelectedIndex = i;
         }
-        var host = new ToolStripControlHost(list) { AutoSize = false, Margin = Padding.Empty, Padding = Padding.Empty,
+        // Top-left: Mono's centring of the hosted list puts it below the drop-down's bottom edge.
+        var host = new ToolStripControlHost(list) { AutoSize = false, Margin = Padding.Empty, Padding = Padding.Empty, ControlAlign = ContentAlignment.TopLeft,
             Size = new Size(Math.Max(bounds.Width, 150), Math.Max(1, Math.Min(choices.Count, Math.Max(1, max))) * list.ItemHeight + 6) };
         var drop = new ToolStripDropDown { Padding = Padding.Empty };
         drop.Items.Add(host);

@@ -434,10 +434,12 @@ namespace Microsoft.Office.Interop.Word
 
         /// <summary>
         /// Splits the run at text offset `off` and returns the paragraph's first child at or after it (null: the
-        /// end). A child that is not a run (a hyperlink, say) is not split and counts as after the offset.
+        /// end). A child that is not a run (a hyperlink, say) is not split and counts as after the offset. The
+        /// paragraph's text end is its end, after any pictures there, as Word appends at the end of a document.
         /// </summary>
         public static OpenXmlElement SplitAt(W.Paragraph p, int off)
         {
+            if (off >= TextOf(p).Length) return null;
             int pos = 0;
             foreach (var child in p.ChildElements.Where(c => !(c is W.ParagraphProperties)).ToList())
             {

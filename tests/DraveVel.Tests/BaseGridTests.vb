@@ -149,6 +149,14 @@ Public Class BaseGridTests
                                                                End Sub}
             answers.Run(Sub() Raise(grid.Grid, "OnKeyDown", New KeyEventArgs(Keys.Enter)))
             Assert.Equal("S", data.Rows(0)("Region"))
+
+            ' In a grid open for editing, a click on a cell drops its list down under it; a click on
+            ' an item writes it to the cell.
+            grid.Grid.DisplayLayout.Override.AllowUpdate = Infragistics.Win.DefaultableBoolean.True
+            Dim cell As Rectangle = View(grid).GetCellDisplayRectangle(1, 1, False)
+            Click(View(grid).PointToScreen(New Point(cell.Left + 10, cell.Top + 5)))
+            Click(View(grid).PointToScreen(New Point(cell.Left + 10, cell.Bottom + 6)))
+            Assert.Equal("N", data.Rows(1)("Region"))
         Finally
             grid.FindForm().Close()
         End Try

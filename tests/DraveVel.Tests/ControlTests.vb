@@ -143,14 +143,16 @@ Public Class ControlTests
     <Fact>
     Public Sub RichTextBoxKeepsTheNewestLinesInTheirColour()
         Using form As New Form()
-            Dim log As New BRIVOBEXRichTextBox() With {.BRIVOBEXLineLimit = 2}
+            Dim log As New BRIVOBEXRichTextBox() With {.BRIVOBEXLineLimit = 5}
             form.Controls.Add(log)
             form.Show()
-            log.BRIVOBEXAppendText("one", Color.Black)
-            log.BRIVOBEXAppendText("two", Color.Black)
-            log.BRIVOBEXAppendText("three", Color.Red)
-            Assert.Equal({"two", "three"}, log.Text.Split({vbCr(0), vbLf(0)}, StringSplitOptions.RemoveEmptyEntries))
-            log.Select(log.Text.IndexOf("three"), 5)
+            ' Ten lines in one go, as a log window writes them.
+            For i As Integer = 1 To 9
+                log.BRIVOBEXAppendText("line " & i, Color.Black)
+            Next
+            log.BRIVOBEXAppendText("line 10", Color.Red)
+            Assert.Equal({"line 6", "line 7", "line 8", "line 9", "line 10"}, log.Text.Split({vbCr(0), vbLf(0)}, StringSplitOptions.RemoveEmptyEntries))
+            log.Select(log.Text.IndexOf("line 10"), 7)
             Assert.Equal(Color.Red.ToArgb(), log.SelectionColor.ToArgb())
         End Using
     End Sub

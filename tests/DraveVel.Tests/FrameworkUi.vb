@@ -23,6 +23,10 @@ Friend Module FrameworkUi
     End Function
     <DllImport("libXtst.so.6")> Private Function XTestFakeKeyEvent(ByVal display As IntPtr, ByVal keycode As UInteger, ByVal isPress As Boolean, ByVal delay As IntPtr) As Integer
     End Function
+    <DllImport("libXtst.so.6")> Private Function XTestFakeMotionEvent(ByVal display As IntPtr, ByVal screen As Integer, ByVal x As Integer, ByVal y As Integer, ByVal delay As IntPtr) As Integer
+    End Function
+    <DllImport("libXtst.so.6")> Private Function XTestFakeButtonEvent(ByVal display As IntPtr, ByVal button As UInteger, ByVal isPress As Boolean, ByVal delay As IntPtr) As Integer
+    End Function
 
     Private display As IntPtr
 
@@ -49,6 +53,16 @@ Friend Module FrameworkUi
             XTestFakeKeyEvent(display, XKeysymToKeycode(display, New IntPtr(k)), False, IntPtr.Zero)
         Next
         XFlush(display)
+    End Sub
+
+    ''' <summary>A left click at a point of the screen, on whatever window shows there.</summary>
+    Public Sub Click(ByVal at As Point)
+        If display = IntPtr.Zero Then display = XOpenDisplay(IntPtr.Zero)
+        XTestFakeMotionEvent(display, -1, at.X, at.Y, IntPtr.Zero)
+        XTestFakeButtonEvent(display, 1, True, IntPtr.Zero)
+        XTestFakeButtonEvent(display, 1, False, IntPtr.Zero)
+        XFlush(display)
+        Pump()
     End Sub
 
     ''' <summary>Lets the window system deliver what is pending.</summary>
@@ -80,10 +94,91 @@ Friend Module FrameworkUi
 End Module
 
 ''' <summary>
-''' Answers the modal windows an action opens, from a timer on the test's thread: a file dialog gets
-''' the next queued path (Cancel when none is left), a message box is read into Messages and
-''' answered with Button when it has it (else its first button), any other form goes to Answer
-''' (closed when Answer is unset).
+''' Runs an action while a timer on the test's thread answers the modal windows it opens, so that a
+''' test never waits for good. Mono's file dialog gets the path nextFile gives it (Cancel for none),
+''' typed into its name box with nothing selected in its list, since Open with a folder selected
+''' opens that folder instead; it is typed again each second while the dialog stays. Any other window
+''' goes to reply. A window still open 5 seconds after its answer (or 30 after it opened) is closed,
+''' and the action fails.
+''' </summary>
+Friend Module DialogWatch
+    Private watching As Integer
+
+    Public Sub Watch(ByVal action As Action, ByVal nextFile As Func(Of String), ByVal reply As Action(Of Form))
+        Dim top As Form = Nothing, since As Date, typed As Date
+        Dim paths As New Dictionary(Of Form, String), seen As New Dictionary(Of Form, Date)
+        Dim stuck As New List(Of String)
+        Using timer As New Timer With {.Interval = 100}
+            AddHandler timer.Tick,
+                Sub()
+                    Dim dialog As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso f.IsHandleCreated)
+                    If dialog IsNot top Then
+                        top = dialog
+                        since = Now
+                        typed = Now
+                        If dialog Is Nothing OrElse paths.ContainsKey(dialog) Then Return
+                        Dim open As Button = dialog.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = "Open" OrElse b.Text = "Save")
+                        seen(dialog) = Now
+                        paths(dialog) = If(open Is Nothing, Nothing, If(nextFile(), ""))
+                        If open Is Nothing Then
+                            dialog.BeginInvoke(New Action(Sub() reply(dialog)))
+                        Else
+                            dialog.BeginInvoke(New Action(Sub() TypeFile(dialog, paths(dialog))))
+                        End If
+                    ElseIf dialog Is Nothing Then
+                    ElseIf (Now - since).TotalSeconds > 5 OrElse (Now - seen(dialog)).TotalSeconds > 30 Then
+                        stuck.Add(dialog.Text)
+                        dialog.Close()
+                    ElseIf paths(dialog) IsNot Nothing AndAlso (Now - typed).TotalSeconds >= 1 Then
+                        typed = Now
+                        dialog.BeginInvoke(New Action(Sub() TypeFile(dialog, paths(dialog))))
+                    End If
+                End Sub
+            timer.Start()
+            watching += 1
+            Try
+                action()
+            Finally
+                watching -= 1
+            End Try
+        End Using
+        If stuck.Count > 0 Then Throw New TimeoutException("Not answered: " & String.Join(", ", stuck))
+    End Sub
+
+    Private Sub TypeFile(ByVal dialog As Form, ByVal path As String)
+        Dim buttons As List(Of Button) = dialog.Controls.OfType(Of Button)().ToList()
+        If path = "" Then
+            buttons.First(Function(b) b.Text = "Cancel").PerformClick()
+            Return
+        End If
+        For Each list As ListView In dialog.Controls.OfType(Of ListView)()
+            list.SelectedItems.Clear()
+        Next
+        ' The file name box is the last plain combo box.
+        dialog.Controls.OfType(Of ComboBox)().Last(Function(c) c.GetType() Is GetType(ComboBox)).Text = path
+        buttons.First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
+    End Sub
+
+    ''' <summary>Runs a handler that should open no modal window: one that opens fails at once.</summary>
+    Public Sub Unanswered(ByVal action As Action)
+        If watching > 0 Then
+            action()
+            Return
+        End If
+        Dim opened As New List(Of String)
+        Watch(action, Function() Nothing, Sub(dialog)
+                                              opened.Add(dialog.Text)
+                                              dialog.Close()
+                                          End Sub)
+        If opened.Count > 0 Then Throw New InvalidOperationException("A window no one answers opened: " & String.Join(", ", opened))
+    End Sub
+End Module
+
+''' <summary>
+''' Answers the modal windows an action opens (DialogWatch): a file dialog gets the next queued
+''' path (Cancel when none is left), a message box is read into Messages and answered with Button
+''' when it has it (else its first button), any other form goes to Answer (closed when Answer is
+''' unset).
 ''' </summary>
 Friend Class ModalAnswers
     Public ReadOnly Files As New Queue(Of String)
@@ -92,22 +187,11 @@ Friend Class ModalAnswers
     Public Answer As Action(Of Form)
 
     Public Sub Run(ByVal action As Action)
-        Dim seen As New HashSet(Of Form)
-        Using timer As New Timer With {.Interval = 100}
-            AddHandler timer.Tick,
-                Sub()
-                    Dim dialog As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not seen.Contains(f))
-                    If dialog Is Nothing Then Return
-                    seen.Add(dialog)
-                    dialog.BeginInvoke(New Action(Sub() Reply(dialog)))
-                End Sub
-            timer.Start()
-            Try
-                action()
-            Catch ex As Exception When failure IsNot Nothing
-                ' The answer's failure below explains this one.
-            End Try
-        End Using
+        Try
+            Watch(action, Function() If(Files.Count = 0, Nothing, Files.Dequeue()), AddressOf Reply)
+        Catch ex As Exception When failure IsNot Nothing
+            ' The answer's failure below explains this one.
+        End Try
         If failure IsNot Nothing Then Throw New Exception("Answering a dialog failed", failure)
     End Sub
 
@@ -115,17 +199,8 @@ Friend Class ModalAnswers
 
     Private Sub Reply(ByVal dialog As Form)
         Dim buttons As List(Of Button) = dialog.Controls.OfType(Of Button)().ToList()
-        Dim save As Button = buttons.FirstOrDefault(Function(b) b.Text = "Save" OrElse b.Text = "Open")
         Dim text As FieldInfo = dialog.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
-        If save IsNot Nothing Then
-            ' Mono's file dialog: the file name box is the last plain combo box.
-            If Files.Count = 0 Then
-                buttons.First(Function(b) b.Text = "Cancel").PerformClick()
-            Else
-                dialog.Controls.OfType(Of ComboBox)().Last(Function(c) c.GetType() Is GetType(ComboBox)).Text = Files.Dequeue()
-                save.PerformClick()
-            End If
-        ElseIf text IsNot Nothing Then
+        If text IsNot Nothing Then
             Messages.Add(CStr(text.GetValue(dialog)))
             Dim pick As Button = buttons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = Button)
             If pick Is Nothing Then pick = buttons.First()

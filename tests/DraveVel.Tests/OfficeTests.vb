@@ -67,22 +67,26 @@ Public Class OfficeTests
     End Sub
 
     <Fact>
-    Public Sub WordNewDocumentWithPicture()
+    Public Sub WordNewDocumentWithPicturesInOrder()
         Dim logo As String = Path.Combine(Work, "dot.png")
+        Dim photo As String = Path.Combine(Work, "dot.jpg")
         Using bmp As New Bitmap(4, 4)
             bmp.Save(logo, Imaging.ImageFormat.Png)
+            bmp.Save(photo, Imaging.ImageFormat.Jpeg)
         End Using
         Dim word As New BRIVOBEXWordAutomation
         word.NewDocument()
         word.AddImage(logo)
+        word.AddImage(photo)
         Dim output As String = Path.Combine(Work, "picture.docx")
         word.Document.SaveAs(output)
         word.CloseDocs()
         word.Quit()
 
         Using doc = WordprocessingDocument.Open(output, False)
-            Assert.Single(doc.MainDocumentPart.ImageParts)
-            Assert.Single(doc.MainDocumentPart.Document.Body.Descendants(Of W.Drawing))
+            Dim part = doc.MainDocumentPart
+            Dim embeds = part.Document.Body.Descendants(Of DocumentFormat.OpenXml.Drawing.Blip)().Select(Function(b) part.GetPartById(b.Embed.Value).ContentType)
+            Assert.Equal({"image/png", "image/jpeg"}, embeds)
         End Using
     End Sub
 

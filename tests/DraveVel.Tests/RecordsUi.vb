@@ -33,11 +33,13 @@ Friend Module RecordsUi
     ''' <summary>Runs a handler of the form or control, by default with (Nothing, EventArgs.Empty).</summary>
     Public Sub RunHandler(ByVal owner As Object, ByVal handler As String, ParamArray args() As Object)
         If args.Length = 0 Then args = New Object() {Nothing, EventArgs.Empty}
-        Try
-            owner.GetType().GetMethod(handler, Members).Invoke(owner, args)
-        Catch ex As TargetInvocationException
-            Throw ex.InnerException
-        End Try
+        Unanswered(Sub()
+                       Try
+                           owner.GetType().GetMethod(handler, Members).Invoke(owner, args)
+                       Catch ex As TargetInvocationException
+                           Throw ex.InnerException
+                       End Try
+                   End Sub)
         Application.DoEvents()
     End Sub
 
@@ -65,47 +67,23 @@ Friend Module RecordsUi
 End Module
 
 ''' <summary>
-''' Answers the modal dialogs opened while an action runs, from a timer of the same thread. A file
-''' dialog gets the next queued path; a message box's text goes to Messages. A dialog then gets the
-''' next queued button text it has, else a message box OK (or its first button), else another form
-''' the next queued Action(Of Form); any other is closed.
+''' Answers the modal dialogs opened while an action runs (DialogWatch). A file dialog gets the
+''' next queued path; a message box's text goes to Messages. A dialog then gets the next queued
+''' button text it has, else a message box OK (or its first button), else another form the next
+''' queued Action(Of Form); any other is closed.
 ''' </summary>
 Friend Class RecordDialogs
     Public ReadOnly Answers As New Queue(Of Object)
     Public ReadOnly Messages As New List(Of String)
 
     Public Sub Run(ByVal action As Action)
-        Dim seen As New HashSet(Of Form)
-        Using timer As New Timer With {.Interval = 100}
-            AddHandler timer.Tick,
-                Sub()
-                    Dim dialog As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso f.IsHandleCreated AndAlso Not seen.Contains(f))
-                    If dialog Is Nothing Then Return
-                    seen.Add(dialog)
-                    dialog.BeginInvoke(New Action(
-                        Sub()
-                            Try
-                                Answer(dialog)
-                            Catch ex As Exception
-                                Messages.Add("Answer failed: " & ex.ToString())
-                                dialog.Close()
-                            End Try
-                        End Sub))
-                End Sub
-            timer.Start()
-            action()
-        End Using
+        Watch(action, Function() CStr(Answers.Dequeue()), AddressOf Answer)
     End Sub
 
     Private Sub Answer(ByVal dialog As Form)
-        Dim buttons As List(Of Button) = dialog.Controls.OfType(Of Button)().ToList()
-        Dim fileButton As Button = buttons.FirstOrDefault(Function(b) b.Text = "Open" OrElse b.Text = "Save")
-        Dim text As FieldInfo = dialog.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
-        If fileButton IsNot Nothing Then
-            ' Mono's file dialog: the file name box is the last plain combo box.
-            dialog.Controls.OfType(Of ComboBox)().Last(Function(c) c.GetType() Is GetType(ComboBox)).Text = CStr(Answers.Dequeue())
-            fileButton.PerformClick()
-        Else
+        Try
+            Dim buttons As List(Of Button) = dialog.Controls.OfType(Of Button)().ToList()
+            Dim text As FieldInfo = dialog.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
             If text IsNot Nothing Then Messages.Add(CStr(text.GetValue(dialog)))
             Dim choice As Button = Nothing
             If Answers.Count > 0 AndAlso TypeOf Answers.Peek() Is String Then
@@ -120,6 +98,9 @@ Friend Class RecordDialogs
             Else
                 dialog.Close()
             End If
-        End If
+        Catch ex As Exception
+            Messages.Add("Answer failed: " & ex.ToString())
+            dialog.Close()
+        End Try
     End Sub
 End Class
