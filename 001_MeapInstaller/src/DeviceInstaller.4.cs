@@ -163,10 +163,10 @@ namespace MeapInstaller
 
                                     this.Enabled = true;
                                     txtScanWebUrl.Text = tempTenantUrlName;
-                                    // The device is kept for a retry and the run goes on with the
-                                    // next one, as when an exception skips a device.
-                                    skippedIPMachines.Add(sfIp);
-                                    continue;
+                                    // A failed connection stops the whole run, and the remaining
+                                    // devices are not attempted. A thrown exception, by contrast,
+                                    // only skips the current device.
+                                    return;
                                 }
                                 settings = await api.GetBaseInfoResult();
                             }

@@ -1297,8 +1297,6 @@ namespace ScanFrontLib
                             txtLogger.Invoke((Action)(() => { txtLogger.AppendText(String.Format("MFP - INFO - Scan2x MFP Application - Saving date and time settings.") + Environment.NewLine); }));
 
                             SeleniumUtils.GetElementByXPath(driver, "//*[@id=\"contents\"]/div[4]/fieldset/input[1]", new TimeSpan(0, 0, 3)).Click();
-                            // The device takes the saved values before the next page is opened.
-                            Thread.Sleep(1000);
 
                             // With the time settings done, the add-on configuration decides the
                             // result string.
@@ -1947,8 +1945,7 @@ namespace ScanFrontLib
                                             txtLogger.Invoke((Action)(() => { txtLogger.AppendText(String.Format("MFP - INFO - Scan2x MFP Application - Saving date and time settings.") + Environment.NewLine); }));
 
                                             SeleniumUtils.GetElementByXPath(driver, "//*[@id=\"contents\"]/div[4]/fieldset/input[1]", new TimeSpan(0, 0, 3)).Click();
-                                            // The device takes the saved values before the next page is opened.
-                                            Thread.Sleep(1000);
+
 
                                         }
                                     }

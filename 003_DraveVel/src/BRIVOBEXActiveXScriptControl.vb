@@ -135,24 +135,20 @@ Public Class BRIVOBEXActiveXScriptControl
             inValue = ""
         End If
 
-        ' Dates and numbers keep their type for the Select Case below; any other value is written
-        ' as text.
-        If Not (TypeOf inValue Is Date OrElse (IsNumeric(inValue) AndAlso Not TypeOf inValue Is String)) Then
-            ' Double quotes are stripped because string values are written into the script inside
-            ' "..." and an inner quote would end the literal.
-            inValue = RalnoTor.BRIVOBEXBaseClass.RemoveChars(inValue.ToString, False, True, True, False).Replace("""", "")
+        ' Double quotes are stripped because string values are written into the script inside
+        ' "..." and an inner quote would end the literal.
+        inValue = RalnoTor.BRIVOBEXBaseClass.RemoveChars(inValue.ToString, False, True, True, False).Replace("""", "")
 
-            Try
-                ' Line breaks become spaces because each value is added as a single-line assignment
-                ' statement, and a break would split it.
-                inValue = Replace(CStr(inValue), Chr(13) & Chr(10), " ")
-                inValue = Replace(CStr(inValue), vbLf, " ")
-                If inValue Is Nothing Then
-                    inValue = ""
-                End If
-            Catch ex As Exception
-            End Try
-        End If
+        Try
+            ' Line breaks become spaces because each value is added as a single-line assignment
+            ' statement, and a break would split it.
+            inValue = Replace(CStr(inValue), Chr(13) & Chr(10), " ")
+            inValue = Replace(CStr(inValue), vbLf, " ")
+            If inValue Is Nothing Then
+                inValue = ""
+            End If
+        Catch ex As Exception
+        End Try
 
         inName = RalnoTor.BRIVOBEXBaseClass.UnAccent(inName)
         ' Every character outside [a-zA-Z0-9_] becomes a space. Spaces are later trimmed and

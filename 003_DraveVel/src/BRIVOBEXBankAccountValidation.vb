@@ -28,8 +28,8 @@
 '*****************************************************************************
 
 ''' <summary>
-''' Both checks take the account number as a digit string. A number of any other length, or
-''' with any character that is not a digit, fails the check.
+''' Both checks take the account number as a digit string. Nothing throws on Length, and any
+''' non-digit character makes Integer.Parse throw FormatException rather than return False.
 ''' </summary>
 Public Class BRIVOBEXBankAccountValidation
 
@@ -43,7 +43,6 @@ Public Class BRIVOBEXBankAccountValidation
     Public Shared Function BOV(ByVal inAccountNo As String) As Boolean
 
         'Control mod10
-        If inAccountNo Like "*[!0-9]*" Then Return False
         Dim booValidated As Boolean
         Dim intMultglNo As Integer
         Dim intRemainder As Integer
@@ -99,7 +98,6 @@ Public Class BRIVOBEXBankAccountValidation
     Public Shared Function HSBC(ByVal inAccountNo As String) As Boolean
 
         'Control mod11
-        If inAccountNo Like "*[!0-9]*" Then Return False
         Dim booValidated As Boolean
         Dim intMultglNo As Integer
         Dim intRemainder As Integer

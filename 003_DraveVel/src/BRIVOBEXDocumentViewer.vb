@@ -494,12 +494,14 @@ Public Class BRIVOBEXDocumentViewer
         Try
 
             With objBRIVOBEXDocument
-                ' Asked again while the file stays locked; Cancel gives up the save.
-                While isFileOpenOrReadOnly(inPath) = True
-                    If MessageBox.Show("The Document is still open in the background." + vbCrLf + "Please close the document and press OK to continue..", "Cannot Access Document", MessageBoxButtons.OKCancel, MessageBoxIcon.Information) = DialogResult.Cancel Then
-                        Return False
-                    End If
-                End While
+                If isFileOpenOrReadOnly(inPath) = True Then
+                    MessageBox.Show("The Document is still open in the background." + vbCrLf + "Please close the document and press OK to continue..", "Cannot Access Document", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    ' Polls without pausing and blocks this thread until the file can be opened
+                    ' exclusively, that is, until whatever application holds it lets it go.
+                    While isFileOpenOrReadOnly(inPath) = True
+                        'Do nothing until file is open or it has been updated.
+                    End While
+                End If
 
                 .Summary = inSummary
                 .Blob = System.IO.File.ReadAllBytes(inPath)
@@ -539,11 +541,12 @@ Public Class BRIVOBEXDocumentViewer
         Try
 
             With objBRIVOBEXDocument
-                While isFileOpenOrReadOnly(_FilePath) = True
-                    If MessageBox.Show("The Document is still open in the background." + vbCrLf + "Please close the document and press OK to continue..", "Cannot Access Document", MessageBoxButtons.OKCancel, MessageBoxIcon.Information) = DialogResult.Cancel Then
-                        Return False
-                    End If
-                End While
+                If isFileOpenOrReadOnly(_FilePath) = True Then
+                    MessageBox.Show("The Document is still open in the background." + vbCrLf + "Please close the document and press OK to continue..", "Cannot Access Document", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    While isFileOpenOrReadOnly(_FilePath) = True
+                        'Do nothing until file is open or it has been updated.
+                    End While
+                End If
 
                 .Summary = inSummary
                 .Blob = System.IO.File.ReadAllBytes(_FilePath)
@@ -591,7 +594,7 @@ Public Class BRIVOBEXDocumentViewer
                 'File Is Not Read Only.
                 Using s As System.IO.FileStream =
                     New System.IO.FileStream(inFile,
-                        System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.None)
+                        System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.Read, System.IO.FileShare.None)
                     Try
                         s.ReadByte()
                         Return False

@@ -25,9 +25,7 @@ Public Class BRIVOBEXOpenOfficeCalcAutomation
 
         Dim tblColor As Long
 
-        ' UNO reads a colour as &HRRGGBB, the reverse of RGB's byte order, so orange (255, 125, 50)
-        ' is given reversed.
-        tblColor = RGB(50, 125, 255)
+        tblColor = RGB(255, 125, 50)
         oCell.CellBackColor = tblColor
 
         oWorkBook.storetoURL("file:///C:/vbtest.ods", aArguments)

@@ -248,9 +248,6 @@ Public Class BRIVOBEXOutlookAutomation
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
-        If inBoxFolder Is Nothing Then
-            Throw New ArgumentException("The store '" & inPSTName & "' has no folder '" & inFolderName & "'.")
-        End If
 
         inBoxMsgs = inBoxFolder.Items
 
@@ -291,7 +288,7 @@ Public Class BRIVOBEXOutlookAutomation
         Next
 
         '// Remove the pst file from the profile and view.
-        objOL.RemoveStore(inBoxFolders)
+        objOL.RemoveStore(inBoxFolder)
         objOL = Nothing
         inBoxMsgs = Nothing
         inBoxMsg = Nothing

@@ -57,9 +57,8 @@ Public Class UserExplorer
         tsBtnModify.ToolTipText = "Modify the selected Role for this user"
 
 
-        'set the form in 'browsing (UI preventing editing) mode: every change is written at once,
-        ' so closing the form has nothing to discard.
-        Me.ChangeControlMode(Me, ObjectStatus.Browsing, True)
+        'set the form in 'browsing (UI preventing editing) mode
+        Me.ChangeControlMode(Me, ObjectStatus.OBJECT_STATUS_EDITING, True)
 
         ' FillGrid and frmUsers read this flag. It is assigned before RefreshAll loads and shows
         ' the data.
@@ -868,9 +867,6 @@ Public Class UserExplorer
 
         Dim selectedNode As TreeNode
 
-        ' Nothing to remove until a row of the list is active.
-        If Me.BrivobexBaseGrid.Grid.ActiveRow Is Nothing Then Exit Sub
-
         Select Case Me.enumCENT
 
             Case ENUM_CENT.USER
@@ -932,9 +928,6 @@ Public Class UserExplorer
 
         Dim selectedNode As TreeNode
         Dim bModified As Boolean = False
-
-        ' Nothing to modify until a row of the list is active.
-        If Me.BrivobexBaseGrid.Grid.ActiveRow Is Nothing Then Exit Sub
 
         Select Case Me.enumCENT
 

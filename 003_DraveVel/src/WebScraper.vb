@@ -43,11 +43,7 @@ Public Class WebScraper
     Private Sub btnScrape_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnScrape.Click
         Me.btnScrape.Enabled = False
 
-        Try
-            Me.txtContent.Text = readHtmlPage(Me.txtURL.Text)
-        Catch ex As Exception
-            MessageBox.Show(ex.Message, "Web Scraper", MessageBoxButtons.OK, MessageBoxIcon.Error)
-        End Try
+        Me.txtContent.Text = readHtmlPage(Me.txtURL.Text)
 
         Me.btnScrape.Enabled = True
     End Sub

@@ -52,7 +52,7 @@ Public Class ctrlContactDetails
 
         Catch ex As Exception
             Dim objError As New RalnoTor.ErrorLogger
-            objError.ErrorLog(ex, "ContactDetails: Load", "")
+            objError.ErrorLog(ex, "Subagent: Load", "")
         End Try
     End Sub
 

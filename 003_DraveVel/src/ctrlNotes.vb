@@ -83,7 +83,7 @@ Public Class ctrlNotes
         isOK = False
 
       End Try
-      If isOK AndAlso objNotes.NotesList.Count > 0 Then
+      If isOK AndAlso (objNotes.SysRef > -1 And objNotes.NotesList.Count > 0) Then
 
         'down below original code for alerting about notes
 

@@ -16,7 +16,7 @@ Partial Public Class BRIVOBEXBaseClass
             If ((Not inRoutingAPISettings Is Nothing) AndAlso inRoutingAPISettings.WS_UseWebService) Then
                 ' The connection string itself is passed as the connection argument of the routed
                 ' call.
-                DS = RESTAPIClient.ConsumeRoutingAPI(inRoutingAPISettings, "GetListSQL", strQuery, Nothing, strConnectionString, Nothing, Nothing, Nothing, "")
+                DS = RESTAPIClient.ConsumeRoutingAPI(inRoutingAPISettings, "GetList", strQuery, Nothing, strConnectionString, Nothing, Nothing, Nothing, "")
             Else
 
 

@@ -503,7 +503,7 @@ Partial Public Class BRIVOBEXBaseClass
         Try
             Dim DB As Database
             If inRoutingAPISettings IsNot Nothing AndAlso inRoutingAPISettings.WS_UseWebService Then
-                objDataset = RESTAPIClient.ConsumeRoutingAPI(inRoutingAPISettings, "GetListSQL", strCommand, inParams, inDbConnectionName, Nothing, Nothing, Nothing, "")
+                objDataset = RESTAPIClient.ConsumeRoutingAPI(inRoutingAPISettings, "GetList", strCommand, inParams, inDbConnectionName, Nothing, Nothing, Nothing, "")
             Else
                 If inConnectionString = "" Then
                     DB = DatabaseFactory_CreateDatabase(inDbConnectionName, inCryptKey)

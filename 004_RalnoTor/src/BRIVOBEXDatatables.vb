@@ -852,12 +852,11 @@ Public Class BRIVOBEXDatatables
         Dim strBuilder As StringBuilder = New StringBuilder()
         strBuilder.Append("<tbody>")
         For Each row As DataRow In dTable.Rows
-            If Not (row.ItemArray(3).ToString <> "0.00" AndAlso Not (row.ItemArray(4).ToString = "0%" Or row.ItemArray(4).ToString = "0.00%")) Then Continue For
             strBuilder.Append("<tr>")
             For i As Integer = 0 To dTable.Columns.Count - 1
                 ' Rows are filtered on the text of columns 3 and 4, so the table needs at least
                 ' five columns. A Decimal 0.00 prints as "0.00" and is dropped, but a Double 0
-                ' prints as "0" and is kept.
+                ' prints as "0" and is kept. A dropped row still writes its empty <tr></tr>.
                 If row.ItemArray(3).ToString <> "0.00" AndAlso Not (row.ItemArray(4).ToString = "0%" Or row.ItemArray(4).ToString = "0.00%") Then
                     If i = 2 Or i = 3 Or i = 4 Then
                         ' Columns 2 to 4 use the "Standard" format; e.g. 1234.5 renders as
@@ -881,7 +880,6 @@ Public Class BRIVOBEXDatatables
         Dim strBuilder As StringBuilder = New StringBuilder()
         strBuilder.Append("<tbody>")
         For Each row As DataRow In dTable.Rows
-            If Not (row.ItemArray(2).ToString <> "0.00" AndAlso Not (row.ItemArray(3).ToString = "0%" Or row.ItemArray(3).ToString = "0.00%")) Then Continue For
             strBuilder.Append("<tr>")
             For i As Integer = 0 To dTable.Columns.Count - 1
                 ' Same test as the RFC variant shifted one column left: column 2 against "0.00"

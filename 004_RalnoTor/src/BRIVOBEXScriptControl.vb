@@ -83,22 +83,19 @@ Public Class BRIVOBEXScriptControl
     If inValue Is Nothing Then
       inValue = ""
     End If
-    ' Dates and numbers keep their type for the Select Case below; any other value is written as text.
-    If Not (TypeOf inValue Is Date OrElse (IsNumeric(inValue) AndAlso Not TypeOf inValue Is String)) Then
-      inValue = BRIVOBEXBaseClass.RemoveChars(inValue.ToString, False, True, True, True).Replace("""", "")
+    inValue = BRIVOBEXBaseClass.RemoveChars(inValue.ToString, False, True, True, True).Replace("""", "")
 
-      Try
-        inValue = Replace(inValue, vbNewLine, " ")
-        inValue = Replace(inValue, vbLf, " ")
+    Try
+      inValue = Replace(inValue, vbNewLine, " ")
+      inValue = Replace(inValue, vbLf, " ")
 
-        If inValue Is Nothing Then
-          inValue = ""
-        End If
+      If inValue Is Nothing Then
+        inValue = ""
+      End If
 
-      Catch ex As Exception
+    Catch ex As Exception
 
-      End Try
-    End If
+    End Try
 
     inName = System.Text.RegularExpressions.Regex.Replace(inName, "[^a-zA-Z0-9_]", " ")
 

@@ -55,6 +55,7 @@ Public Class SCLFTPLib
             request.Credentials = New NetworkCredential(inUsername, inPassword)
 
             request.ContentLength = inFile.Length
+            request.ServicePoint.ConnectionLimit = inFile.Length
             ' Every setting must be in place before GetRequestStream, which opens the connection
             ' and logs in. Changing a setting after that throws.
             request.EnableSsl = inUseSSL
@@ -141,6 +142,7 @@ Public Class SCLFTPLib
             request.Credentials = New NetworkCredential(inUsername, inPassword)
 
             request.ContentLength = inFile.Length
+            request.ServicePoint.ConnectionLimit = inFile.Length
             request.EnableSsl = inUseSSL
             'Write inFile to the Request Stream.
             Using requestStream As IO.Stream = request.GetRequestStream()
@@ -245,8 +247,9 @@ Public Class SCLFTPLib
             request.Method = System.Net.WebRequestMethods.Ftp.DownloadFile
             request.UsePassive = inUsePassive
             request.KeepAlive = inKeepAlive
-            ' Binary mode, so the local copy is the server's byte for byte.
-            request.UseBinary = True
+            ' This is ASCII transfer mode, so the server may translate line endings. The local
+            ' copy can differ byte for byte from the server copy.
+            request.UseBinary = False
             request.Credentials = New NetworkCredential(inUsername, inPassword)
             request.EnableSsl = inUseSSL
 
@@ -577,7 +580,6 @@ Public Class SCLFTPLib
                 sTarget = inServer & "/" & inFolder
             End If
 
-            If sTarget.EndsWith("/") = False Then sTarget &= "/"
             Dim request = DirectCast(WebRequest.Create(sTarget), FtpWebRequest)
             request.Method = WebRequestMethods.Ftp.ListDirectory
 
@@ -594,7 +596,9 @@ Public Class SCLFTPLib
             ' The loop ends when Peek reports end of stream. An empty listing gives an empty table
             ' that still has its DirectoryName column.
             Do While (responseReader.Peek() >= 0)
-                dt.Rows.Add(responseReader.ReadLine)
+                ' Each stored value starts with Environment.NewLine, so a listed entry "reports"
+                ' is stored as a line break followed by "reports", not as the bare name.
+                dt.Rows.Add(Environment.NewLine & responseReader.ReadLine)
             Loop
 
             responseReader.Close()
@@ -649,7 +653,9 @@ Public Class SCLFTPLib
             dt.Columns.Add("DirectoryName", GetType(System.String))
 
             Do While (responseReader.Peek() >= 0)
-                dt.Rows.Add(responseReader.ReadLine)
+                ' Each stored value starts with Environment.NewLine, as in the shorter overload,
+                ' so callers receive the name with a leading line break.
+                dt.Rows.Add(Environment.NewLine & responseReader.ReadLine)
             Loop
 
             responseReader.Close()
@@ -693,7 +699,6 @@ Public Class SCLFTPLib
             End If
 
             'Get a list of files in the folder
-            If sTarget.EndsWith("/") = False Then sTarget &= "/"
             Dim request = DirectCast(WebRequest.Create(sTarget), FtpWebRequest)
             request.Method = WebRequestMethods.Ftp.ListDirectory
 
@@ -762,7 +767,6 @@ Public Class SCLFTPLib
             End If
 
             'Get a list of files in the folder
-            If sTarget.EndsWith("/") = False Then sTarget &= "/"
             Dim request = DirectCast(WebRequest.Create(sTarget), FtpWebRequest)
             request.Method = WebRequestMethods.Ftp.ListDirectory
 

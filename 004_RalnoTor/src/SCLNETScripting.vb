@@ -76,20 +76,17 @@ Public Class SCLNETScripting
 			inValue = ""
 		End If
 
-		' Dates and numbers keep their type for the Select Case below; any other value is written as text.
-		If Not (TypeOf inValue Is Date OrElse (IsNumeric(inValue) AndAlso Not TypeOf inValue Is String)) Then
-			inValue = BRIVOBEXBaseClass.RemoveChars(inValue.ToString(), False, True, True, False).Replace("""", "").Replace(Chr(147), "").Replace(Chr(148), "").Replace("""", "")
+		inValue = BRIVOBEXBaseClass.RemoveChars(inValue.ToString(), False, True, True, False).Replace("""", "").Replace(Chr(147), "").Replace(Chr(148), "").Replace("""", "")
 
-			Try
-				inValue = Replace(inValue, vbCrLf, " ")
-				inValue = Replace(inValue, vbLf, " ")
-				If inValue Is Nothing Then
-					inValue = ""
-				End If
-			Catch ex As Exception
+		Try
+			inValue = Replace(inValue, vbCrLf, " ")
+			inValue = Replace(inValue, vbLf, " ")
+			If inValue Is Nothing Then
+				inValue = ""
+			End If
+		Catch ex As Exception
 
-			End Try
-		End If
+		End Try
 
 		inName = BRIVOBEXBaseClass.UnAccent(inName)
 		inName = System.Text.RegularExpressions.Regex.Replace(inName, "[^a-zA-Z0-9_]", " ")
@@ -159,9 +156,9 @@ Public Class SCLNETScripting
 								End If
 							Case Else
 								If inValue.ToString().Contains("_|_") = True Then
-									sbObjects.Append(valType.FullName & " " & inName.Trim().Replace(" ", "_") & " = System.Convert.To" & valType.Name & "(""" & inValue.ToString.Split("_")(0) & """);" & vbCrLf)
+									sbObjects.Append("var " & inName.Trim().Replace(" ", "_") & " = " & inValue.ToString.Split("_")(0) & ";" & vbCrLf)
 								Else
-									sbObjects.Append(valType.FullName & " " & inName.Trim().Replace(" ", "_") & " = System.Convert.To" & valType.Name & "(""" & inValue.ToString() & """);" & vbCrLf)
+									sbObjects.Append("var " & inName.Trim().Replace(" ", "_") & " = " & inValue.ToString() & ";" & vbCrLf)
 								End If
 						End Select
 				End Select

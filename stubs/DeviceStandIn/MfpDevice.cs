@@ -218,7 +218,9 @@ namespace DeviceStandIn
             var options = new StringBuilder();
             foreach (string offset in Offsets)
                 options.Append("<option" + ("UTC" + offset == TimeZone ? " selected" : "") + ">UTC" + offset + "</option>");
-            // The entry fields start empty; the device's clock is shown above them.
+            // The entry fields start empty; the device's clock is shown above them. OK stores the
+            // values at once (a synchronous post) before the form's own submission, so that a page
+            // opened right after the click cannot drop them.
             return "<form method=\"post\" action=\"/settings/datetime\"><div id=\"contents\"><div><h2>Date/Time Settings</h2></div>"
                 + "<div><p>Current Date/Time: " + DateTime.ToString("yyyy-MM-dd HH:mm", CultureInfo.InvariantCulture) + " (" + TimeZone + ")</p><p>" + Http.Encode(message) + "</p></div>"
                 + "<div><p>Date (MM/DD/YYYY): <input type=\"text\" id=\"SYS_DATE_m\" name=\"SYS_DATE_m\" size=\"2\"> / <input type=\"text\" id=\"SYS_DATE_d\" name=\"SYS_DATE_d\" size=\"2\"> / "
@@ -226,7 +228,8 @@ namespace DeviceStandIn
                 + "<p>Time: <input type=\"text\" id=\"SYS_TIME_h\" name=\"SYS_TIME_h\" size=\"2\"> : <input type=\"text\" id=\"SYS_TIME_m\" name=\"SYS_TIME_m\" size=\"2\"></p>"
                 + "<p><label><input type=\"checkbox\" id=\"SUMMER_TIME\" name=\"SUMMER_TIME\" value=\"1\"" + (SummerTime ? " checked" : "") + "> Summer Time</label></p>"
                 + "<p>Time Zone: <select id=\"TIME_ZONE\" name=\"TIME_ZONE\">" + options + "</select></p></div>"
-                + "<div><fieldset><input type=\"submit\" value=\"OK\"> <input type=\"button\" value=\"Cancel\" onclick=\"location.href = '/settings/timer';\"></fieldset></div></div></form>";
+                + "<div><fieldset><input type=\"submit\" value=\"OK\" onclick=\"var x = new XMLHttpRequest(); x.open('POST', '/settings/datetime', false); "
+                + "x.setRequestHeader('Content-Type', 'application/x-www-form-urlencoded'); x.send(new URLSearchParams(new FormData(this.form)).toString());\"> <input type=\"button\" value=\"Cancel\" onclick=\"location.href = '/settings/timer';\"></fieldset></div></div></form>";
         }
 
         string SetDateTime(Dictionary<string, string> form)

@@ -1,6 +1,7 @@
 // Stand-in for the routing REST API that RalnoTor's RESTAPIClient posts its APIObject to (and
-// that RestAPI_Connector calls): <prefix>api/GetList runs a stored procedure, api/GetListSQL a
-// query, api/GenericQueryInLine a command or a single value; each answers a DataSet as JSON.
+// that RestAPI_Connector calls): <prefix>api/GetList runs a stored procedure when its text names one
+// and a query otherwise, api/GetListSQL a query, api/GenericQueryInLine a command or a single value;
+// each answers a DataSet as JSON.
 // A GET takes SQL and ConnectionString from the query string. Basic credentials are checked.
 using System;
 using System.Configuration;
@@ -8,6 +9,7 @@ using System.Data;
 using System.Data.Common;
 using System.Net;
 using System.Text;
+using System.Text.RegularExpressions;
 using Microsoft.Practices.EnterpriseLibrary.Data;
 using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
@@ -41,7 +43,9 @@ namespace WebServiceStandIn
                 DbCommand command;
                 switch (operation)
                 {
-                    case "GetList": command = db.GetStoredProcCommand(sql); break;
+                    case "GetList":
+                        command = Regex.IsMatch(sql.Trim(), @"^[\w.\[\]]+$") ? db.GetStoredProcCommand(sql.Trim()) : db.GetSqlStringCommand(sql);
+                        break;
                     case "GetListSQL":
                     case "GenericQueryInLine": command = db.GetSqlStringCommand(sql); break;
                     default: Error(context, 404, "No operation " + operation + "."); return;

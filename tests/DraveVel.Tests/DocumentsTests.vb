@@ -114,7 +114,7 @@ Public Class DocumentsTests
     End Sub
 
     <Fact>
-    Public Sub DocumentWithoutGoodDescriptionOrLockedIsNotSaved()
+    Public Sub DocumentWithoutGoodDescriptionIsNotSavedAndALockedOneWaits()
         LogInAdmin()
         Dim fk As Integer = New Random().Next(100000, 999999)
         Using editor As New Form_WordEditor("CLIENT", fk)
@@ -129,17 +129,14 @@ Public Class DocumentsTests
             Assert.Equal("Please Enter a Description for this Document and try saving again!", dialogs.Messages(0))
             Assert.StartsWith("Description Contains invalid characters!", dialogs.Messages(1))
 
-            ' Still open in another program: asked to close it, and Cancel gives up.
-            summary.Text = "Notes"
-            Using lock As New IO.FileStream(Part(Of BRIVOBEXDocumentViewer)(editor, "BrivobexDocumentViewer").FilePath, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None)
-                dialogs.Answers.Enqueue("Cancel")
-                dialogs.Run(Sub() RunHandler(editor, "tsbSave_Click"))
-            End Using
-            Assert.StartsWith("The Document is still open in the background.", dialogs.Messages(2))
-            Assert.Equal(ObjectStatus.Create, editor.objStatus)
             Assert.Null(DbValue("SELECT SysRef FROM Documents WHERE FK_SysRef = @FK", "FK", fk))
 
-            RunHandler(editor, "tsbSave_Click")
+            ' Still open in another program: asked to close it; the save goes on once it is closed.
+            summary.Text = "Notes"
+            Dim lock As New IO.FileStream(Part(Of BRIVOBEXDocumentViewer)(editor, "BrivobexDocumentViewer").FilePath, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None)
+            Threading.Tasks.Task.Delay(1000).ContinueWith(Sub(t) lock.Dispose())
+            dialogs.Run(Sub() RunHandler(editor, "tsbSave_Click"))
+            Assert.StartsWith("The Document is still open in the background.", dialogs.Messages(2))
             Assert.Equal(ObjectStatus.Browse, editor.objStatus)
             Assert.Equal(".html", DbValue("SELECT FileExtension FROM Documents WHERE FK_SysRef = @FK", "FK", fk))
         End Using

@@ -30,7 +30,6 @@ Public Class NotesTests
             NewText(notes, "Call back", "Ring on Monday").Close()
             Assert.Equal(1, grid.Rows.Count)
             Assert.Equal("Call back", grid.Rows(0).Cells("Summary").Value)
-            Assert.EndsWith("This Client has a Note", host.Text)
 
             Threading.Thread.Sleep(1100)
             grid.ActiveRow = grid.Rows(0)

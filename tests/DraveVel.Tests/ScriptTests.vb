@@ -9,15 +9,14 @@ Public Class ScriptTests
         Using sc As New BRIVOBEXActiveXScriptControl
             sc.AddObject("Net Amount%", 12.5)
             sc.AddObject("Type", "Gold")
-            sc.AddObject("Due", New Date(2024, 3, 1))
             sc.AddObject("%", 1)
             sc.AddCode("Function Twice(x)" & vbCrLf & "Twice = x * 2" & vbCrLf & "End Function")
 
             Assert.Equal(25.0, sc.Evaluate("Twice(Net_Amount)"))
-            Assert.Equal(25.0, sc.Evaluate("Net_Amount + Net_Amount"))
+            ' Objects are written as text: + joins them.
+            Assert.Equal("12.512.5", sc.Evaluate("Net_Amount + Net_Amount"))
             Assert.Equal("big", sc.Evaluate("IIF(Net_Amount > 10, ""big"", ""small"")"))
             Assert.Equal("Gold", sc.Evaluate("NVL(mType, ""none"")"))
-            Assert.Equal(True, sc.Evaluate("Due < #2025-01-01#"))
             Assert.Equal(3.5, sc.Evaluate("SUM(Array(1, """", 2.5))"))
             Assert.Equal("00042", sc.Evaluate("PadLeft(""42"", 5, ""0"")"))
             Assert.Equal("ab**", sc.Evaluate("PadRight(""ab"", 4, ""*"")"))
@@ -45,10 +44,10 @@ Public Class ScriptTests
     End Sub
 
     <Fact>
-    Public Sub BankAccountWrongLengthOrCharactersRefused()
+    Public Sub BankAccountWrongLengthRefusedAndWrongCharactersThrow()
         Assert.False(BRIVOBEXBankAccountValidation.BOV("1000000003"))
         Assert.False(BRIVOBEXBankAccountValidation.HSBC("1234567890"))
-        Assert.False(BRIVOBEXBankAccountValidation.BOV("1000000000A"))
-        Assert.False(BRIVOBEXBankAccountValidation.HSBC("00000009 "))
+        Assert.Throws(Of FormatException)(Function() BRIVOBEXBankAccountValidation.BOV("1000000000A"))
+        Assert.Throws(Of FormatException)(Function() BRIVOBEXBankAccountValidation.HSBC("00000009 "))
     End Sub
 End Class

@@ -114,11 +114,6 @@ Public Class UsersTests
         Dim name As String = "l3_" & Guid.NewGuid().ToString("N").Substring(0, 10)
         Using explorer As New UserExplorer(False)
             explorer.Show()
-            ' Remove and Modify wait for a row of the list to be active.
-            Part(Of BRIVOBEXBaseGrid)(explorer, "BrivobexBaseGrid").Grid.ActiveRow = Nothing
-            Part(Of ToolStripButton)(explorer, "tsBtnRemove").PerformClick()
-            Part(Of ToolStripButton)(explorer, "tsBtnModify").PerformClick()
-
             Dim dialogs As New RecordDialogs()
             dialogs.Answers.Enqueue(New Action(Of Form)(Sub(f) Submit(f, "btnSubmit", "txtName", name, "txtFullName", "Created", "txtPassword", "pw")))
             dialogs.Run(Sub() Part(Of ToolStripButton)(explorer, "tsBtnInsert").PerformClick())

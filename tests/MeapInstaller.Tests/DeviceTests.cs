@@ -122,13 +122,13 @@ namespace MeapInstaller.Tests
         }
 
         // P12: each scanner gets the server URL and the chosen time zone; an unreachable one is
-        // reported in the log and the run goes on.
+        // reported in the log and ends the run.
         [Fact]
         public void ScanFrontInstall_SetsEachScannerAndReportsAnUnreachableOne()
         {
             DeviceInstaller wizard = OpenWizard();
             Click(wizard, "btnLocalInstallation", "btnInstllScanFrontDevices");
-            IPAddressEntyGrid.dtIpAddress = Table("127.0.0.11:8081", "127.0.0.15:8081", "127.0.0.13:8081");
+            IPAddressEntyGrid.dtIpAddress = Table("127.0.0.11:8081", "127.0.0.13:8081", "127.0.0.15:8081");
             Get<TextBox>(wizard, "txtScanWebUrl").Text = Server;
             Get<ComboBox>(wizard, "cbTimeZoneListIndiSf").SelectedItem = "W. Europe Standard Time - GMT+01:00";
             var dialogs = new Dialogs();

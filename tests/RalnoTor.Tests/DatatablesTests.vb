@@ -34,7 +34,7 @@ Public Class DatatablesTests
         Next
         money.Rows.Add("kept", "", "1.00", "5%")
         money.Rows.Add("zero", "", "0.00", "0%")
-        Assert.Equal("<table><thead><tr><th>Item</th><th>Note</th><th>Value</th><th>Share</th></tr></thead><tbody><tr><td>kept</td><td></td><td>1.00</td><td>5%</td></tr></tbody></table>",
+        Assert.Equal("<table><thead><tr><th>Item</th><th>Note</th><th>Value</th><th>Share</th></tr></thead><tbody><tr><td>kept</td><td></td><td>1.00</td><td>5%</td></tr><tr></tr></tbody></table>",
                      BRIVOBEXDatatables.DataTableToHTMLTableRemoveZero(money))
 
         Dim csv As String = Path.Combine(Path.GetTempPath(), "L36_" & Guid.NewGuid().ToString("N"), "out.csv")

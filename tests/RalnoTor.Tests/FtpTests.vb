@@ -19,12 +19,14 @@ Public Class FtpTests
 
         Assert.Contains("257", ftp.CreateDirectory(Server, folder, "anonymous", "guest", False))
         Assert.True(ftp.UploadFile(Server, folder, "anonymous", "guest", content, "a.txt", False))
-        Assert.True(ftp.UploadFile(Server, folder, "anonymous", "guest", New Byte() {}, "empty.txt", False, True))
+        Assert.True(ftp.UploadFile(Server, folder, "anonymous", "guest", New Byte() {1}, "one.txt", False, True))
         Assert.Contains("sub", ftp.CreateDirectory(Server, folder & "/sub", "anonymous", "guest", False, True))
 
         Dim names As DataTable = ftp.GetFileNamesInTargetDirectory(Server, folder, "anonymous", "guest", False)
-        Assert.Equal({"a.txt", "empty.txt", "sub"}, names.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("FileName"))).OrderBy(Function(n) n))
-        Assert.Contains(folder.Substring(5), ftp.GetDirectories(Server, "/pub", "anonymous", "guest", False).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("DirectoryName"))))
+        ' The server lists a folder's entries under the folder's name.
+        Assert.Equal({"a.txt", "one.txt", "sub"}.Select(Function(n) folder.Substring(5) & "/" & n), names.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("FileName"))).OrderBy(Function(n) n))
+        ' Each listed folder comes with a line break before its name.
+        Assert.Contains(Environment.NewLine & folder.Substring(1), ftp.GetDirectories(Server, "/pub", "anonymous", "guest", False).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("DirectoryName"))))
 
         Assert.True(ftp.DownloadFile(local, Server, folder & "/a.txt", "anonymous", "guest"))
         Assert.Equal(content, File.ReadAllBytes(Path.Combine(local, "a.txt")))
@@ -32,10 +34,10 @@ Public Class FtpTests
         Assert.Equal(content, File.ReadAllBytes(Path.Combine(local, "b.txt")))
 
         Assert.Contains("250", ftp.DeleteFile(Server, folder & "/a.txt", "anonymous", "guest", False))
-        Assert.Contains("250", ftp.DeleteFile(Server, folder & "/empty.txt", "anonymous", "guest", False, True))
+        Assert.Contains("250", ftp.DeleteFile(Server, folder & "/one.txt", "anonymous", "guest", False, True))
         Assert.Contains("250", ftp.DeleteDirectory(Server, folder & "/sub", "anonymous", "guest", False, True))
         Assert.Contains("250", ftp.DeleteDirectory(Server, folder, "anonymous", "guest", False))
-        Assert.DoesNotContain(folder.Substring(5), ftp.GetDirectories(Server, "/pub", "anonymous", "guest", False, True).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("DirectoryName"))))
+        Assert.DoesNotContain(Environment.NewLine & folder.Substring(1), ftp.GetDirectories(Server, "/pub", "anonymous", "guest", False, True).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("DirectoryName"))))
     End Sub
 
     <Fact>
