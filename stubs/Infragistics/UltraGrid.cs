@@ -1059,6 +1059,8 @@ public class UltraGrid : UserControl, ISupportInitialize
             Size = new Size(Math.Max(bounds.Width, 150), Math.Max(1, Math.Min(choices.Count, Math.Max(1, max))) * list.ItemHeight + 6) };
         var drop = new ToolStripDropDown { Padding = Padding.Empty };
         drop.Items.Add(host);
+        // Mono leaves a closed drop-down holding the keyboard, so that no window takes a key after it.
+        drop.Closed += (s, e) => typeof(ToolStrip).GetProperty("KeyboardActive", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)?.SetValue(drop, false);
         if (multi)
             drop.Closed += (s, e) =>
             {

@@ -123,7 +123,9 @@ namespace MeapInstaller.Tests
             FieldInfo message = dialog.GetType().GetField("msgbox_text", BindingFlags.Instance | BindingFlags.NonPublic);
             if (open != null)
             {
-                // Mono's file dialog: the file name box is the last plain combo box.
+                // Mono's file dialog: the file name box is the last plain combo box. With a folder
+                // selected in its list, Open opens that folder instead.
+                foreach (ListView list in dialog.Controls.OfType<ListView>()) list.SelectedItems.Clear();
                 dialog.Controls.OfType<ComboBox>().Last(c => c.GetType() == typeof(ComboBox)).Text = Files.Dequeue();
                 open.PerformClick();
             }
