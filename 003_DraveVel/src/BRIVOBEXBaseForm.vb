@@ -1154,7 +1154,7 @@ Public Class BRIVOBEXBaseForm
             End If
         Else
             Dim tmp_path As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
-            Dim tmpPath As String = IO.Path.DirectorySeparatorChar & "BRIVOBEXScreenShots" & IO.Path.DirectorySeparatorChar
+            Dim tmpPath As String = "/BRIVOBEXScreenShots/"
             If Not IO.Directory.Exists(tmp_path & tmpPath) Then
                 IO.Directory.CreateDirectory(tmp_path & tmpPath)
             End If

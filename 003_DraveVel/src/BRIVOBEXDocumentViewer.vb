@@ -334,7 +334,7 @@ Public Class BRIVOBEXDocumentViewer
             If BtnImg <> "" Then
                 Try
                     btnOpenDocument.Image = System.Drawing.Image.FromFile(
-                        System.IO.Path.Combine(Application.StartupPath, "Resources", BtnImg))
+                        Application.StartupPath + "/Resources/" + BtnImg)
                 Catch ex As Exception
 
                 End Try

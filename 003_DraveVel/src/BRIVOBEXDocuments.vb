@@ -310,9 +310,9 @@ Imports Microsoft.Practices.EnterpriseLibrary.Data
             Case ".PNG"
                 tmpExtension = IIf(PathToFile = "", "Image.png", "ImagePath.png")
         End Select
-        ' A missing icon file under Resources leaves FileTypeImage as it was; the document still
-        ' loads.
-        If tmpExtension <> "" AndAlso System.IO.File.Exists(Application.StartupPath & "\Resources\" & tmpExtension) Then
+        If tmpExtension <> "" Then
+            ' ReadAllBytes throws if the icon file is missing under Resources. From Load, that
+            ' ends in the catch, so Load returns False and Loaded stays False.
             FileTypeImage = System.IO.File.ReadAllBytes(Application.StartupPath & "\Resources\" & tmpExtension)
         End If
         CreatedUser_SysRef = IIf(tmpRow("CreatedUser_SysRef") Is DBNull.Value, -1, tmpRow("CreatedUser_SysRef"))

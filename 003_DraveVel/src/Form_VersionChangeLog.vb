@@ -9,17 +9,15 @@ Public Class Form_VersionChangeLog
         webVersionUpgrades.Visible = False
         txtVersionUpgrades.Visible = False
 
-        ' The application's folder (the program's, or a test host's application base), where the log
-        ' ships beside the library.
-        Dim strPath As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim strPath As String = System.IO.Path.GetDirectoryName(Application.ExecutablePath)
 
         ' The HTML log wins when both exist.
-        If File.Exists(Path.Combine(strPath, "ChangeLog.html")) Then
-            strPath = Path.Combine(strPath, "ChangeLog.html")
+        If File.Exists(strPath & "\ChangeLog.html") Then
+            strPath = strPath & "\ChangeLog.html"
             webVersionUpgrades.Visible = True
             webVersionUpgrades.Navigate(strPath)
         Else
-            strPath = Path.Combine(strPath, "ChangeLog.txt")
+            strPath = strPath & "\ChangeLog.txt"
             txtVersionUpgrades.Visible = True
             Try
                 Dim fs As New FileStream(strPath, FileMode.Open, FileAccess.Read)

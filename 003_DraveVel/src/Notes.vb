@@ -329,7 +329,7 @@ Public Class Notes
             Case "TEXT"
                 strType = "text.gif"
             Case "IMAGE"
-                strType = "Image.png"
+                strType = "image.png"
             Case "PATH"
                 strType = "path.gif"
             Case "PDF"

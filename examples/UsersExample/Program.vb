@@ -14,7 +14,13 @@ Module Program
         Dim result As DialogResult
         Do
             Using login As New LoginForm()
-                result = login.ShowDialog()
+                Try
+                    result = login.ShowDialog()
+                Catch ex As ObjectDisposedException
+                    ' Under the maintenance lock LoginForm calls Application.Exit while it is shown,
+                    ' and Mono disposes the open dialog: the example ends there.
+                    Return
+                End Try
             End Using
         Loop While result = DialogResult.Retry
         If result <> DialogResult.OK Then Return

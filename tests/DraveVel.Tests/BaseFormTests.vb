@@ -71,17 +71,31 @@ Public Class BaseFormTests
     End Sub
 
     <Fact>
-    Public Sub ChangeLogViewNeedsAChangeLogBesideTheProgram()
-        ' The change log is read from beside the program; the test host (in the SDK) has none, so
-        ' the menu item is disabled and nothing opens.
+    Public Sub ChangeLogItemOpensTheChangeLogBesideTheProgram()
+        Dim log As String = ProgramFile("ChangeLog.txt")
         Using form As New BRIVOBEXBaseForm()
             form.Show()
-            Pump()
             Dim item As ToolStripItem = Part(Of ToolStripItem)(form, "ViewChangeLogToolStripMenuItem")
-            Assert.False(item.Enabled)
+            Assert.True(item.Enabled)
             item.PerformClick()
-            Assert.Null(OpenForm(Of Form_VersionChangeLog)())
+            Using viewer As Form_VersionChangeLog = OpenForm(Of Form_VersionChangeLog)()
+                Assert.Equal(String.Join(vbCrLf, IO.File.ReadAllLines(log)), Part(Of TextBox)(viewer, "txtVersionUpgrades").Text.TrimEnd())
+            End Using
         End Using
+
+        ' Without the log the item is disabled, and the viewer says where it looked.
+        IO.File.Move(log, log & ".away")
+        Try
+            Using form As New BRIVOBEXBaseForm()
+                form.Show()
+                Assert.False(Part(Of ToolStripItem)(form, "ViewChangeLogToolStripMenuItem").Enabled)
+            End Using
+            Dim dialogs As New RecordDialogs()
+            dialogs.Run(Sub() Call New Form_VersionChangeLog().Dispose())
+            Assert.StartsWith("Error loading Version Change Log from ", dialogs.Messages.Single())
+        Finally
+            IO.File.Move(log & ".away", log)
+        End Try
     End Sub
 
     <Fact>

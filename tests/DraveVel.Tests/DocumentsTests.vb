@@ -114,6 +114,22 @@ Public Class DocumentsTests
     End Sub
 
     <Fact>
+    Public Sub SecondFileOfTheSameNameKeepsItsOwnBytes()
+        LogInAdmin()
+        Dim fk As Integer = New Random().Next(100000, 999999)
+        For Each bytes As Byte() In {New Byte() {1, 2, 3}, New Byte() {4, 5}}
+            Using editor As New Form_WordEditor("CLIENT", fk)
+                editor.Show()
+                Browse(editor, NewTempFile("Offer.docx", bytes))
+                Assert.Equal("Offer", Part(Of TextBox)(editor, "txtSummary").Text)
+                RunHandler(editor, "tsbSave_Click")
+            End Using
+        Next
+        Dim blobs As DataTable = BRIVOBEXBaseClass.GetList2("SELECT [Blob] FROM Documents WHERE FK_SysRef = @FK ORDER BY SysRef", New Object(,) {{"FK", DbType.Int32, fk}})
+        Assert.Equal({New Byte() {1, 2, 3}, New Byte() {4, 5}}, blobs.Rows.Cast(Of DataRow)().Select(Function(r) CType(r(0), Byte())))
+    End Sub
+
+    <Fact>
     Public Sub DocumentWithoutGoodDescriptionIsNotSavedAndALockedOneWaits()
         LogInAdmin()
         Dim fk As Integer = New Random().Next(100000, 999999)

@@ -9,6 +9,24 @@ Imports Xunit
 Friend Module RecordsUi
     Private Const Members As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
 
+    ''' <summary>
+    ''' The program here is the test host (in the SDK): what a program ships beside itself, built
+    ''' into this folder (the Resources icons, ChangeLog.txt), is put beside the test host too.
+    ''' </summary>
+    Sub New()
+        Dim built As String = AppDomain.CurrentDomain.BaseDirectory
+        For Each file As String In IO.Directory.GetFiles(IO.Path.Combine(built, "Resources")).Concat({IO.Path.Combine(built, "ChangeLog.txt")})
+            Dim beside As String = ProgramFile(file.Substring(built.Length).TrimStart("/"c))
+            IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(beside))
+            IO.File.Copy(file, beside, True)
+        Next
+    End Sub
+
+    ''' <summary>A file beside the program.</summary>
+    Public Function ProgramFile(ByVal name As String) As String
+        Return IO.Path.Combine(Application.StartupPath, name)
+    End Function
+
     ''' <summary>The seed user logged in, as LoginForm leaves it.</summary>
     Public Sub LogInAdmin()
         If LoggedUser.CurrentUser.UserName <> "admin" Then

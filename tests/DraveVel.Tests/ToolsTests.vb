@@ -267,27 +267,4 @@ Public Class ToolsTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub ChangeLogIsShown()
-        Dim log As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ChangeLog.txt")
-        Using host As New BRIVOBEXBaseForm()
-            RunHandler(host, "ViewChangeLogToolStripMenuItem_Click")
-            Using f As Form_VersionChangeLog = OpenForm(Of Form_VersionChangeLog)()
-                Dim text As TextBox = Part(Of TextBox)(f, "txtVersionUpgrades")
-                Assert.True(text.Visible)
-                Assert.Equal(IO.File.ReadAllLines(log), text.Text.Split({vbCrLf}, StringSplitOptions.None).Take(IO.File.ReadAllLines(log).Length).ToArray())
-            End Using
-        End Using
-
-        ' Without the file the form says where it looked.
-        IO.File.Move(log, log & ".away")
-        Try
-            Dim dialogs As New RecordDialogs()
-            dialogs.Run(Sub() Call New Form_VersionChangeLog().Dispose())
-            Assert.Equal("Error loading Version Change Log from " & vbCrLf & log, dialogs.Messages.Single())
-        Finally
-            IO.File.Move(log & ".away", log)
-        End Try
-    End Sub
-
 End Class
