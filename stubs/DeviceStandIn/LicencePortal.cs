@@ -26,11 +26,10 @@ namespace DeviceStandIn
                         + "<p><button type=\"submit\" id=\"primary-button-next\">Next</button></p></form>");
                     return;
                 case "/lms/license/issue":
-                    Send(context, "<form method=\"post\" action=\"/lms/license/devices\"><input type=\"hidden\" name=\"accessNumber\" value=\"" + number + "\">"
-                        + "<p>Licence access number: " + number + "</p><p><button type=\"submit\" id=\"primary-button-issue\">Issue licence</button></p></form>");
-                    return;
-                case "/lms/license/devices":
-                    Send(context, DevicesForm(number, false, false));
+                    // Issue shows the devices form in place, with no page to load: it is typed into at once.
+                    Send(context, "<p>Licence access number: " + number + "</p><p><button type=\"button\" id=\"primary-button-issue\" "
+                        + "onclick=\"this.hidden = true; document.getElementById('devices').hidden = false;\">Issue licence</button></p>"
+                        + "<div id=\"devices\" hidden>" + DevicesForm(number, false, false) + "</div>");
                     return;
                 case "/lms/license/validate":
                     // No access number is valid here; an empty request gets the second message too.
