@@ -166,7 +166,7 @@ namespace DeviceStandIn
                     return Http.Page("Login", "<form method=\"post\" action=\"/login\"><div id=\"loginContents\"><div><table><tbody>"
                         + "<tr><th>Department ID:</th><td><input type=\"text\" id=\"deptid\" name=\"deptid\"></td></tr>"
                         + "<tr><th>PIN:</th><td><input type=\"password\" id=\"password\" name=\"password\"></td></tr></tbody></table></div>"
-                        + "<div><p>" + Http.Encode(error) + "</p></div><div><fieldset><input type=\"submit\" value=\"Log In\"></fieldset></div></div></form>");
+                        + "<div><p>" + Http.Encode(error) + "</p></div><div><fieldset><input type=\"submit\" value=\"Log In\"" + PostNow("/login") + "></fieldset></div></div></form>");
                 default:
                     return Http.Page("Login", "<div id=\"maincontainer\"><div><h1>Login</h1></div><div><div>"
                         + (error.Length > 0 ? "<h2><font color=\"red\">" + Http.Encode(error) + "</font></h2>" : "") + "</div></div>"
@@ -213,14 +213,19 @@ namespace DeviceStandIn
                 + "<li><a href=\"/settings/timer\">Timer/Energy Settings</a></li><li><a href=\"/settings\">Network Settings</a></li></ul></li></ul></div>";
         }
 
+        /// <summary>
+        /// A submit button's click that posts its form at once (synchronously), before the form's own
+        /// submission: the device has the values even when a page is opened right after the click.
+        /// </summary>
+        static string PostNow(string action) => " onclick=\"var x = new XMLHttpRequest(); x.open('POST', '" + action + "', false); "
+            + "x.setRequestHeader('Content-Type', 'application/x-www-form-urlencoded'); x.send(new URLSearchParams(new FormData(this.form)).toString());\"";
+
         string DateTimeForm(string message)
         {
             var options = new StringBuilder();
             foreach (string offset in Offsets)
                 options.Append("<option" + ("UTC" + offset == TimeZone ? " selected" : "") + ">UTC" + offset + "</option>");
-            // The entry fields start empty; the device's clock is shown above them. OK stores the
-            // values at once (a synchronous post) before the form's own submission, so that a page
-            // opened right after the click cannot drop them.
+            // The entry fields start empty; the device's clock is shown above them.
             return "<form method=\"post\" action=\"/settings/datetime\"><div id=\"contents\"><div><h2>Date/Time Settings</h2></div>"
                 + "<div><p>Current Date/Time: " + DateTime.ToString("yyyy-MM-dd HH:mm", CultureInfo.InvariantCulture) + " (" + TimeZone + ")</p><p>" + Http.Encode(message) + "</p></div>"
                 + "<div><p>Date (MM/DD/YYYY): <input type=\"text\" id=\"SYS_DATE_m\" name=\"SYS_DATE_m\" size=\"2\"> / <input type=\"text\" id=\"SYS_DATE_d\" name=\"SYS_DATE_d\" size=\"2\"> / "
@@ -228,8 +233,7 @@ namespace DeviceStandIn
                 + "<p>Time: <input type=\"text\" id=\"SYS_TIME_h\" name=\"SYS_TIME_h\" size=\"2\"> : <input type=\"text\" id=\"SYS_TIME_m\" name=\"SYS_TIME_m\" size=\"2\"></p>"
                 + "<p><label><input type=\"checkbox\" id=\"SUMMER_TIME\" name=\"SUMMER_TIME\" value=\"1\"" + (SummerTime ? " checked" : "") + "> Summer Time</label></p>"
                 + "<p>Time Zone: <select id=\"TIME_ZONE\" name=\"TIME_ZONE\">" + options + "</select></p></div>"
-                + "<div><fieldset><input type=\"submit\" value=\"OK\" onclick=\"var x = new XMLHttpRequest(); x.open('POST', '/settings/datetime', false); "
-                + "x.setRequestHeader('Content-Type', 'application/x-www-form-urlencoded'); x.send(new URLSearchParams(new FormData(this.form)).toString());\"> <input type=\"button\" value=\"Cancel\" onclick=\"location.href = '/settings/timer';\"></fieldset></div></div></form>";
+                + "<div><fieldset><input type=\"submit\" value=\"OK\"" + PostNow("/settings/datetime") + "> <input type=\"button\" value=\"Cancel\" onclick=\"location.href = '/settings/timer';\"></fieldset></div></div></form>";
         }
 
         string SetDateTime(Dictionary<string, string> form)
@@ -259,7 +263,7 @@ namespace DeviceStandIn
                 + "<p>Server URL / Tenant: <input type=\"text\" id=\"server\" name=\"server\" size=\"60\" value=\"" + Http.Encode(ServerUrl) + "\" disabled></p>"
                 + "<p>Authentication Key: <input type=\"text\" id=\"authKey\" name=\"authKey\" value=\"" + Http.Encode(AuthKey) + "\" disabled></p>"
                 + "<p>Unit ID: <input type=\"text\" id=\"unitId\" name=\"unitId\" value=\"" + Http.Encode(UnitId) + "\" disabled></p>"
-                + "<p><button type=\"submit\" id=\"btnSave\" style=\"display:none\">Save</button></p></form>"
+                + "<p><button type=\"submit\" id=\"btnSave\" style=\"display:none\"" + PostNow("/ConfigScan2X") + ">Save</button></p></form>"
                 + "<script>var configure = { edit: function () { var f = document.getElementById('scan2xForm'); for (var i = 0; i < f.elements.length; i++) f.elements[i].disabled = false;"
                 + " document.getElementById('btnSave').style.display = ''; } };</script>";
         }
