@@ -15,4 +15,5 @@ stubs/WebServiceStandIn/start.sh
 stubs/ftp/start.sh
 trap 'stubs/DeviceStandIn/stop.sh; stubs/WebServiceStandIn/stop.sh; stubs/ftp/stop.sh' EXIT
 # One test project at a time: they share the display, and the device tests wait on fixed timeouts.
-xvfb-run -a dotnet test Suite.sln -m:1 "$@"
+# -noreset: the display stays up between its clients (a reset refused a test's connection).
+xvfb-run -a -s "-screen 0 1280x1024x24 -noreset" dotnet test Suite.sln -m:1 "$@"

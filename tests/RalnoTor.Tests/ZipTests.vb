@@ -27,8 +27,12 @@ Public Class ZipTests
         Dim work As String = NewFolder()
         File.WriteAllText(Path.Combine(work, "a.txt"), "first")
         BRIVOBEXZip.Zip_Files({Path.Combine(work, "a.txt")}, Path.Combine(work, "locked.zip"), "s3cret")
-        Assert.Throws(Of BadPasswordException)(Sub() BRIVOBEXZip.Unzip(Path.Combine(work, "locked.zip"), Path.Combine(work, "out"), "wrong", True))
-        Assert.Throws(Of BadPasswordException)(Sub() BRIVOBEXZip.Unzip(Path.Combine(work, "locked.zip"), Path.Combine(work, "out"), "", True))
+        ' A wrong password is refused by the entry's check byte or, as PKZIP's encryption lets one
+        ' wrong password in 256 past that byte, by the inflate that follows.
+        For Each wrong As String In {"wrong", ""}
+            Dim refused As Exception = Record.Exception(Sub() BRIVOBEXZip.Unzip(Path.Combine(work, "locked.zip"), Path.Combine(work, "out"), wrong, True))
+            Assert.True(TypeOf refused Is BadPasswordException OrElse TypeOf refused Is Ionic.Zlib.ZlibException, refused?.ToString())
+        Next
 
         Using zip As New ZipFile()
             zip.AddEntry("../escaped.txt", "out of bounds")
