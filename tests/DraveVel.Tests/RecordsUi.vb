@@ -15,11 +15,11 @@ Friend Module RecordsUi
     ''' </summary>
     Sub New()
         Dim built As String = AppDomain.CurrentDomain.BaseDirectory
-        For Each file As String In IO.Directory.GetFiles(IO.Path.Combine(built, "Resources")).Concat({IO.Path.Combine(built, "ChangeLog.txt")})
-            Dim beside As String = ProgramFile(file.Substring(built.Length).TrimStart("/"c))
-            IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(beside))
-            IO.File.Copy(file, beside, True)
+        IO.Directory.CreateDirectory(ProgramFile("Resources"))
+        For Each icon As String In IO.Directory.GetFiles(IO.Path.Combine(built, "Resources"))
+            IO.File.Copy(icon, ProgramFile(IO.Path.Combine("Resources", IO.Path.GetFileName(icon))), True)
         Next
+        IO.File.Copy(IO.Path.Combine(built, "ChangeLog.txt"), ProgramFile("ChangeLog.txt"), True)
     End Sub
 
     ''' <summary>A file beside the program.</summary>
