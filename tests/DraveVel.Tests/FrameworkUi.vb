@@ -99,7 +99,8 @@ End Module
 ''' typed into its name box with nothing selected in its list, since Open with a folder selected
 ''' opens that folder instead; it is typed again each second while the dialog stays. Any other window
 ''' goes to reply. A window still open 5 seconds after its answer (or 30 after it opened) is closed,
-''' and the action fails.
+''' and the action fails. A file dialog is answered or closed only once its thumbnails are stopped
+''' (ThumbnailsStopped).
 ''' </summary>
 Friend Module DialogWatch
     Private watching As Integer
@@ -108,6 +109,8 @@ Friend Module DialogWatch
         Dim top As Form = Nothing, since As Date, typed As Date
         Dim paths As New Dictionary(Of Form, String), seen As New Dictionary(Of Form, Date)
         Dim stuck As New List(Of String)
+        ' Mono's file dialog refuses a typed path while its start folder, the desktop, is missing.
+        IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
         Using timer As New Timer With {.Interval = 100}
             AddHandler timer.Tick,
                 Sub()
@@ -127,6 +130,7 @@ Friend Module DialogWatch
                         End If
                     ElseIf dialog Is Nothing Then
                     ElseIf (Now - since).TotalSeconds > 5 OrElse (Now - seen(dialog)).TotalSeconds > 30 Then
+                        If Not ThumbnailsStopped(dialog) Then Return
                         stuck.Add(dialog.Text)
                         dialog.Close()
                     ElseIf paths(dialog) IsNot Nothing AndAlso (Now - typed).TotalSeconds >= 1 Then
@@ -146,6 +150,7 @@ Friend Module DialogWatch
     End Sub
 
     Private Sub TypeFile(ByVal dialog As Form, ByVal path As String)
+        If Not ThumbnailsStopped(dialog) Then Return
         Dim buttons As List(Of Button) = dialog.Controls.OfType(Of Button)().ToList()
         If path = "" Then
             buttons.First(Function(b) b.Text = "Cancel").PerformClick()
@@ -158,6 +163,26 @@ Friend Module DialogWatch
         dialog.Controls.OfType(Of ComboBox)().Last(Function(c) c.GetType() Is GetType(ComboBox)).Text = path
         buttons.First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
     End Sub
+
+    ''' <summary>
+    ''' Mono's file view makes thumbnails of the images it lists on a thread that holds a lock while
+    ''' it waits for this thread, and closing the dialog takes that lock: a deadlock. The thumbnails
+    ''' are stopped here while the lock is free; False (try again later) while the thread holds it.
+    ''' </summary>
+    Private Function ThumbnailsStopped(ByVal dialog As Form) As Boolean
+        Dim view As ListView = dialog.Controls.OfType(Of ListView)().FirstOrDefault()
+        Const Hidden As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+        Dim maker As Object = view?.GetType().GetField("thumbCreator", Hidden)?.GetValue(view)
+        If maker Is Nothing Then Return True
+        Dim gate As Object = maker.GetType().GetField("lockobject", Hidden).GetValue(maker)
+        If Not Threading.Monitor.TryEnter(gate) Then Return False
+        Try
+            view.GetType().GetMethod("StopThumbnailCreation", Hidden).Invoke(view, Nothing)
+        Finally
+            Threading.Monitor.Exit(gate)
+        End Try
+        Return True
+    End Function
 
     ''' <summary>Runs a handler that should open no modal window: one that opens fails at once.</summary>
     Public Sub Unanswered(ByVal action As Action)
