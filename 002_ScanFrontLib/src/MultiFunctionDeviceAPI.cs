@@ -1222,10 +1222,10 @@ namespace ScanFrontLib
 
                                 TimeSpan delta = time.Subtract(utcOffsetTime);
 
-                                // delta is local time minus UTC, for example 02:00:00. Parsing
-                                // that string gives today at 02:00 with the local offset attached,
-                                // so with the default format the string ends in that offset.
-                                PolandTime = DateTimeOffset.Parse(delta.ToString());
+                                // delta is local time minus UTC, for example 02:00:00 or
+                                // -05:00:00. The local time is given delta as its offset, so with
+                                // the default format the string ends in that offset.
+                                PolandTime = new DateTimeOffset(time.Ticks, delta);
 
                                 // The last 6 characters of the offset string are the offset
                                 // itself. For example "+02:00" becomes "UTC+02:00", which is then
@@ -2141,6 +2141,8 @@ namespace ScanFrontLib
 
                     if (authCurrent != AuthenticationMFPType.None)
                     {
+                        languageForIncorrectHandling = GetAssignedLanguageOnRemoteUI(driver, txtLogger, ip);
+
                         if (!String.IsNullOrEmpty(languageForIncorrectHandling))
                         {
                             AssignLanguageOnRemoteUI(driver, "English", ip, txtLogger);
@@ -2447,8 +2449,8 @@ namespace ScanFrontLib
                             //Double Click Cause got validation window on page 3 which disabled the button to proceed.
                             driver.FindElement(By.Id("primary-button-next")).Click();
 
-                            // If the download step fails it is swallowed. Packaging then still
-                            // runs and zips whatever file is newest in Downloads.
+                            // If the download step fails an error string is returned and no
+                            // packaging runs.
                             try
                             {
                                 Thread.Sleep(8000);
@@ -2458,7 +2460,7 @@ namespace ScanFrontLib
                             }
                             catch (Exception e)
                             {
-
+                                return "Error : Encountered an issue while loading the file. Please try again ";
                             }
 
                             // The argument is passed through to licensePackaging, which locates
