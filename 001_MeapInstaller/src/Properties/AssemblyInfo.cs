@@ -6,5 +6,5 @@ using System.Reflection;
 [assembly: AssemblyVersion("1.0.0.0")]
 [assembly: AssemblyFileVersion("1.0.0.0")]
 
-// Named by DeviceInstaller.4.cs's using directive; the wizard uses no settings or resources.
+// Named by DeviceInstaller.ScanFrontAndNavigation.cs's using directive; the wizard uses no settings or resources.
 namespace MeapInstaller.Properties { }

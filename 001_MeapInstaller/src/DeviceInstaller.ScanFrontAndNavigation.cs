@@ -407,8 +407,8 @@ namespace MeapInstaller
             {
                 lblSfDectectTimeZoneMessage.Visible = true;
                 // The local zone's standard offset, e.g. "GMT+01:00", is matched against
-                // differenceTime. (Mended: it was cut out of the display name, which only Windows
-                // writes as "(UTC+01:00) Amsterdam"; elsewhere, e.g. "CET", Substring threw.)
+                // differenceTime. Only Windows writes the display name as "(UTC+01:00) Amsterdam",
+                // so the offset is not cut out of it.
                 populateTimeZoneList(LocalGmtOffset(localZone), cbTimeZoneListIndiSf);
                 BtnDetectTimeZone.Text = "Reset timezone";
             }
