@@ -1,6 +1,6 @@
 #!/usr/bin/env bash
 # Starts MariaDB (in SQL Server's place) on 127.0.0.1 with sql-mode MSSQL, creates the database
-# afresh and loads the schema files of the parts (004_RalnoTor/sql, then 003_DraveVel/sql).
+# afresh and loads the schema files of the parts (RalnoTor/sql, then DraveVel/sql).
 # Settings: DB_PORT (3307), DB_NAME (brivobex), DB_USER/DB_PASSWORD (brivobex/brivobex), DB_DIR.
 set -euo pipefail
 root=$(cd "$(dirname "$0")/.." && pwd)
@@ -37,7 +37,7 @@ GRANT ALL ON \`$name\`.* TO '$user'@'localhost';
 GRANT SELECT ON mysql.proc TO '$user'@'127.0.0.1';
 SQL
 
-for file in "$root"/004_RalnoTor/sql/*.sql "$root"/003_DraveVel/sql/*.sql; do
+for file in "$root"/RalnoTor/sql/*.sql "$root"/DraveVel/sql/*.sql; do
   [ -f "$file" ] || continue
   "${client[@]}" "$name" <"$file" || { echo "schema file failed: $file" >&2; exit 1; }
 done
