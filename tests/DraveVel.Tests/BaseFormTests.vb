@@ -2,7 +2,7 @@ Imports DraveVel
 Imports RalnoTor
 Imports Xunit
 
-' L12: the base form's control modes, its status-strip tools, the tray and the keys.
+' The base form's control modes, its status-strip tools, the tray and the keys.
 Public Class BaseFormTests
 
     <Fact>
@@ -56,7 +56,7 @@ Public Class BaseFormTests
 
     <Fact>
     Public Sub ErrorLogViewShowsTheNewestErrors()
-        Dim detail As String = "L12 " & Guid.NewGuid().ToString("N")
+        Dim detail As String = "Test error " & Guid.NewGuid().ToString("N")
         Assert.True(New ErrorLogger().ErrorLog(New Exception("shown in the log"), detail, ""))
         Using form As New BRIVOBEXBaseForm()
             form.Show()

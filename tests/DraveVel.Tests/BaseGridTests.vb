@@ -3,7 +3,7 @@ Imports DraveVel
 Imports Infragistics.Win.UltraWinGrid
 Imports Xunit
 
-' L14: the base grid over the Infragistics stand-in: row count, summaries, grouping, expand and
+' The base grid over the Infragistics stand-in: row count, summaries, grouping, expand and
 ' collapse, filtering, the exports, print, moving rows and drop-down cells.
 Public Class BaseGridTests
 

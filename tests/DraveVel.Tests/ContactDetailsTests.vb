@@ -2,7 +2,7 @@ Imports DraveVel
 Imports RalnoTor
 Imports Xunit
 
-' L9: contact details of a record (ctrlContactDetails with frmContactDetails).
+' Contact details of a record (ctrlContactDetails with frmContactDetails).
 Public Class ContactDetailsTests
 
     ''' <summary>Grants or takes the logged user's right to type new contact headings.</summary>

@@ -3,7 +3,7 @@ Imports Infragistics.Win.UltraWinEditors.UltraWinCalc
 Imports Infragistics.Win.UltraWinTabControl
 Imports Xunit
 
-' L18: the entry controls, on a form as a user meets them.
+' The entry controls, on a form as a user meets them.
 Public Class ControlTests
 
     <Fact>

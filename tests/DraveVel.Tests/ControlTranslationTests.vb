@@ -3,13 +3,13 @@ Imports DraveVel
 Imports RalnoTor
 Imports Xunit
 
-' L38: RalnoTor's translation knows DraveVel's controls: a text box keeps what was typed in it and
+' RalnoTor's translation knows DraveVel's controls: a text box keeps what was typed in it and
 ' gets its hint translated.
 Public Class ControlTranslationTests
 
     <Fact>
     Public Sub TextBoxHintIsTranslatedAndItsTextKept()
-        Dim file As String = Path.Combine(Path.GetTempPath(), "L38_" & Guid.NewGuid().ToString("N") & ".xml")
+        Dim file As String = Path.Combine(Path.GetTempPath(), "localisation_" & Guid.NewGuid().ToString("N") & ".xml")
         Dim texts As New DataTable("localisation")
         For Each column In {"Source", "French", "Source_Form"}
             texts.Columns.Add(column, GetType(String))

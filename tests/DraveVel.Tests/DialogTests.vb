@@ -2,7 +2,7 @@ Imports DraveVel
 Imports Infragistics.Win.UltraWinEditors.UltraWinCalc
 Imports Xunit
 
-' L17: the input box, dialog box, message box, calculator and about box.
+' The input box, dialog box, message box, calculator and about box.
 Public Class DialogTests
 
     <Fact>

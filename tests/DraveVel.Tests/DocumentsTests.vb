@@ -2,7 +2,7 @@ Imports DraveVel
 Imports RalnoTor
 Imports Xunit
 
-' L10 and L11: documents of a record (Ctrl_DocumentsList, Form_WordEditor, BRIVOBEXDocumentViewer,
+' Documents of a record (Ctrl_DocumentsList, Form_WordEditor, BRIVOBEXDocumentViewer,
 ' BRIVOBEXDocuments), kept in the database or in a file, each audit row, and e-mailing one.
 Public Class DocumentsTests
 

@@ -1,7 +1,7 @@
 Imports DraveVel
 Imports Xunit
 
-' L16: the grid selector: one row, or several ticked rows, picked from a table.
+' The grid selector: one row, or several ticked rows, picked from a table.
 Public Class GridSelectorTests
 
     <Fact>

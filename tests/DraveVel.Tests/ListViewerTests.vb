@@ -3,12 +3,12 @@ Imports Infragistics.Win.UltraWinGrid
 Imports RalnoTor
 Imports Xunit
 
-' L15: the list viewer searching through a stored procedure (sp_ContactDetail_View), its quick
+' The list viewer searching through a stored procedure (sp_ContactDetail_View), its quick
 ' filter, and the double-click that opens the record's form.
 Public Class ListViewerTests
 
     ''' <summary>The record table of this run's contact details (the specific filter).</summary>
-    Private ReadOnly table As String = "L15_" & Guid.NewGuid().ToString("N").Substring(0, 10).ToUpper()
+    Private ReadOnly table As String = "CONTACTS_" & Guid.NewGuid().ToString("N").Substring(0, 10).ToUpper()
 
     Public Sub New()
         For Each contact In {({"Phone", "2122 3344"}), ({"Mobile phone", "7900 1122"}), ({"E-mail", table.ToLower() & "@localhost"})}

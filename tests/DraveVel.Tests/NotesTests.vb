@@ -1,7 +1,7 @@
 Imports DraveVel
 Imports Xunit
 
-' L7 and L8: notes on a record (ctrlNotes with frmNotes), their history, the search and the text viewer.
+' Notes on a record (ctrlNotes with frmNotes), their history, the search and the text viewer.
 Public Class NotesTests
 
     Private Shared Function NewText(ByVal notes As ctrlNotes, ByVal summary As String, ByVal text As String) As frmNotes

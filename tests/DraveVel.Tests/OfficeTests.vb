@@ -4,7 +4,7 @@ Imports DraveVel
 Imports Xunit
 Imports W = DocumentFormat.OpenXml.Wordprocessing
 
-' L27-L30: Word, Excel, Outlook and OpenOffice Calc automation, on their stand-ins.
+' Word, Excel, Outlook and OpenOffice Calc automation, on their stand-ins.
 Public Class OfficeTests
     Private Shared ReadOnly Work As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "OfficeTests")).FullName
 
@@ -141,7 +141,7 @@ Public Class OfficeTests
     Public Sub MailComposedAndSent()
         Dim attachment As String = Path.Combine(Work, "note.txt")
         System.IO.File.WriteAllText(attachment, "hello")
-        Dim subject As String = "L29 " & Guid.NewGuid().ToString("N")
+        Dim subject As String = "Test mail " & Guid.NewGuid().ToString("N")
         Dim mail As New BRIVOBEXOutlookAutomation
         Dim raised As Boolean = False
         AddHandler mail.Email_Send, Sub(ByRef cancel As Boolean) raised = True
@@ -166,7 +166,7 @@ Public Class OfficeTests
 
     <Fact>
     Public Sub InboxAndPstRead()
-        Dim subject As String = "L29 " & Guid.NewGuid().ToString("N")
+        Dim subject As String = "Test mail " & Guid.NewGuid().ToString("N")
         Dim message As New MimeKit.MimeMessage()
         message.From.Add(New MimeKit.MailboxAddress("Carol", "carol@example.com"))
         message.To.Add(New MimeKit.MailboxAddress("Me", "me@example.com"))

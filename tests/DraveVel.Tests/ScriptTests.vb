@@ -1,7 +1,7 @@
 Imports DraveVel
 Imports Xunit
 
-' L31 and L32: VBScript evaluation through BRIVOBEXActiveXScriptControl; bank account check digits.
+' VBScript evaluation through BRIVOBEXActiveXScriptControl; bank account check digits.
 Public Class ScriptTests
 
     <Fact>

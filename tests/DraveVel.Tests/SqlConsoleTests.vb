@@ -3,7 +3,7 @@ Imports Infragistics.Win.UltraWinGrid
 Imports RalnoTor
 Imports Xunit
 
-' L19: the SQL console (SCLSQLQuery with its BRIVOBEXQueryControl tabs): F5 runs the text and the
+' The SQL console (SCLSQLQuery with its BRIVOBEXQueryControl tabs): F5 runs the text and the
 ' grid shows the rows; UPDATE and INSERT run as commands for the BRIVOBEX user.
 Public Class SqlConsoleTests
 
@@ -25,7 +25,7 @@ Public Class SqlConsoleTests
 
     <Fact>
     Public Sub UpdateAndInsertRunAsCommandsForTheBrivobexUser()
-        Dim table As String = "L19_" & Guid.NewGuid().ToString("N").Substring(0, 10)
+        Dim table As String = "console_" & Guid.NewGuid().ToString("N").Substring(0, 10)
         Dim user As String = LoggedUser.CurrentUser.UserName
         LoggedUser.CurrentUser.UserName = "BRIVOBEX"
         Try

@@ -6,7 +6,7 @@ Imports Microsoft.Reporting.WinForms
 Imports RalnoTor
 Imports Xunit
 
-' L20-L26: the tools (reporting, QR codes, web scraper, games, RTF editor, browser, change log), driven
+' The tools (reporting, QR codes, web scraper, games, RTF editor, browser, change log), driven
 ' as their users drive them. Helpers: RecordsUi (Part, RunHandler, OpenForm) and RecordDialogs.
 Public Class ToolsTests
 
@@ -62,7 +62,7 @@ Public Class ToolsTests
 
         Using f As New QRCodeGenerator()
             f.Show()
-            Part(Of TextBox)(f, "txtQRContent").Text = "https://example.org/L22"
+            Part(Of TextBox)(f, "txtQRContent").Text = "https://example.org/qr"
             Part(Of TextBox)(f, "txtImagePath").Text = logo
             Part(Of Button)(f, "btnGenerate").PerformClick()
             Dim code As Bitmap = Part(Of PictureBox)(f, "PictureBox1").Image
@@ -93,7 +93,7 @@ Public Class ToolsTests
                 f.Show()
                 Part(Of TextBox)(f, "txtURL").Text = url & "page"
                 Part(Of Button)(f, "btnScrape").PerformClick()
-                Assert.Equal("<html><title>L23</title>page</html>", Part(Of TextBox)(f, "txtContent").Text)
+                Assert.Equal("<html><title>Test page</title>page</html>", Part(Of TextBox)(f, "txtContent").Text)
                 Assert.True(Part(Of Button)(f, "btnScrape").Enabled)
             End Using
         End Using
@@ -101,7 +101,7 @@ Public Class ToolsTests
 
     Private Shared Sub ServePage(ByVal result As IAsyncResult)
         Dim context As HttpListenerContext = CType(result.AsyncState, HttpListener).EndGetContext(result)
-        Dim body As Byte() = Text.Encoding.UTF8.GetBytes("<html><title>L23</title>page</html>")
+        Dim body As Byte() = Text.Encoding.UTF8.GetBytes("<html><title>Test page</title>page</html>")
         context.Response.OutputStream.Write(body, 0, body.Length)
         context.Response.Close()
     End Sub

@@ -6,11 +6,11 @@ Imports DraveVel
 Imports RalnoTor
 Imports Xunit
 
-' L1-L6: logging in, one's password, users, roles and rights, the permission tree, rights on forms,
+' Logging in, one's password, users, roles and rights, the permission tree, rights on forms,
 ' the forced log-off and the maintenance lock, against MariaDB.
 Public Class UsersTests
 
-    ' L1: the right password logs in and records the login; the refused paths say why and return Retry.
+    ' The right password logs in and records the login; the refused paths say why and return Retry.
     <Fact>
     Public Sub LoginAcceptsTheRightPasswordOnly()
         Dim known As User = NewUser("secret")
@@ -28,7 +28,7 @@ Public Class UsersTests
         Assert.False(IsDBNull(UserRow(known.SysRef)("LastLoginDate")))
     End Sub
 
-    ' L1: auto-login takes the Windows account's name (after the domain) without a password.
+    ' Auto-login takes the Windows account's name (after the domain) without a password.
     <Fact>
     Public Sub AutoLoginTakesTheAccountName()
         Dim known As User = NewUser("secret")
@@ -51,7 +51,7 @@ Public Class UsersTests
         Assert.False(IsDBNull(UserRow(known.SysRef)("LastLoginDate")))
     End Sub
 
-    ' L1, L6: the maintenance lock file closes the login form when it shows, and stops a login under way.
+    ' The maintenance lock file closes the login form when it shows, and stops a login under way.
     <Fact>
     Public Sub LockFileStopsTheLogin()
         Dim known As User = NewUser("secret")
@@ -92,7 +92,7 @@ Public Class UsersTests
         Assert.False(BRIVOBEXBaseClass.isLocked())
     End Sub
 
-    ' L2: one's own password changes, twice in a session; a wrong, blank or unconfirmed one is refused.
+    ' One's own password changes, twice in a session; a wrong, blank or unconfirmed one is refused.
     <Fact>
     Public Sub PasswordIsChanged()
         Dim known As User = NewUser("old")
@@ -108,10 +108,10 @@ Public Class UsersTests
         Assert.Equal("new2", UserRow(known.SysRef)("PassWord"))
     End Sub
 
-    ' L3: a user is created, edited and deleted from the explorer's Users list.
+    ' A user is created, edited and deleted from the explorer's Users list.
     <Fact>
     Public Sub UsersAreCreatedEditedAndDeleted()
-        Dim name As String = "l3_" & Guid.NewGuid().ToString("N").Substring(0, 10)
+        Dim name As String = "user_" & Guid.NewGuid().ToString("N").Substring(0, 10)
         Using explorer As New UserExplorer(False)
             explorer.Show()
             Dim dialogs As New RecordDialogs()
@@ -143,10 +143,10 @@ Public Class UsersTests
         End Using
     End Sub
 
-    ' L3: a role is created, edited and deleted in the role-centric view; a user is given a role.
+    ' A role is created, edited and deleted in the role-centric view; a user is given a role.
     <Fact>
     Public Sub RolesAreAdministeredAndAssigned()
-        Dim desc As String = "L3 role " & Guid.NewGuid().ToString("N").Substring(0, 10)
+        Dim desc As String = "Test role " & Guid.NewGuid().ToString("N").Substring(0, 10)
         Dim member As User = NewUser("pw")
         Using explorer As New UserExplorer(False)
             explorer.Show()
@@ -185,12 +185,12 @@ Public Class UsersTests
         End Using
     End Sub
 
-    ' L3: a click on a role's Allow cell writes the right at once.
+    ' A click on a role's Allow cell writes the right at once.
     <Fact>
     Public Sub RightIsToggledInTheGrid()
         Dim role As UserRole = NewRole()
-        Dim functionId As String = "L3_" & Guid.NewGuid().ToString("N").Substring(0, 10)
-        Assert.False(role.GetUserRoleRights("Root", functionId, "L3 toggled right"))
+        Dim functionId As String = "right_" & Guid.NewGuid().ToString("N").Substring(0, 10)
+        Assert.False(role.GetUserRoleRights("Root", functionId, "Toggled right"))
         Using explorer As New UserExplorer(False)
             explorer.Show()
             Part(Of ToolStripMenuItem)(explorer, "RoleCentricToolStripMenuItem").PerformClick()
@@ -206,20 +206,20 @@ Public Class UsersTests
         End Using
     End Sub
 
-    ' L4: the permission tree shows the functions under Root, with their sub-functions.
+    ' The permission tree shows the functions under Root, with their sub-functions.
     <Fact>
     Public Sub PermissionTreeShowsTheFunctions()
-        Dim parent As String = "L4_" & Guid.NewGuid().ToString("N").Substring(0, 10)
+        Dim parent As String = "parent_" & Guid.NewGuid().ToString("N").Substring(0, 10)
         Dim role As UserRole = NewRole()
-        role.GetUserRoleRights(parent, "Child", "L4 child")
+        role.GetUserRoleRights(parent, "Child", "Child right")
         Using form As New UserPermissions()
             Dim tree As TreeView = Part(Of TreeView)(form, "TreeView1")
             Dim root As TreeNode = tree.Nodes("Root")
-            Assert.Equal("L4 child", root.Nodes(parent).Nodes("Child").Text)
+            Assert.Equal("Child right", root.Nodes(parent).Nodes("Child").Text)
         End Using
     End Sub
 
-    ' L5: a form's New/Edit buttons follow the rights: an unknown right is registered and denied,
+    ' A form's New/Edit buttons follow the rights: an unknown right is registered and denied,
     ' a granted one allows; per-user rights likewise; SetPermissions enables the items it is given.
     <Fact>
     Public Sub FormButtonsFollowTheRights()
@@ -245,15 +245,15 @@ Public Class UsersTests
             Assert.True(form.Items("Edit").Enabled)
         End Using
 
-        Dim userFunction As String = "L5_" & Guid.NewGuid().ToString("N").Substring(0, 10)
-        Assert.False(BRIVOBEXBaseForm.GetRoleRights("Root", userFunction, "L5 per user", True))
+        Dim userFunction As String = "user_right_" & Guid.NewGuid().ToString("N").Substring(0, 10)
+        Assert.False(BRIVOBEXBaseForm.GetRoleRights("Root", userFunction, "Per-user right", True))
         member.LoadFunctions()
         Dim own As UserFunctions = member.Functions.Single(Function(f) f.FunctionID = userFunction)
         own.UpdateUserRoleFuncMem(own.MembershipSysRef, True)
-        Assert.True(BRIVOBEXBaseForm.GetRoleRights("Root", userFunction, "L5 per user", True))
+        Assert.True(BRIVOBEXBaseForm.GetRoleRights("Root", userFunction, "Per-user right", True))
     End Sub
 
-    ' L6: the forced log-off counts down and closes the application at zero.
+    ' The forced log-off counts down and closes the application at zero.
     <Fact>
     Public Sub ForcedLogOffClosesAtZero()
         Using form As New ForceLogOff()
@@ -284,7 +284,7 @@ Public Class UsersTests
             strip.Items.Add(New ToolStripButton("Edit") With {.Name = "Edit"})
             Controls.Add(strip)
             Items = strip.Items
-            Name = "L5Form_" & Guid.NewGuid().ToString("N").Substring(0, 10)
+            Name = "RightsForm_" & Guid.NewGuid().ToString("N").Substring(0, 10)
         End Sub
 
         Public Sub Activated_()

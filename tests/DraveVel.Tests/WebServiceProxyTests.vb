@@ -2,7 +2,7 @@ Imports System.Web.Services.Protocols
 Imports DraveVel.BRIVOBEX_WS
 Imports Xunit
 
-' L35: the dVWS proxy (BRIVOBEX_WS) against the web service stand-in, at the address of its setting
+' The dVWS proxy (BRIVOBEX_WS) against the web service stand-in, at the address of its setting
 ' DraveVel_BRIVOBEX_WS_dVWS (stubs/WebServiceStandIn/start.sh).
 Public Class WebServiceProxyTests
 
@@ -10,7 +10,7 @@ Public Class WebServiceProxyTests
     Public Sub ProxyRunsQueriesAndProceduresOnTheService()
         Using ws As New dVWS()
             Assert.Equal("Hello World", ws.HelloWorld())
-            Dim role As String = "L35 " & Guid.NewGuid().ToString("N")
+            Dim role As String = "Test role " & Guid.NewGuid().ToString("N")
             Dim insert As SQLParams() = {New SQLParams With {.ParamName = "RoleDescription", .ParamType = "String", .ParamDirection = "Input", .ParamValue = role},
                                          New SQLParams With {.ParamName = "User_SysRef", .ParamType = "Int32", .ParamDirection = "Input", .ParamValue = 1},
                                          New SQLParams With {.ParamName = "SysRef", .ParamType = "Int32", .ParamDirection = "Output"}}

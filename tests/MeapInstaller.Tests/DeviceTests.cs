@@ -21,7 +21,7 @@ namespace MeapInstaller.Tests
     {
         const string Server = "http://127.0.0.1:9009";
 
-        // P4: a CSV of serials goes to the portal, whose refusal is shown.
+        // A CSV of serials goes to the portal, whose refusal is shown.
         [Fact]
         public void LicenceFromCsv_ThePortalsRefusalIsShown()
         {
@@ -35,7 +35,7 @@ namespace MeapInstaller.Tests
             wizard.Close();
         }
 
-        // P5: typed serials go to the portal, whose refusal is shown; no serial and a missing
+        // Typed serials go to the portal, whose refusal is shown; no serial and a missing
         // Scan2x jar are refused before that.
         [Fact]
         public void LicenceFromTypedSerials_ThePortalsRefusalIsShown()
@@ -60,7 +60,7 @@ namespace MeapInstaller.Tests
             wizard.Close();
         }
 
-        // P8: with a licence zip, each device is reached, its login detected and the credentials
+        // With a licence zip, each device is reached, its login detected and the credentials
         // asked for; each device refuses the licence, and the report names both as failed.
         [Fact]
         public void OfflineInstall_EachDeviceRefusesTheLicence()
@@ -83,7 +83,7 @@ namespace MeapInstaller.Tests
             wizard.Close();
         }
 
-        // P9: "Update Server URL Only" sets the server URL on each device and keeps its unit id.
+        // "Update Server URL Only" sets the server URL on each device and keeps its unit id.
         [Fact]
         public void UpdateServerUrlOnly_SetsEachDevice()
         {
@@ -102,7 +102,7 @@ namespace MeapInstaller.Tests
             wizard.Close();
         }
 
-        // P10: the online (distribution) install installs Scan2x, sets the date/time and the server URL.
+        // The online (distribution) install installs Scan2x, sets the date/time and the server URL.
         [Fact]
         public void OnlineInstall_InstallsAndConfiguresEachDevice()
         {
@@ -121,7 +121,7 @@ namespace MeapInstaller.Tests
             wizard.Close();
         }
 
-        // P12: each scanner gets the server URL and the chosen time zone; an unreachable one is
+        // Each scanner gets the server URL and the chosen time zone; an unreachable one is
         // reported in the log and ends the run.
         [Fact]
         public void ScanFrontInstall_SetsEachScannerAndReportsAnUnreachableOne()
@@ -149,7 +149,7 @@ namespace MeapInstaller.Tests
             wizard.Close();
         }
 
-        // P13: the optional settings (browser timeout, NTP server) are applied and the scanner restarted.
+        // The optional settings (browser timeout, NTP server) are applied and the scanner restarted.
         [Fact]
         public void ScanFrontOptionalSettings_AreApplied()
         {

@@ -14,7 +14,7 @@ namespace MeapInstaller.Tests
 {
     public class LicenceAndReportTests
     {
-        // P6: the licence zip picked on the licence page is the one the installation unpacks; the
+        // The licence zip picked on the licence page is the one the installation unpacks; the
         // run against a device that does not answer ends in the report, which names it as failed.
         [Fact]
         public void ChosenLicenceZipIsTheOneTheInstallationReads()
@@ -49,7 +49,7 @@ namespace MeapInstaller.Tests
             wizard.Close();
         }
 
-        // P7: Detect timezone narrows each list to the zones of this computer's offset; a second
+        // Detect timezone narrows each list to the zones of this computer's offset; a second
         // click resets it.
         [Fact]
         public void DetectTimeZoneListsTheZonesOfTheLocalOffset()
@@ -73,7 +73,7 @@ namespace MeapInstaller.Tests
             wizard.Close();
         }
 
-        // P11: the report window shows the lists it is given and copies them; the log is copied and saved.
+        // The report window shows the lists it is given and copies them; the log is copied and saved.
         [Fact]
         public void ReportListsWhatItIsGivenAndCopiesLogsAndAddresses()
         {

@@ -11,7 +11,7 @@ namespace MeapInstaller.Tests
 {
     public class WizardTests
     {
-        // P1: Main opens the wizard with both time-zone lists filled from Data/scanfrontTimeZones.json.
+        // Main opens the wizard with both time-zone lists filled from Data/scanfrontTimeZones.json.
         [Fact]
         public void MainOpensTheWizardWithBothTimeZoneListsFilled()
         {
@@ -37,7 +37,7 @@ namespace MeapInstaller.Tests
             Assert.Equal(sf, mfp);
         }
 
-        // P1: the Local/Cloud choice.
+        // The Local/Cloud choice.
         [Fact]
         public void LocalOrCloudChoiceSetsTheMode()
         {
@@ -51,7 +51,7 @@ namespace MeapInstaller.Tests
             wizard.Close();
         }
 
-        // P2: every page of the MFP path, forward and back, and its help.
+        // Every page of the MFP path, forward and back, and its help.
         [Fact]
         public void MfpPathReachesEveryPageForwardAndBack()
         {
@@ -93,7 +93,7 @@ namespace MeapInstaller.Tests
             Assert.False(Directory.Exists(Path.Combine(Folder, "temp")));
         }
 
-        // P2: every page of the ScanFront path, forward and back.
+        // Every page of the ScanFront path, forward and back.
         [Fact]
         public void ScanFrontPathReachesEveryPageForwardAndBack()
         {
@@ -113,7 +113,7 @@ namespace MeapInstaller.Tests
             wizard.Close();
         }
 
-        // P3: import a CSV, remove a row and submit; the addresses left are the ones the install takes.
+        // Import a CSV, remove a row and submit; the addresses left are the ones the install takes.
         [Fact]
         public void ImportedAndEditedIpListIsTheOneTheInstallTakes()
         {

@@ -2,7 +2,7 @@ Imports System.Configuration
 Imports RalnoTor
 Imports Xunit
 
-' L37: connection strings encrypted in the program's .config (key "ConnectionString"): the data layer
+' Connection strings encrypted in the program's .config (key "ConnectionString"): the data layer
 ' reads an encrypted one, another key can't open it, and EncryptConfigConnectionString encrypts one
 ' in the .config file.
 Public Class ConfigEncryptionTests

@@ -3,12 +3,12 @@ Imports Xunit
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-' L41: the data layer against MariaDB through the Enterprise Library stand-in.
+' The data layer against MariaDB through the Enterprise Library stand-in.
 Public Class DataAccessTests
 
     <Fact>
     Public Sub QueriesAndCommandsReachTheDatabase()
-        Dim role As String = "L41 " & Guid.NewGuid().ToString("N")
+        Dim role As String = "Test role " & Guid.NewGuid().ToString("N")
         Assert.Equal(1, BRIVOBEXBaseClass.DoSQLCmd("INSERT INTO UserRoles (RoleDescription) VALUES ('" & role & "')"))
         Assert.Equal(1, CInt(BRIVOBEXBaseClass.GetSQLSingleValue("SELECT COUNT(*) FROM UserRoles WHERE RoleDescription = '" & role & "'")))
 
@@ -22,7 +22,7 @@ Public Class DataAccessTests
     <Fact>
     Public Sub StoredProcedureGivesItsOutParameter()
         Dim user As New User(False)
-        user.UserName = "l41_" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        user.UserName = "user_" & Guid.NewGuid().ToString("N").Substring(0, 8)
         user.FullName = "Stored Procedure"
         user.Password = "secret"
         Dim newSysRef As Integer = user.Insert()

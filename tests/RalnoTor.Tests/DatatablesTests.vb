@@ -2,7 +2,7 @@ Imports System.IO
 Imports RalnoTor
 Imports Xunit
 
-' L36: the DataTable toolbox: combine, compute, HTML, CSV out and back. Reading through OleDb's text
+' The DataTable toolbox: combine, compute, HTML, CSV out and back. Reading through OleDb's text
 ' driver (comma, tab or fixed-length layout) is the host's: no OleDb provider here, which is reported.
 Public Class DatatablesTests
 
@@ -37,7 +37,7 @@ Public Class DatatablesTests
         Assert.Equal("<table><thead><tr><th>Item</th><th>Note</th><th>Value</th><th>Share</th></tr></thead><tbody><tr><td>kept</td><td></td><td>1.00</td><td>5%</td></tr><tr></tr></tbody></table>",
                      BRIVOBEXDatatables.DataTableToHTMLTableRemoveZero(money))
 
-        Dim csv As String = Path.Combine(Path.GetTempPath(), "L36_" & Guid.NewGuid().ToString("N"), "out.csv")
+        Dim csv As String = Path.Combine(Path.GetTempPath(), "datatables_" & Guid.NewGuid().ToString("N"), "out.csv")
         Assert.True(BRIVOBEXDatatables.WriteCSV(main, csv))
         Dim back As DataTable = BRIVOBEXDatatables.ReadCSV_TextFieldParser(csv, True, ",")
         Assert.Equal("Ben & Co", back.Rows(1)("Name"))
@@ -46,7 +46,7 @@ Public Class DatatablesTests
 
     <Fact>
     Public Sub MissingOleDbProviderIsReported()
-        Dim folder As String = Path.Combine(Path.GetTempPath(), "L36_" & Guid.NewGuid().ToString("N"))
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "datatables_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         File.WriteAllText(Path.Combine(folder, "fixed.txt"), "AB12  Anna" & vbCrLf)
         Dim columns As New List(Of BRIVOBEXBaseClass.FixedLengthColumns) From {

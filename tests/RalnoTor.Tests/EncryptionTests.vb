@@ -1,7 +1,7 @@
 Imports RalnoTor
 Imports Xunit
 
-' L37: a string encrypted with a key comes back with that key, and not with another.
+' A string encrypted with a key comes back with that key, and not with another.
 Public Class EncryptionTests
 
     <Fact>

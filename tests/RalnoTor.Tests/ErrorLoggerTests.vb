@@ -4,12 +4,12 @@ Imports System.Net.Sockets
 Imports RalnoTor
 Imports Xunit
 
-' L13: ErrorLogger writes a row in ErrorLog, and e-mails the error when the settings ask for it.
+' ErrorLogger writes a row in ErrorLog, and e-mails the error when the settings ask for it.
 Public Class ErrorLoggerTests
 
     <Fact>
     Public Sub ErrorIsWrittenToTheLog()
-        Dim detail As String = "L13 " & Guid.NewGuid().ToString("N")
+        Dim detail As String = "Test error " & Guid.NewGuid().ToString("N")
         Assert.True(New ErrorLogger().ErrorLog(New Exception("it broke"), detail, ""))
 
         Dim rows As DataTable = BRIVOBEXBaseClass.GetList2("SELECT * FROM ErrorLog WHERE ErrorDetail = '" & detail & "'")
@@ -31,9 +31,9 @@ Public Class ErrorLoggerTests
                                  "ErrorEMail_Subject=Error", "EMAIL_Host=127.0.0.1", "EMAIL_Port=" & CType(listener.LocalEndpoint, IPEndPoint).Port}
                 LoggedUser.dtSettings.Rows.Add(setting.Split("="c))
             Next
-            Call New ErrorLogger().ErrorLog(New Exception("keep me"), "L13 mail", "")
+            Call New ErrorLogger().ErrorLog(New Exception("keep me"), "Mailed error", "")
             LoggedUser.dtSettings.Rows(0)("StringValue") = "TRUE"
-            Call New ErrorLogger().ErrorLog(New Exception("mail me"), "L13 mail", "")
+            Call New ErrorLogger().ErrorLog(New Exception("mail me"), "Mailed error", "")
 
             Assert.True(server.Wait(10000))
             Assert.Contains("mail me", received.ToString())

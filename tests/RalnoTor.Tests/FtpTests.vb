@@ -3,7 +3,7 @@ Imports System.Net
 Imports RalnoTor
 Imports Xunit
 
-' L34: SCLFTPLib against Debian's vsftpd on loopback (stubs/ftp/start.sh; anonymous logins may write
+' SCLFTPLib against Debian's vsftpd on loopback (stubs/ftp/start.sh; anonymous logins may write
 ' under pub/): folders and files made, listed, fetched and deleted.
 Public Class FtpTests
 
@@ -12,9 +12,9 @@ Public Class FtpTests
 
     <Fact>
     Public Sub FoldersAndFilesGoUpListAndComeBack()
-        Dim folder As String = "/pub/L34_" & Guid.NewGuid().ToString("N")
+        Dim folder As String = "/pub/ftp_test_" & Guid.NewGuid().ToString("N")
         Dim content As Byte() = Text.Encoding.UTF8.GetBytes("line one" & vbCrLf & "line two")
-        Dim local As String = Path.Combine(Path.GetTempPath(), "L34_" & Guid.NewGuid().ToString("N"))
+        Dim local As String = Path.Combine(Path.GetTempPath(), "ftp_test_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(local)
 
         Assert.Contains("257", ftp.CreateDirectory(Server, folder, "anonymous", "guest", False))

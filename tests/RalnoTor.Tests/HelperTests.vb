@@ -2,7 +2,7 @@ Imports System.IO
 Imports RalnoTor
 Imports Xunit
 
-' L40: BRIVOBEXBaseClass helpers: serialisation and clone, strings, dates and working days, files and
+' BRIVOBEXBaseClass helpers: serialisation and clone, strings, dates and working days, files and
 ' hashes, HTML stripping. (MSG to EML: MsgAndIbanTests.)
 Public Class HelperTests
 
@@ -22,7 +22,7 @@ Public Class HelperTests
         copy.Rows.Rows(0)(0) = "changed"
         Assert.Equal("x", original.Rows.Rows(0)(0))
 
-        Dim folder As String = Path.Combine(Path.GetTempPath(), "L40_" & Guid.NewGuid().ToString("N"))
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "helpers_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         BRIVOBEXBaseClass.SerialiseObjectToXML(original, Path.Combine(folder, "s.xml"))
         Dim fromXml As Object = New Sample
@@ -63,7 +63,7 @@ Public Class HelperTests
 
     <Fact>
     Public Sub FilesAreHashedCopiedAndRemoved()
-        Dim folder As String = Path.Combine(Path.GetTempPath(), "L40_" & Guid.NewGuid().ToString("N"))
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "helpers_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Path.Combine(folder, "src", "sub"))
         File.WriteAllText(Path.Combine(folder, "src", "sub", "a.txt"), "abc")
         Assert.Equal("900150983CD24FB0D6963F7D28E17F72", BRIVOBEXBaseClass.GetFileHash(Path.Combine(folder, "src", "sub", "a.txt")))

@@ -3,7 +3,7 @@ Imports MimeKit
 Imports RalnoTor
 Imports Xunit
 
-' L32: IBAN validation. ConvertMSGtoEML: a saved mail item (.msg) written again as .eml.
+' IBAN validation. ConvertMSGtoEML: a saved mail item (.msg) written again as .eml.
 Public Class MsgAndIbanTests
     Private Shared ReadOnly Work As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "MsgAndIbanTests")).FullName
 

@@ -1,7 +1,7 @@
 Imports RalnoTor
 Imports Xunit
 
-' L31: VBScript through BRIVOBEXScriptControl and ExecuteVBScript; C# through SCLNETScripting.
+' VBScript through BRIVOBEXScriptControl and ExecuteVBScript; C# through SCLNETScripting.
 Public Class ScriptTests
 
     <Fact>

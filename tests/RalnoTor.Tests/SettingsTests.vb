@@ -2,7 +2,7 @@ Imports System.IO
 Imports RalnoTor
 Imports Xunit
 
-' L39: the settings file DraveVel_Settings.xml beside the program: defaults written on first read, a
+' The settings file DraveVel_Settings.xml beside the program: defaults written on first read, a
 ' changed value saved and read back, a damaged file replaced by the defaults.
 Public Class SettingsTests
 

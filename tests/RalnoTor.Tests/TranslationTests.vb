@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports RalnoTor
 Imports Xunit
 
-' L38: a form and its controls translated from localisation.xml beside the program; an unknown text is
+' A form and its controls translated from localisation.xml beside the program; an unknown text is
 ' added to the file for the translators; a right-to-left language mirrors the layout.
 Public Class TranslationTests
 

@@ -3,7 +3,7 @@ Imports Newtonsoft.Json.Linq
 Imports RalnoTor
 Imports Xunit
 
-' L35: the generic SOAP client, the REST client and routed queries, against the web service stand-in
+' The generic SOAP client, the REST client and routed queries, against the web service stand-in
 ' (stubs/WebServiceStandIn/start.sh: dVWS on http://127.0.0.1:8095/dVWS.asmx, routing API on /api).
 Public Class WebServiceTests
 
@@ -53,7 +53,7 @@ Public Class WebServiceTests
     <Fact>
     Public Sub RoutedQueriesRunThroughTheApi()
         Dim routing As New RoutingAPISettings With {.WS_UseWebService = True, .WS_WebServiceURL = Api, .WS_Username = "routing", .WS_AuthenticationKey = "routing-key"}
-        Dim role As String = "L35 " & Guid.NewGuid().ToString("N")
+        Dim role As String = "Test role " & Guid.NewGuid().ToString("N")
 
         Assert.Equal(1, BRIVOBEXBaseClass.DoSQLCmd("INSERT INTO UserRoles (RoleDescription) VALUES ('" & role & "')", inRoutingAPISettings:=routing))
         Assert.Equal(1, CInt(BRIVOBEXBaseClass.GetSQLSingleValue("SELECT COUNT(*) FROM UserRoles WHERE RoleDescription = '" & role & "'", inRoutingAPISettings:=routing)))

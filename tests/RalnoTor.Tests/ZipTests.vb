@@ -3,7 +3,7 @@ Imports Ionic.Zip
 Imports RalnoTor
 Imports Xunit
 
-' L33: zip and unzip through BRIVOBEXZip (DotNetZip), with and without a password.
+' Zip and unzip through BRIVOBEXZip (DotNetZip), with and without a password.
 Public Class ZipTests
 
     <Fact>
@@ -43,7 +43,7 @@ Public Class ZipTests
     End Sub
 
     Private Shared Function NewFolder() As String
-        Dim folder As String = Path.Combine(Path.GetTempPath(), "L33_" & Guid.NewGuid().ToString("N"))
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "zip_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         Return folder
     End Function
