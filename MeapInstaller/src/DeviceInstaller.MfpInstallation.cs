@@ -66,7 +66,7 @@ namespace MeapInstaller
                                         Directory.CreateDirectory(extractedfolderlocation);
                                     }
                                 }
-                                subfolderName = Path.GetFileNameWithoutExtension(txtLicenseZipFolderDir.Text).ToString();
+                                subfolderName = Path.GetFileNameWithoutExtension(txtLicenseZipFolderDir.Text);
                                 subfolderLocation = Path.Combine(extractedfolderlocation, subfolderName);
                                 if (Directory.Exists(subfolderLocation))
                                 {
@@ -239,7 +239,7 @@ namespace MeapInstaller
                                     Application.DoEvents();
 
                                     IWebDriver driver = null;
-                                    DialogResult drop = DialogResult.None;
+                                    DialogResult credentialsDialogResult = DialogResult.None;
                                     authentication_method = meap.DetectAuthentication(driver, ip, null, false, AuthenticationMFPType.Unknown);
                                     if (authentication_method != AuthenticationMFPType.NoAuth)
                                     {
@@ -255,9 +255,9 @@ namespace MeapInstaller
                                         authenticationDetail.BringToFront();
                                         if (authentication_method != AuthenticationMFPType.None)
                                         {
-                                            drop = authenticationDetail.ShowDialog();
+                                            credentialsDialogResult = authenticationDetail.ShowDialog();
                                         }
-                                        if (drop == DialogResult.OK && authentication_method != AuthenticationMFPType.None)
+                                        if (credentialsDialogResult == DialogResult.OK && authentication_method != AuthenticationMFPType.None)
                                         {
                                             username = AuthenticationDetail.username;
                                             password = AuthenticationDetail.password;
@@ -292,7 +292,7 @@ namespace MeapInstaller
 
                                         authenicationmethodforthismachine = result_installation.Item1;
 
-                                        if (result_installation.Item2.Any(x => ((string)x).ToLower().Contains("complete") || ((string)x).ToLower().Contains("success")))
+                                        if (result_installation.Item2.Any(x => x.ToLower().Contains("complete") || x.ToLower().Contains("success")))
                                         {
                                             installedIPMachines.Add(ip);
                                             txtLoggingMFP.Invoke(new Action(() =>

@@ -120,15 +120,15 @@ namespace MeapInstaller
                         }
                         listOfIpAddresesDevicesToBeInstalled.Clear();
 
-                        foreach (string skippedMachineIPTempholder in listOfIpAddresesDevicesToBeInstalledTemp)
+                        foreach (string machineIP in listOfIpAddresesDevicesToBeInstalledTemp)
                         {
-                            if (skippedIPMachines.Contains(skippedMachineIPTempholder))
+                            if (skippedIPMachines.Contains(machineIP))
                             {
-                                listOfIpAddresesDevicesToBeInstalled.Add(skippedMachineIPTempholder);
+                                listOfIpAddresesDevicesToBeInstalled.Add(machineIP);
                             }
-                            else if (!installedIPMachines.Contains(skippedMachineIPTempholder))
+                            else if (!installedIPMachines.Contains(machineIP))
                             {
-                                listOfIpAddresesDevicesToBeInstalled.Add(skippedMachineIPTempholder);
+                                listOfIpAddresesDevicesToBeInstalled.Add(machineIP);
                             }
                         }
                         // Skipped entries are cleared here so that only failures from this run are
@@ -784,10 +784,10 @@ namespace MeapInstaller
         {
             // The dialog is modal, so the IP list it edits is complete before the user returns to
             // this form.
-            IPAddressEntyGrid parentForm = new IPAddressEntyGrid(SFIPAddressesToBeInserted);
+            IPAddressEntyGrid ipEntryForm = new IPAddressEntyGrid(SFIPAddressesToBeInserted);
 
-            parentForm.Location = this.Location;
-            parentForm.ShowDialog();
+            ipEntryForm.Location = this.Location;
+            ipEntryForm.ShowDialog();
         }
         private void btnCloudInstallaton_Click(object sender, EventArgs e)
         {

@@ -154,7 +154,7 @@ namespace MeapInstaller
         private async void btnApplySettingsSf_Click(object sender, EventArgs e)
         {
              
-            string strbasicInfo = "Error : ";
+            string errorMessage = "Error : ";
             string QueryString = "";
             if (cbScanFrontIPAddresses.Items.Count > 0)
             {
@@ -162,8 +162,8 @@ namespace MeapInstaller
                 // treated as no selection.
                 if (cbScanFrontIPAddresses.SelectedItem.ToString().Contains("Select"))
                 {
-                    strbasicInfo += "ScanFront has not been selected from the dropdown list.";
-                    MessageBox.Show(strbasicInfo, "Scanfront Settings - Information", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                    errorMessage += "ScanFront has not been selected from the dropdown list.";
+                    MessageBox.Show(errorMessage, "Scanfront Settings - Information", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                     return;
                 }
                 // Validation runs before any query string is built, so NTP "on" with an empty
@@ -289,16 +289,16 @@ namespace MeapInstaller
             {
                 try
                 {
-                    OpenFileDialog OFdilog = new OpenFileDialog();
-                    OFdilog.Filter = "Zip Files|*.zip;*.rar";
-                    OFdilog.Title = "Save a license file";
-                    DialogResult fileDialogResult = OFdilog.ShowDialog();
+                    OpenFileDialog zipFileDialog = new OpenFileDialog();
+                    zipFileDialog.Filter = "Zip Files|*.zip;*.rar";
+                    zipFileDialog.Title = "Save a license file";
+                    DialogResult fileDialogResult = zipFileDialog.ShowDialog();
 
                     if (fileDialogResult == DialogResult.OK)
                     {
-                        if (OFdilog.FileName != "")
+                        if (zipFileDialog.FileName != "")
                         {
-                            txtLicenseZipFolderDir.Text = OFdilog.FileName;
+                            txtLicenseZipFolderDir.Text = zipFileDialog.FileName;
                             txtLicenseZipFolderDir.ReadOnly = true;
                             this.Enabled = true;
                             tabWizardDeployment.SelectedTab = tabMFPSetupIPLicenseInstallationPart1.Tab;
@@ -312,7 +312,7 @@ namespace MeapInstaller
 
                     // FileName is also empty after Cancel, so cancelling shows this message as
                     // well.
-                    if (OFdilog.FileName == "")
+                    if (zipFileDialog.FileName == "")
                     {
                         MessageBox.Show("Zip file is not saved", "Zip File Is Not Saved", MessageBoxButtons.OK, MessageBoxIcon.Error);
                     }

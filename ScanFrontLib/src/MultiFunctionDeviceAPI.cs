@@ -507,20 +507,20 @@ namespace ScanFrontLib
                         SeleniumUtils.GetElementById(driver, "PASSWORD_T", new TimeSpan(0, 0, 3)).SendKeys(password);
 
                         SeleniumUtils.GetElementByName(driver, "LoginButton", new TimeSpan(0, 0, 3)).Click();
-                        String alertTest = String.Empty;
+                        String alertText = String.Empty;
 
                         try
                         {
                             // Any alert after submitting is read as a rejected login. With no
                             // alert, the throw is ignored and the text stays empty.
-                            alertTest = driver.SwitchTo().Alert().Text;
+                            alertText = driver.SwitchTo().Alert().Text;
                         }
                         catch (Exception ex)
                         {
                             //Ignore
                         }
 
-                        if (alertTest.Length > 0)
+                        if (alertText.Length > 0)
                         {
                             authResult = AuthenticationMFPType.None;
                         }
@@ -1208,7 +1208,7 @@ namespace ScanFrontLib
                             xpath_timeHour.SendKeys(utcTime.Hour.ToString());
                             xpath_timeMin.SendKeys(utcTime.Minute.ToString());
 
-                            DateTimeOffset PolandTime;
+                            DateTimeOffset localTimeWithOffset;
 
                             // The summer-time checkbox state, as the device page shows it, decides
                             // which offset source is used: the computed UTC delta when unchecked,
@@ -1216,21 +1216,21 @@ namespace ScanFrontLib
                             if (!xpath_summerTime.Selected)
                             {
                                 //Summer time is not selected, the offset is worked out from the local time.
-                                PolandTime = time.ToUniversalTime();
+                                localTimeWithOffset = time.ToUniversalTime();
 
-                                DateTime utcOffsetTime = PolandTime.DateTime;
+                                DateTime utcOffsetTime = localTimeWithOffset.DateTime;
 
                                 TimeSpan delta = time.Subtract(utcOffsetTime);
 
                                 // delta is local time minus UTC, for example 02:00:00 or
                                 // -05:00:00. The local time is given delta as its offset, so with
                                 // the default format the string ends in that offset.
-                                PolandTime = new DateTimeOffset(time.Ticks, delta);
+                                localTimeWithOffset = new DateTimeOffset(time.Ticks, delta);
 
                                 // The last 6 characters of the offset string are the offset
                                 // itself. For example "+02:00" becomes "UTC+02:00", which is then
                                 // matched against the option texts.
-                                string timezoneOffsetValue = String.Format("UTC{0}", PolandTime.ToString().Substring(PolandTime.ToString().Length - 6));
+                                string timezoneOffsetValue = String.Format("UTC{0}", localTimeWithOffset.ToString().Substring(localTimeWithOffset.ToString().Length - 6));
 
                                 //Loop through all the options.
                                 foreach (IWebElement item in xpath_timeZoneValue.Options)
@@ -1769,10 +1769,10 @@ namespace ScanFrontLib
                                 // Waits up to 30 seconds for the first application checkbox. A
                                 // timeout is logged as a distribution-server problem and rethrown,
                                 // so the outer catch reads the SMS error page.
-                                var wait_app = (new WebDriverWait(driver, new TimeSpan(0, 0, 30))).Until(d => d.FindElement(OpenQA.Selenium.By.Id("nisui_id_cdsInstallConf_appTable_checkBox_install_1")));
+                                var installCheckbox = (new WebDriverWait(driver, new TimeSpan(0, 0, 30))).Until(d => d.FindElement(OpenQA.Selenium.By.Id("nisui_id_cdsInstallConf_appTable_checkBox_install_1")));
 
                                 SeleniumUtils.GetElementByName(driver, "installStart", new TimeSpan(0, 0, 5)).Click();
-                                wait_app.Click();
+                                installCheckbox.Click();
 
                                 txtLogger.Invoke((Action)(() => { txtLogger.AppendText(String.Format("MFP - INFO - Selected Application to Install on MFP.") + Environment.NewLine); }));
                                 Application.DoEvents();
@@ -2098,7 +2098,7 @@ namespace ScanFrontLib
             string mfpSerialNumber = string.Empty;
             string mfpGeneration = string.Empty;
 
-            string languageForIncorrectHandling = string.Empty;
+            string originalLanguage = string.Empty;
 
             if (results.Count == 0)
             {
@@ -2141,9 +2141,9 @@ namespace ScanFrontLib
 
                     if (authCurrent != AuthenticationMFPType.None)
                     {
-                        languageForIncorrectHandling = GetAssignedLanguageOnRemoteUI(driver, txtLogger, ip);
+                        originalLanguage = GetAssignedLanguageOnRemoteUI(driver, txtLogger, ip);
 
-                        if (!String.IsNullOrEmpty(languageForIncorrectHandling))
+                        if (!String.IsNullOrEmpty(originalLanguage))
                         {
                             AssignLanguageOnRemoteUI(driver, "English", ip, txtLogger);
                         }
@@ -2288,9 +2288,9 @@ namespace ScanFrontLib
                 {
                     try
                     {
-                        if (!String.IsNullOrEmpty(languageForIncorrectHandling))
+                        if (!String.IsNullOrEmpty(originalLanguage))
                         {
-                            AssignLanguageOnRemoteUI(driver, languageForIncorrectHandling, ip, txtLogger);
+                            AssignLanguageOnRemoteUI(driver, originalLanguage, ip, txtLogger);
                         }
 
                         txtLogger.Invoke((Action)(() => { txtLogger.AppendText(String.Format("MFP - INFO - Closing web sessions") + Environment.NewLine); }));
@@ -2377,8 +2377,8 @@ namespace ScanFrontLib
                             // Serial fields are named serial-0, serial-1, and so on, in list
                             // order. An eleventh field is never needed because the count is capped
                             // at 10 above.
-                            string inputNAme = string.Format("input[name='serial-{0}']", counter);
-                            driver.FindElement(By.CssSelector(inputNAme)).SendKeys(device);
+                            string serialFieldSelector = string.Format("input[name='serial-{0}']", counter);
+                            driver.FindElement(By.CssSelector(serialFieldSelector)).SendKeys(device);
                             counter++;
                         }
 
@@ -2438,8 +2438,8 @@ namespace ScanFrontLib
                             // the same serial-N fields.
                             foreach (string device in listOfLicenses)
                             {
-                                string inputNAme = string.Format("input[name='serial-{0}']", counter);
-                                driver.FindElement(By.CssSelector(inputNAme)).SendKeys(device);
+                                string serialFieldSelector = string.Format("input[name='serial-{0}']", counter);
+                                driver.FindElement(By.CssSelector(serialFieldSelector)).SendKeys(device);
                                 counter++;
                             }
 
@@ -2574,7 +2574,7 @@ namespace ScanFrontLib
         /// </summary>
         public static string GenerateRandomString(int lengthToGenerate = 8, string legalCharacters = "ABCDEFGHIJKLMNOPQRSTUVWXYZ1234567890")
         {
-            string addLicenseNameOnToFile = "";
+            string randomString = "";
 
 
 
@@ -2582,10 +2582,10 @@ namespace ScanFrontLib
 
             for (int i = 1; i <= lengthToGenerate; i++)
             {
-                addLicenseNameOnToFile += legalCharacters[random.Next(0, legalCharacters.Length)];
+                randomString += legalCharacters[random.Next(0, legalCharacters.Length)];
             }
 
-            return addLicenseNameOnToFile;
+            return randomString;
         }
     }
 }

@@ -347,8 +347,8 @@ namespace ScanFrontLib
         {
             try
             {
-                JObject compornents = JObject.Parse(System.IO.File.ReadAllText(System.IO.Path.Combine(Environment.CurrentDirectory, "Data", "scanfrontTimeZones.json")));
-                foreach (JToken zone in compornents["countries"])
+                JObject timeZoneData = JObject.Parse(System.IO.File.ReadAllText(System.IO.Path.Combine(Environment.CurrentDirectory, "Data", "scanfrontTimeZones.json")));
+                foreach (JToken zone in timeZoneData["countries"])
                     if ((string)zone["timezone"] == timezone)
                         return timezone.Replace("Standard ", "").Replace(" (", "(");
                 return string.Empty;
