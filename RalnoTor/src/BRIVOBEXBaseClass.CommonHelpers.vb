@@ -22,7 +22,7 @@ Partial Public Class BRIVOBEXBaseClass
         Dim TheConnectionString As String = ""
 
         If inConnectionString = "" Then
-            TheConnectionString = ConfigurationManager.ConnectionStrings("BRIVOBEXDefaultDB").ConnectionString 'encrypted ConnectionString
+            TheConnectionString = ConfigurationManager.ConnectionStrings(BRIVOBEXDefaultDB.Value).ConnectionString 'encrypted ConnectionString
             Dim BRIVOBEXEncryption As New BRIVOBEXStringEncryption(inCryptKey)
             ' The decrypted text replaces the stored value only when decryption gives
             ' something back. Otherwise the configured string is used as it is.

@@ -247,8 +247,8 @@ Partial Public Class BRIVOBEXBaseClass
 
             ' A fresh GUID on each pass means only a claim written in this pass can match
             ' below.
-            Dim staticGUID As String = Guid.NewGuid.ToString
-            Dim waitingOnAccessString As String = Now.ToString & "|" & staticGUID
+            Dim claimGUID As String = Guid.NewGuid.ToString
+            Dim waitingOnAccessString As String = Now.ToString & "|" & claimGUID
 
             Try
                 If lockstring = "" Then
@@ -270,7 +270,7 @@ Partial Public Class BRIVOBEXBaseClass
             End Try
 
             If lockstring = waitingOnAccessString Then
-                outGUID = staticGUID
+                outGUID = claimGUID
                 okToRead = True
             End If
             If okToRead = False AndAlso inTimeOutSeconds > 0 Then

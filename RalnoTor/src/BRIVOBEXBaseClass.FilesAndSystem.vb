@@ -456,27 +456,27 @@ Partial Public Class BRIVOBEXBaseClass
         ' This array holds 11 bytes, indexes 0 to 10. inFileBytes must have at least 11 elements
         ' or the copy throws. With neither a path nor bytes, the header stays all zeros and the
         ' result is False.
-        Dim fileTypes(10) As Byte
+        Dim header(10) As Byte
         If inFilePath.Length > 0 Then
             ' FileShare.None makes the open fail with an IOException if another process has the
             ' file open. A file shorter than 11 bytes leaves the rest of the header as zeros.
             Using reader As System.IO.FileStream = New System.IO.FileStream(inFilePath, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.None)
-                reader.Read(fileTypes, 0, fileTypes.Length)
+                reader.Read(header, 0, header.Length)
 
             End Using
         ElseIf inFileBytes IsNot Nothing Then
-            For i As Integer = 0 To fileTypes.Length - 1
-                fileTypes(i) = inFileBytes(i)
+            For i As Integer = 0 To header.Length - 1
+                header(i) = inFileBytes(i)
             Next
         End If
 
         If inFileType = FileType.JPEG Then
             ' AndAlso binds tighter than OrElse, so each group is a separate accepted header. Any
             ' one match returns True.
-            If fileTypes(0) = &HFF AndAlso fileTypes(1) = &HD8 AndAlso fileTypes(2) = &HFF AndAlso (fileTypes(3) = &HE0 OrElse fileTypes(3) = &HE1 OrElse fileTypes(3) = &HDB) _
-                OrElse (fileTypes(0) = &H4A AndAlso fileTypes(1) = &H46) _
-                OrElse (fileTypes(0) = &H49 AndAlso fileTypes(1) = &H46 AndAlso fileTypes(2) = &H0 AndAlso fileTypes(3) = &H1) _
-                OrElse fileTypes(0) = &H45 AndAlso fileTypes(1) = &H78 OrElse fileTypes(0) = &H69 AndAlso fileTypes(1) = &H66 AndAlso fileTypes(2) = &H0 AndAlso fileTypes(3) = &H0 Then
+            If header(0) = &HFF AndAlso header(1) = &HD8 AndAlso header(2) = &HFF AndAlso (header(3) = &HE0 OrElse header(3) = &HE1 OrElse header(3) = &HDB) _
+                OrElse (header(0) = &H4A AndAlso header(1) = &H46) _
+                OrElse (header(0) = &H49 AndAlso header(1) = &H46 AndAlso header(2) = &H0 AndAlso header(3) = &H1) _
+                OrElse header(0) = &H45 AndAlso header(1) = &H78 OrElse header(0) = &H69 AndAlso header(1) = &H66 AndAlso header(2) = &H0 AndAlso header(3) = &H0 Then
 
                 returnBoolean = True
                 Return returnBoolean
@@ -484,21 +484,21 @@ Partial Public Class BRIVOBEXBaseClass
         End If
 
         'percent PDF
-        If inFileType = FileType.PDF AndAlso fileTypes(0) = &H25 AndAlso fileTypes(1) = &H50 AndAlso fileTypes(2) = &H44 AndAlso fileTypes(3) = &H46 Then
+        If inFileType = FileType.PDF AndAlso header(0) = &H25 AndAlso header(1) = &H50 AndAlso header(2) = &H44 AndAlso header(3) = &H46 Then
             returnBoolean = True
         ElseIf inFileType = FileType.TIFF Then
             'Little-endian or big-endian
-            If fileTypes(0) = &H49 AndAlso fileTypes(1) = &H49 AndAlso fileTypes(2) = &H2A AndAlso fileTypes(3) = &H0 _
-       OrElse fileTypes(0) = &H4D AndAlso fileTypes(1) = &H4D AndAlso fileTypes(2) = &H0 AndAlso fileTypes(3) = &H2A Then
+            If header(0) = &H49 AndAlso header(1) = &H49 AndAlso header(2) = &H2A AndAlso header(3) = &H0 _
+       OrElse header(0) = &H4D AndAlso header(1) = &H4D AndAlso header(2) = &H0 AndAlso header(3) = &H2A Then
                 returnBoolean = True
                 Return returnBoolean
             End If
 
-        ElseIf inFileType = FileType.BMP AndAlso fileTypes(0) = &H42 AndAlso fileTypes(1) = &H4D Then
+        ElseIf inFileType = FileType.BMP AndAlso header(0) = &H42 AndAlso header(1) = &H4D Then
             returnBoolean = True
-        ElseIf inFileType = FileType.GIF AndAlso fileTypes(0) = &H47 AndAlso fileTypes(1) = &H49 AndAlso fileTypes(2) = &H46 AndAlso fileTypes(3) = &H38 Then
+        ElseIf inFileType = FileType.GIF AndAlso header(0) = &H47 AndAlso header(1) = &H49 AndAlso header(2) = &H46 AndAlso header(3) = &H38 Then
             returnBoolean = True
-        ElseIf inFileType = FileType.PNG AndAlso fileTypes(0) = &H89 AndAlso fileTypes(1) = &H50 AndAlso fileTypes(2) = &H4E AndAlso fileTypes(3) = &H47 Then
+        ElseIf inFileType = FileType.PNG AndAlso header(0) = &H89 AndAlso header(1) = &H50 AndAlso header(2) = &H4E AndAlso header(3) = &H47 Then
             returnBoolean = True
         Else
             returnBoolean = False
@@ -537,7 +537,7 @@ Partial Public Class BRIVOBEXBaseClass
         Try
             ' Bit 1 is the ReadOnly attribute. A missing file makes GetAttributes throw, which is
             ' caught, so it also returns True.
-            If (File.GetAttributes(inFile) And 1) <> 1 Then
+            If (File.GetAttributes(inFile) And FileAttributes.ReadOnly) <> FileAttributes.ReadOnly Then
                 ' FileShare.None fails while any other handle is open, and that is reported as
                 ' True. An empty file reads -1 without error and gives False.
                 Using nonReadable As New FileStream(inFile, FileMode.OpenOrCreate, FileAccess.Read, FileShare.None)

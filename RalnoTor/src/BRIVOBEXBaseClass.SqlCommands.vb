@@ -73,21 +73,21 @@ Partial Public Class BRIVOBEXBaseClass
     Public Shared Function GetSQLSingleValue(ByVal strQUERY As String, Optional ByRef inTransaction As DbTransaction = Nothing, Optional ByVal inDBConnectionName As String = Nothing, Optional ByVal inHandleErrorsOutside As Boolean = False, Optional ByVal inCommandTimeout As Integer = 60, Optional ByVal inConnectionString As String = "", Optional ByVal inProvider As String = "SQL", Optional ByVal inRoutingAPISettings As RoutingAPISettings = Nothing, Optional ByVal inCryptKey As String = "ConnectionString") As Object
         ' On a logged failure without a transaction, this bare New Object is returned as is.
         ' Callers can tell it apart from Nothing (no row) and DBNull (a null value).
-        Dim strTMP As Object = New [Object]()
+        Dim scalarValue As Object = New [Object]()
         Try
             Dim newDB As Database
             Dim ds As New DataSet
 
             If ((Not inRoutingAPISettings Is Nothing) AndAlso inRoutingAPISettings.WS_UseWebService) Then
                 Try
-                    ds = RESTAPIClient.ConsumeRoutingAPI(inRoutingAPISettings, "GenericQueryInLine", strQUERY, Nothing, inDBConnectionName, strTMP, Nothing, Nothing, "")
+                    ds = RESTAPIClient.ConsumeRoutingAPI(inRoutingAPISettings, "GenericQueryInLine", strQUERY, Nothing, inDBConnectionName, scalarValue, Nothing, Nothing, "")
                 Catch ex As Exception
                 End Try
                 ' Routing failures are swallowed by the inner Try, so the caller gets Nothing with
                 ' no log entry. It never gets the New Object sentinel from this path.
-                strTMP = Nothing
+                scalarValue = Nothing
                 If Not ds Is Nothing AndAlso ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
-                    strTMP = ds.Tables(0).Rows(0)(0)
+                    scalarValue = ds.Tables(0).Rows(0)(0)
                 End If
             Else
 
@@ -118,9 +118,9 @@ Partial Public Class BRIVOBEXBaseClass
                 dbC.CommandTimeout = inCommandTimeout
 
                 If inTransaction Is Nothing Then
-                    strTMP = SCLdbExecuteScalar(SCLdbQueryType.ExecuteScalar, newDB, dbC)
+                    scalarValue = SCLdbExecuteScalar(SCLdbQueryType.ExecuteScalar, newDB, dbC)
                 Else
-                    strTMP = newDB.ExecuteScalar(dbC, inTransaction)
+                    scalarValue = newDB.ExecuteScalar(dbC, inTransaction)
                 End If
             End If
         Catch ex As Exception
@@ -137,7 +137,7 @@ Partial Public Class BRIVOBEXBaseClass
             End If
         End Try
 
-        Return strTMP
+        Return scalarValue
 
     End Function
 
@@ -145,19 +145,19 @@ Partial Public Class BRIVOBEXBaseClass
     Public Shared Function GetSQLSingleValue(ByVal strCommand As String, ByVal inParams As [Object](,), Optional inDbConnectionName As String = Nothing, Optional ByRef inTransaction As DbTransaction = Nothing, Optional ByVal inCommandTimeout As Integer = 60, Optional ByVal inHandleErrorsOutside As Boolean = False, Optional ByVal inRoutingAPISettings As RoutingAPISettings = Nothing, Optional ByVal inCryptKey As String = "ConnectionString") As Object
         ' On a logged failure without a transaction, this bare New Object is returned. It is
         ' distinct from Nothing and DBNull.
-        Dim strTMP As Object = New [Object]()
+        Dim scalarValue As Object = New [Object]()
         Try
             If ((Not inRoutingAPISettings Is Nothing) AndAlso inRoutingAPISettings.WS_UseWebService) Then
                 Dim ds As New DataSet
                 Try
-                    ds = RESTAPIClient.ConsumeRoutingAPI(inRoutingAPISettings, "GenericQueryInLine", strCommand, inParams, inDbConnectionName, strTMP, Nothing, Nothing, "")
+                    ds = RESTAPIClient.ConsumeRoutingAPI(inRoutingAPISettings, "GenericQueryInLine", strCommand, inParams, inDbConnectionName, scalarValue, Nothing, Nothing, "")
                 Catch ex As Exception
                 End Try
                 ' Routing failures are swallowed by the inner Try, so the caller gets Nothing with
                 ' no log entry.
-                strTMP = Nothing
+                scalarValue = Nothing
                 If Not ds Is Nothing AndAlso ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
-                    strTMP = ds.Tables(0).Rows(0)(0)
+                    scalarValue = ds.Tables(0).Rows(0)(0)
                 End If
             Else
 
@@ -175,9 +175,9 @@ Partial Public Class BRIVOBEXBaseClass
                 End If
 
                 If inTransaction Is Nothing Then
-                    strTMP = SCLdbExecuteScalar(SCLdbQueryType.ExecuteScalar, newDB, dbC)
+                    scalarValue = SCLdbExecuteScalar(SCLdbQueryType.ExecuteScalar, newDB, dbC)
                 Else
-                    strTMP = newDB.ExecuteScalar(dbC, inTransaction)
+                    scalarValue = newDB.ExecuteScalar(dbC, inTransaction)
                 End If
             End If
         Catch ex As Exception
@@ -192,7 +192,7 @@ Partial Public Class BRIVOBEXBaseClass
             End If
         End Try
 
-        Return strTMP
+        Return scalarValue
 
     End Function
 
@@ -522,7 +522,7 @@ Partial Public Class BRIVOBEXBaseClass
     Public Shared Function GetSQLSingleValue_MDF(ByVal strQUERY As String, ByVal inFilePath As String, Optional ByRef inTransaction As DbTransaction = Nothing, Optional ByVal inHandleErrorsOutside As Boolean = False, Optional ByVal inCommandTimeout As Integer = 60) As Object
         ' On a logged failure without a transaction, this bare New Object is returned. It is
         ' distinct from Nothing and DBNull.
-        Dim strTMP As Object = New [Object]()
+        Dim scalarValue As Object = New [Object]()
         Try
             ' Same LocalDB v11.0 attach string as GetList_MDF. inFilePath must not contain a
             ' semicolon.
@@ -532,9 +532,9 @@ Partial Public Class BRIVOBEXBaseClass
             dbC.CommandTimeout = inCommandTimeout
 
             If inTransaction Is Nothing Then
-                strTMP = SCLdbExecuteScalar(SCLdbQueryType.ExecuteScalar, newDB, dbC)
+                scalarValue = SCLdbExecuteScalar(SCLdbQueryType.ExecuteScalar, newDB, dbC)
             Else
-                strTMP = newDB.ExecuteScalar(dbC, inTransaction)
+                scalarValue = newDB.ExecuteScalar(dbC, inTransaction)
             End If
         Catch ex As Exception
             If inHandleErrorsOutside Then
@@ -548,7 +548,7 @@ Partial Public Class BRIVOBEXBaseClass
             End If
         End Try
 
-        Return strTMP
+        Return scalarValue
 
     End Function
 

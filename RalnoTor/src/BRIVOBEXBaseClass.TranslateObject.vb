@@ -85,11 +85,10 @@ Partial Public Class BRIVOBEXBaseClass
                     ' outer Try swallows that, so the right-to-left section below still runs.
                     ' Texts of one character or less are never looked up.
                     If inObj.Text.ToString.Trim.Length > 1 Then
-                        ' Despite its name, True in this flag means the text is left as it is;
-                        ' every check below that sets it excludes the control from lookup.
-                        Dim Translate As Boolean = False
+                        ' Every check below that sets this flag excludes the control from lookup.
+                        Dim skipTranslation As Boolean = False
                         Try
-                            Translate = inObj.Tag = "DONOTTRANSLATE"
+                            skipTranslation = inObj.Tag = "DONOTTRANSLATE"
                         Catch ex As Exception
 
                         End Try
@@ -97,42 +96,42 @@ Partial Public Class BRIVOBEXBaseClass
                             ' The Text of these boxes is not looked up; only their hint is
                             ' handled further down.
                             If ObjectTypeName = "DRAVEVEL.BRIVOBEXTEXTBOX" Then
-                                Translate = True
+                                skipTranslation = True
                             End If
                         Catch ex As Exception
 
                         End Try
                         Try
                             If ObjectTypeName = "DRAVEVEL.BRIVOBEXINTELLISENSEBOX" Then
-                                Translate = True
+                                skipTranslation = True
                             End If
                         Catch ex As Exception
 
                         End Try
 
-                        If Not Translate Then
+                        If Not skipTranslation Then
                             Try
                                 ' Texts starting with "*" are never looked up.
-                                Translate = inObj.text.ToString.Trim.StartsWith("*")
+                                skipTranslation = inObj.text.ToString.Trim.StartsWith("*")
                             Catch ex As Exception
 
                             End Try
                         End If
                         ' trap numeric only values
-                        If Not Translate Then
+                        If Not skipTranslation Then
                             Try
                                 Dim myDecimalValue As Decimal = 0
                                 ' Numeric texts such as "12.50" or "-3" are skipped. Parsing
                                 ' follows the current culture.
                                 If Decimal.TryParse(inObj.text.ToString.Trim, myDecimalValue) Then
-                                    Translate = True
+                                    skipTranslation = True
                                 End If
                             Catch ex As Exception
 
                             End Try
                         End If
 
-                        If Not Translate Then
+                        If Not skipTranslation Then
                             dr = inDtTexts.Select("Trim(Source)='" & inObj.Text.ToString.Trim.Replace("'", "''").Replace("&&", "&") & "'")
                             If dr.Length > 0 Then
                                 If dr(0).Item(inLanguage).trim <> "" Then
@@ -232,13 +231,13 @@ Partial Public Class BRIVOBEXBaseClass
                 ' Hints are handled in their own Try, so a failure in the text lookup above
                 ' does not stop them.
                 If ObjectTypeName = "DRAVEVEL.BRIVOBEXTEXTBOX" Or ObjectTypeName = "DRAVEVEL.BRIVOBEXINTELLISENSEBOX" Then
-                    Dim Translate As Boolean = False
+                    Dim skipTranslation As Boolean = False
                     Try
-                        Translate = inObj.Tag = "DONOTTRANSLATE"
+                        skipTranslation = inObj.Tag = "DONOTTRANSLATE"
                     Catch ex As Exception
 
                     End Try
-                    If Not Translate Then
+                    If Not skipTranslation Then
                         ' special handling for textboxes and hints
                         If inObj.HintDetails.HintText.Trim <> "" Then
                             dr = inDtTexts.Select("Trim(Source)='" & inObj.HintDetails.HintText.Trim.Replace("'", "''").Replace("&&", "&") & "'")

@@ -630,13 +630,13 @@ Public Class BRIVOBEXDatatables
                 rSet = conn.GetSchema("Tables")
 
 
-                Dim CPF_IMAR_List As New List(Of String)
+                Dim sheetNames As New List(Of String)
                 If rSet.Rows.Count > 0 Then
                     ' The first entry of the provider's table list is read. Excel sheet names
                     ' there carry a trailing $, e.g. Sheet1$.
                     SheetName = rSet.Rows(0)("TABLE_NAME").ToString
                     For Each r As DataRow In rSet.Rows
-                        CPF_IMAR_List.Add(r("TABLE_NAME"))
+                        sheetNames.Add(r("TABLE_NAME"))
                     Next
                 End If
 
@@ -657,9 +657,9 @@ Public Class BRIVOBEXDatatables
                     cmd1.CommandType = CommandType.Text
 
                     'this just allows processing if the command contains one of the relevant tables
-                    'for another process there may be a set of table names in an enum, which can be substituted for CPF_IMAR_List
+                    'for another process there may be a set of table names in an enum, which can be substituted for sheetNames
                     Dim goodCommand As Boolean = False
-                    For Each sheetNam As String In CPF_IMAR_List
+                    For Each sheetNam As String In sheetNames
                         ' The command runs only when its text contains one of the listed table
                         ' names as a substring; otherwise an empty table is returned. The default
                         ' query always passes.

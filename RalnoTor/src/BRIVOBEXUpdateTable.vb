@@ -15,11 +15,11 @@ Public Class BRIVOBEXUpdateTable
     ''' </summary>
     Public Shared Function UpdateTable2(Path As String, Optional HistoryPath As String = Nothing, Optional inUseOracle As Boolean = False, Optional DoBackUp As Boolean = False) As Boolean?
         Try
-            Dim UseDefaultHistoy As Boolean = False
+            Dim hasHistoryScript As Boolean = False
             ' A VB string comparison treats Nothing as "", so this is False for both Nothing and
             ' an empty path.
             If HistoryPath <> Nothing Then
-                UseDefaultHistoy = True
+                hasHistoryScript = True
             End If
             Dim sql As String = IO.File.ReadAllText(Path).Replace("GO", "")
             ' Turning ALTER into CREATE lets the script rebuild the table after it is dropped. The
@@ -35,7 +35,7 @@ Public Class BRIVOBEXUpdateTable
             Dim OldTable = TableName
             ' With no history script, the history table is the table name plus "_History", e.g.
             ' Orders gives Orders_History.
-            Dim OldHTable As String = IIf(UseDefaultHistoy, HistoryTableName, TableName & "_History")
+            Dim OldHTable As String = IIf(hasHistoryScript, HistoryTableName, TableName & "_History")
             Dim OldDT As New DataTable()
             Dim OldHDT As New DataTable()
             Dim TableNameB = OldTable & "_BACKUP"
@@ -70,7 +70,7 @@ Public Class BRIVOBEXUpdateTable
                 End If
                 If historyExists Then
                     Dim SQLh2 As String = ""
-                    If IO.File.Exists("HistoryTemplate.sql") And UseDefaultHistoy = False Then
+                    If IO.File.Exists("HistoryTemplate.sql") And hasHistoryScript = False Then
                         Dim Fields = ExtractFieldNames(sql, OldTable, SQLa)
                         ' Removing this exact text turns an "IDENTITY(1,1) Not Null" column into a
                         ' plain nullable one in the history table.
@@ -84,7 +84,7 @@ Public Class BRIVOBEXUpdateTable
                     BRIVOBEXBaseClass.DoSQLCmdWithConnectionString(SQLh2, COn, Nothing, False, 60, "SQL", Nothing)
                     BulkDataInsert(OldHDT, COn)
                 Else
-                    If UseDefaultHistoy = True And historyExists = False Then
+                    If hasHistoryScript = True And historyExists = False Then
                         BRIVOBEXBaseClass.DoSQLCmdWithConnectionString(sqlh, COn, Nothing, False, 60, "SQL", Nothing)
                     End If
                 End If

@@ -308,13 +308,13 @@ Public Class SCLFTPLib
             Dim response As FtpWebResponse = DirectCast(request.GetResponse(), FtpWebResponse)
 
             Dim responseStream As IO.Stream = response.GetResponseStream()
-            Dim threadReader As New IO.StreamReader(responseStream)
+            Dim responseReader As New IO.StreamReader(responseStream)
 
             'Read the FTP Status
             Using responseStream
                 ' The return value is built before the Using disposes the stream, so reading
                 ' inside the block is valid.
-                Return (threadReader.ReadToEnd & "Status Description = " & response.StatusDescription)
+                Return (responseReader.ReadToEnd & "Status Description = " & response.StatusDescription)
             End Using
 
         Catch ex As Exception
@@ -360,11 +360,11 @@ Public Class SCLFTPLib
             Dim response As FtpWebResponse = DirectCast(request.GetResponse(), FtpWebResponse)
 
             Dim responseStream As IO.Stream = response.GetResponseStream()
-            Dim threadReader As New IO.StreamReader(responseStream)
+            Dim responseReader As New IO.StreamReader(responseStream)
 
             'Read the FTP Status
             Using responseStream
-                Return (threadReader.ReadToEnd & "Status Description = " & response.StatusDescription)
+                Return (responseReader.ReadToEnd & "Status Description = " & response.StatusDescription)
             End Using
 
         Catch ex As Exception
@@ -405,10 +405,10 @@ Public Class SCLFTPLib
             Dim response As FtpWebResponse = DirectCast(request.GetResponse(), FtpWebResponse)
 
             Dim responseStream As IO.Stream = response.GetResponseStream()
-            Dim threadReader As New IO.StreamReader(responseStream)
+            Dim responseReader As New IO.StreamReader(responseStream)
 
             Using responseStream
-                Return (threadReader.ReadToEnd & "Status Description = " & response.StatusDescription)
+                Return (responseReader.ReadToEnd & "Status Description = " & response.StatusDescription)
             End Using
 
         Catch ex As Exception
@@ -453,10 +453,10 @@ Public Class SCLFTPLib
             Dim response As FtpWebResponse = DirectCast(request.GetResponse(), FtpWebResponse)
 
             Dim responseStream As IO.Stream = response.GetResponseStream()
-            Dim threadReader As New IO.StreamReader(responseStream)
+            Dim responseReader As New IO.StreamReader(responseStream)
 
             Using responseStream
-                Return (threadReader.ReadToEnd & "Status Description = " & response.StatusDescription)
+                Return (responseReader.ReadToEnd & "Status Description = " & response.StatusDescription)
             End Using
 
         Catch ex As Exception
@@ -496,10 +496,10 @@ Public Class SCLFTPLib
             Dim response As FtpWebResponse = DirectCast(request.GetResponse(), FtpWebResponse)
 
             Dim responseStream As IO.Stream = response.GetResponseStream()
-            Dim threadReader As New IO.StreamReader(responseStream)
+            Dim responseReader As New IO.StreamReader(responseStream)
 
             Using responseStream
-                Return (threadReader.ReadToEnd & "Status Description = " & response.StatusDescription)
+                Return (responseReader.ReadToEnd & "Status Description = " & response.StatusDescription)
             End Using
 
         Catch ex As Exception
@@ -544,10 +544,10 @@ Public Class SCLFTPLib
             Dim response As FtpWebResponse = DirectCast(request.GetResponse(), FtpWebResponse)
 
             Dim responseStream As IO.Stream = response.GetResponseStream()
-            Dim threadReader As New IO.StreamReader(responseStream)
+            Dim responseReader As New IO.StreamReader(responseStream)
 
             Using responseStream
-                Return (threadReader.ReadToEnd & "Status Description = " & response.StatusDescription)
+                Return (responseReader.ReadToEnd & "Status Description = " & response.StatusDescription)
             End Using
 
         Catch ex As Exception

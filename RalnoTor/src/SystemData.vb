@@ -209,7 +209,7 @@ Public Class SystemData
                                 mPassword = split(1)
                         End Select
                     Next
-                ElseIf split(1) = "BRIVOBEXImage" Then
+                ElseIf split(1) = BRIVOBEXImage.Value Then
                     For i = 0 To splitConnString.Length - 1
                         split = splitConnString(i).Split("=")
                         Select Case split(0)
