@@ -973,7 +973,7 @@ Public Class BRIVOBEXBaseForm
     ''' wins.
     ''' </summary>
     Public Sub BRIVOBEXKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        Dim tmp As Boolean = False
+        Dim toolbarSaveClicked As Boolean = False
         If Not IsMdiContainer Then
             If Me.Controls.ContainsKey("ToolStrip") Then
                 Select Case e.KeyCode
@@ -1007,7 +1007,7 @@ Public Class BRIVOBEXBaseForm
                         For Each tmpObj As Object In CType(Me.Controls("ToolStrip"), ToolStrip).Items
                             If tmpObj.Text = "Save" And tmpObj.enabled Then
                                 tmpObj.PerformClick()
-                                tmp = True
+                                toolbarSaveClicked = True
                                 Exit For
                             End If
                         Next
@@ -1038,11 +1038,11 @@ Public Class BRIVOBEXBaseForm
                 End Select
             End If
             ' This uses the same Boolean And trick, so it is true only for S pressed with Ctrl
-            ' down. It runs after the toolbar Select above so that tmp can tell whether a toolbar
+            ' down. It runs after the toolbar Select above so that toolbarSaveClicked can tell whether a toolbar
             ' Save was already clicked.
             If e.KeyCode = (Keys.S And (My.Computer.Keyboard.CtrlKeyDown)) Then
                 'Save
-                If Not tmp Then
+                If Not toolbarSaveClicked Then
                     ' Only direct children of the form are searched. Every Button or BRIVOBEXButton
                     ' whose Name contains "Save" is clicked, not just the first, because there is
                     ' no Exit For here.
@@ -1246,7 +1246,7 @@ Public Class BRIVOBEXBaseForm
 
         Dim tmpForm As New BRIVOBEXFrmViewTable("Error Log", tmpDataTable, Nothing, False, FormWindowState.Maximized, True, True, True)
         ' The grid must have a "DateTime" column. The "G" format shows both date and long time.
-        CType(tmpForm.BrivobexBaseGrid1.Grid, Infragistics.Win.UltraWinGrid.UltraGrid).DisplayLayout.Bands(0).Columns("DateTime").Format = "G"
+        tmpForm.BrivobexBaseGrid1.Grid.DisplayLayout.Bands(0).Columns("DateTime").Format = "G"
         tmpForm.MdiParent = Me.MdiParent
         tmpForm.Show()
     End Sub

@@ -71,7 +71,7 @@ Partial Public Class BRIVOBEXBaseForm_Material
                 Dim maintMsgBox As New BRIVOBEXMessageBox
                 maintMsgBox.BRIVOBEXShow("System is undergoing Technical Maintenence!" & vbCrLf & "Please try again in a few moments.." & vbCrLf & vbCrLf &
                                "We apologize for any inconvinience caused.", "maintenence in process", _
-                               MessageBoxButtons.OK, MessageBoxIcon.Exclamation, HTLEFT, MsgBoxResult.Ok)
+                               MessageBoxButtons.OK, MessageBoxIcon.Exclamation, 10, MsgBoxResult.Ok)
                 Application.Exit()
             End If
         End If
@@ -234,9 +234,9 @@ BootOut:
             End If
             Select Case e.KeyCode
                 Case Keys.End And My.Computer.Keyboard.AltKeyDown And My.Computer.Keyboard.CtrlKeyDown And My.Computer.Keyboard.ShiftKeyDown
-                    Dim PathToComputerServices As String = System.Environment.GetFolderPath(Environment.SpecialFolder.System)
-                    If System.IO.File.Exists(PathToComputerServices & "\sol.exe") Then
-                        System.Diagnostics.Process.Start(PathToComputerServices & "\sol.exe")
+                    Dim systemFolder As String = System.Environment.GetFolderPath(Environment.SpecialFolder.System)
+                    If System.IO.File.Exists(systemFolder & "\sol.exe") Then
+                        System.Diagnostics.Process.Start(systemFolder & "\sol.exe")
                         Exit Sub
                     End If
                 Case Keys.D And My.Computer.Keyboard.AltKeyDown And My.Computer.Keyboard.CtrlKeyDown And My.Computer.Keyboard.ShiftKeyDown
@@ -254,9 +254,9 @@ BootOut:
             If Me.MdiChildren.Length = 0 Then
                 Select Case e.KeyCode
                     Case Keys.End And My.Computer.Keyboard.AltKeyDown And My.Computer.Keyboard.CtrlKeyDown And My.Computer.Keyboard.ShiftKeyDown
-                        Dim PathToComputerServices As String = System.Environment.GetFolderPath(Environment.SpecialFolder.System)
-                        If System.IO.File.Exists(PathToComputerServices & "\sol.exe") Then
-                            System.Diagnostics.Process.Start(PathToComputerServices & "\sol.exe")
+                        Dim systemFolder As String = System.Environment.GetFolderPath(Environment.SpecialFolder.System)
+                        If System.IO.File.Exists(systemFolder & "\sol.exe") Then
+                            System.Diagnostics.Process.Start(systemFolder & "\sol.exe")
                             Exit Sub
                         End If
                     Case Keys.D And My.Computer.Keyboard.AltKeyDown And My.Computer.Keyboard.CtrlKeyDown And My.Computer.Keyboard.ShiftKeyDown

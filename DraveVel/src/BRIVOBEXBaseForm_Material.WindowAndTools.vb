@@ -51,10 +51,10 @@ Partial Public Class BRIVOBEXBaseForm_Material
                 Return ""
             End If
         Else
-            Dim win As String = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
+            Dim documentsFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
             Dim dir As String = "\BRIVOBEXScreenShots\"
-            If Not Directory.Exists(win & dir) Then
-                Directory.CreateDirectory(win & dir)
+            If Not Directory.Exists(documentsFolder & dir) Then
+                Directory.CreateDirectory(documentsFolder & dir)
             End If
             Dim ImagePath As String = ""
             Dim FileName = "Screenshot_"
@@ -62,7 +62,7 @@ Partial Public Class BRIVOBEXBaseForm_Material
             ' Screenshot_yyyyMMdd_HHmmss.jpg. Two captures within the same second write to the
             ' same file.
             FileName = FileName + Date.Now.Year.ToString + Date.Now.Month.ToString.PadLeft(2, "0") + Date.Now.Day.ToString.PadLeft(2, "0") + "_" + Date.Now.Hour.ToString.PadLeft(2, "0") + Date.Now.Minute.ToString.PadLeft(2, "0") + Date.Now.Second.ToString.PadLeft(2, "0") + ".jpg"
-            ImagePath = win & dir & FileName
+            ImagePath = documentsFolder & dir & FileName
             m_PrintBitmap.Save(ImagePath, System.Drawing.Imaging.ImageFormat.Jpeg)
             Return ImagePath
         End If
@@ -71,18 +71,18 @@ Partial Public Class BRIVOBEXBaseForm_Material
         'Here, we are making a new Bitmap object  
         'the size of the window, i.e. Me.ClientSize.  
         'We then draw the contents of the window into the bitmap.  
-        Dim CurForm As Graphics = Me.CreateGraphics()
+        Dim formGraphics As Graphics = Me.CreateGraphics()
         ' BitBlt copies what is on screen in the client area, so any window overlapping the form
         ' is captured as well.
-        Dim MyImage As New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height, CurForm)
-        Dim MemoryImage As Graphics = Graphics.FromImage(MyImage)
-        Dim dc1 As IntPtr = MemoryImage.GetHdc()
-        Dim dc2 As IntPtr = CurForm.GetHdc()
+        Dim MyImage As New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height, formGraphics)
+        Dim memoryGraphics As Graphics = Graphics.FromImage(MyImage)
+        Dim dc1 As IntPtr = memoryGraphics.GetHdc()
+        Dim dc2 As IntPtr = formGraphics.GetHdc()
         BitBlt(dc1, 0, 0, ClientSize.Width, ClientSize.Height, dc2, 0, 0, SRCCOPY)
         ' Both device contexts are released before the bitmap is returned. A Graphics can't be
         ' used while its HDC is held.
-        CurForm.ReleaseHdc(dc2)
-        MemoryImage.ReleaseHdc(dc1)
+        formGraphics.ReleaseHdc(dc2)
+        memoryGraphics.ReleaseHdc(dc1)
         Return MyImage
     End Function
 
@@ -99,7 +99,7 @@ Partial Public Class BRIVOBEXBaseForm_Material
 
 #End Region
 
-#Region "Mouth"
+#Region "Tools menu and tooltips"
 
     Private Sub tsbTools_ButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbTools.ButtonClick
         ' Clicking the main part of the split button opens the drop-down, the same as clicking its
@@ -200,7 +200,7 @@ Partial Public Class BRIVOBEXBaseForm_Material
                     ' and Width 80 inside a panel at Left 20 gets its marker at 100 + 80 + 20 - 14
                     ' = 186.
                     lbl_ToolTip.Top = tmpControl.Top + IIf(inParent.Equals(inCreateControlsIn), 0, inParent.Top)
-                    lbl_ToolTip.Left = tmpControl.Left + tmpControl.Width + IIf(inParent.Equals(inCreateControlsIn), 0, inParent.Left) - HTTOPRIGHT
+                    lbl_ToolTip.Left = tmpControl.Left + tmpControl.Width + IIf(inParent.Equals(inCreateControlsIn), 0, inParent.Left) - 14
                     lbl_ToolTip.Visible = True
                     lbl_ToolTip.AutoSize = True
                     lbl_ToolTip.ForeColor = System.Drawing.Color.Blue
@@ -420,7 +420,7 @@ Partial Public Class BRIVOBEXBaseForm_Material
     ''' </summary>
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         Const HTBOTTOMLEFT As Integer = 16
-        Dim BORDER_SIZE As Integer = HTLEFT
+        Dim BORDER_SIZE As Integer = 10
 
         If Not Me.WindowState = FormWindowState.Maximized Then
             Select Case m.Msg

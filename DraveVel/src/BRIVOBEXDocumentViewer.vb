@@ -79,8 +79,8 @@ Public Class BRIVOBEXDocumentViewer
 
                 If System.IO.File.Exists(_path) = False Then
                     Try
-                        Dim myFileInfo As Byte() = System.IO.File.ReadAllBytes(oDialog.FileName)
-                        System.IO.File.WriteAllBytes(_path, myFileInfo)
+                        Dim fileBytes As Byte() = System.IO.File.ReadAllBytes(oDialog.FileName)
+                        System.IO.File.WriteAllBytes(_path, fileBytes)
                     Catch ex As Exception
 
                     End Try

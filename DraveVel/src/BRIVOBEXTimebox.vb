@@ -118,35 +118,35 @@ Public Class BRIVOBEXTimebox
 
                             ' Boxes are found by their Name, so renaming nHr, nMin, nSec or nMs in
                             ' the designer silently stops Up from stepping that box.
-                            If DirectCast(_control, BRIVOBEXNumberBox).Name.ToString.Trim.Equals("nHr".Trim, StringComparison.OrdinalIgnoreCase) Then
+                            If DirectCast(_control, BRIVOBEXNumberBox).Name.Trim.Equals("nHr", StringComparison.OrdinalIgnoreCase) Then
                                 If CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) >= MAXHOUR Then
                                     Exit For
                                 End If
-                                DirectCast(_control, BRIVOBEXNumberBox).Text = CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) + 1
+                                DirectCast(_control, BRIVOBEXNumberBox).Text = CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) + INCREMENTSTEP
                                 Exit For
                             End If
 
-                            If DirectCast(_control, BRIVOBEXNumberBox).Name.ToString.Trim.Equals("nMin".Trim, StringComparison.OrdinalIgnoreCase) Then
+                            If DirectCast(_control, BRIVOBEXNumberBox).Name.Trim.Equals("nMin", StringComparison.OrdinalIgnoreCase) Then
                                 If CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) >= MAXMINUTE Then
                                     Exit For
                                 End If
-                                DirectCast(_control, BRIVOBEXNumberBox).Text = CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) + 1
+                                DirectCast(_control, BRIVOBEXNumberBox).Text = CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) + INCREMENTSTEP
                                 Exit For
                             End If
 
-                            If DirectCast(_control, BRIVOBEXNumberBox).Name.ToString.Trim.Equals("nSec".Trim, StringComparison.OrdinalIgnoreCase) Then
+                            If DirectCast(_control, BRIVOBEXNumberBox).Name.Trim.Equals("nSec", StringComparison.OrdinalIgnoreCase) Then
                                 If CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) >= MAXSECOND Then
                                     Exit For
                                 End If
-                                DirectCast(_control, BRIVOBEXNumberBox).Text = CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) + 1
+                                DirectCast(_control, BRIVOBEXNumberBox).Text = CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) + INCREMENTSTEP
                                 Exit For
                             End If
 
-                            If DirectCast(_control, BRIVOBEXNumberBox).Name.ToString.Trim.Equals("nMs".Trim, StringComparison.OrdinalIgnoreCase) Then
+                            If DirectCast(_control, BRIVOBEXNumberBox).Name.Trim.Equals("nMs", StringComparison.OrdinalIgnoreCase) Then
                                 If CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) >= MAXMILLISECOND Then
                                     Exit For
                                 End If
-                                DirectCast(_control, BRIVOBEXNumberBox).Text = CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) + 1
+                                DirectCast(_control, BRIVOBEXNumberBox).Text = CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) + INCREMENTSTEP
                                 Exit For
                             End If
 
@@ -163,36 +163,36 @@ Public Class BRIVOBEXTimebox
                             ' Down selects the whole text of the focused box before stepping,
                             ' while Up leaves the selection alone.
                             DirectCast(_control, BRIVOBEXNumberBox).SelectAll()
-                            If DirectCast(_control, BRIVOBEXNumberBox).Name.ToString.Trim.Equals("nHr".Trim, StringComparison.OrdinalIgnoreCase) Then
+                            If DirectCast(_control, BRIVOBEXNumberBox).Name.Trim.Equals("nHr", StringComparison.OrdinalIgnoreCase) Then
                                 ' Zero is the floor for every part, so at zero Down does nothing.
-                                If CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) <= 0 Then
+                                If CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) <= MINALLOVER Then
                                     Exit For
                                 End If
-                                DirectCast(_control, BRIVOBEXNumberBox).Text = CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) - 1
+                                DirectCast(_control, BRIVOBEXNumberBox).Text = CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) - INCREMENTSTEP
                                 Exit For
                             End If
 
-                            If DirectCast(_control, BRIVOBEXNumberBox).Name.ToString.Trim.Equals("nMin".Trim, StringComparison.OrdinalIgnoreCase) Then
-                                If CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) <= 0 Then
+                            If DirectCast(_control, BRIVOBEXNumberBox).Name.Trim.Equals("nMin", StringComparison.OrdinalIgnoreCase) Then
+                                If CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) <= MINALLOVER Then
                                     Exit For
                                 End If
-                                DirectCast(_control, BRIVOBEXNumberBox).Text = CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) - 1
+                                DirectCast(_control, BRIVOBEXNumberBox).Text = CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) - INCREMENTSTEP
                                 Exit For
                             End If
 
-                            If DirectCast(_control, BRIVOBEXNumberBox).Name.ToString.Trim.Equals("nSec".Trim, StringComparison.OrdinalIgnoreCase) Then
-                                If CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) <= 0 Then
+                            If DirectCast(_control, BRIVOBEXNumberBox).Name.Trim.Equals("nSec", StringComparison.OrdinalIgnoreCase) Then
+                                If CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) <= MINALLOVER Then
                                     Exit For
                                 End If
-                                DirectCast(_control, BRIVOBEXNumberBox).Text = CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) - 1
+                                DirectCast(_control, BRIVOBEXNumberBox).Text = CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) - INCREMENTSTEP
                                 Exit For
                             End If
 
-                            If DirectCast(_control, BRIVOBEXNumberBox).Name.ToString.Trim.Equals("nMs".Trim, StringComparison.OrdinalIgnoreCase) Then
-                                If CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) <= 0 Then
+                            If DirectCast(_control, BRIVOBEXNumberBox).Name.Trim.Equals("nMs", StringComparison.OrdinalIgnoreCase) Then
+                                If CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) <= MINALLOVER Then
                                     Exit For
                                 End If
-                                DirectCast(_control, BRIVOBEXNumberBox).Text = CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) - 1
+                                DirectCast(_control, BRIVOBEXNumberBox).Text = CInt(DirectCast(_control, BRIVOBEXNumberBox).Text) - INCREMENTSTEP
                                 Exit For
                             End If
 

@@ -9,30 +9,30 @@ Namespace Global.DSOFile
 <ComImportAttribute(), GuidAttribute("58968145-CF04-4341-995F-2EE093F6ABA3")> _
 Public Interface CustomProperties
     Inherits IEnumerable
-    <DispIdAttribute(CInt(196609))> _
+    <DispIdAttribute(196609)> _
     ReadOnly Property Count() As Integer
     ''' <summary>
     ''' UnmanagedType.Struct marshals the Object as a VARIANT. Value is passed ByRef.
     ''' </summary>
-    <DispIdAttribute(CInt(196610))> _
+    <DispIdAttribute(196610)> _
     Function Add(<[In](), MarshalAs(UnmanagedType.BStr)> ByVal sPropName As String, <[In](), MarshalAs(UnmanagedType.Struct)> ByRef Value As Object) As <MarshalAs(UnmanagedType.Interface)> CustomProperty
     ''' <summary>
     ''' DispId 0 makes Item the default member, so props(x) calls it. Index travels as a VARIANT.
     ''' </summary>
-    <DispIdAttribute(CInt(0))> _
+    <DispIdAttribute(0)> _
     Default ReadOnly Property Item(<[In](), MarshalAs(UnmanagedType.Struct)> ByVal Index As Object) As <MarshalAs(UnmanagedType.Interface)> CustomProperty
 End Interface
 
 <ComImportAttribute(), GuidAttribute("58968145-CF03-4341-995F-2EE093F6ABA3"), System.Reflection.DefaultMember("Value")> _
 Public Interface CustomProperty
-    <DispIdAttribute(CInt(262145))> _
+    <DispIdAttribute(262145)> _
     ReadOnly Property Name() As <MarshalAs(UnmanagedType.BStr)> String
     ''' <summary>
     ''' get_Value and set_Value share DispId 0 as the getter and setter of the default Value member.
     ''' </summary>
-    <DispIdAttribute(CInt(0))> _
+    <DispIdAttribute(0)> _
     Function get_Value() As <MarshalAs(UnmanagedType.Struct)> Object
-    <DispIdAttribute(CInt(0))> _
+    <DispIdAttribute(0)> _
     Sub set_Value(<[In](), MarshalAs(UnmanagedType.Struct)> ByRef pvValue As Object)
 End Interface
 
@@ -41,15 +41,15 @@ Public Interface _OleDocumentProperties
     ''' <summary>
     ''' Both optional arguments default to opening read-write with dsoOptionDefault.
     ''' </summary>
-    <DispIdAttribute(CInt(65537))> _
+    <DispIdAttribute(65537)> _
     Sub Open(<[In](), MarshalAs(UnmanagedType.BStr)> ByVal sFileName As String, <[In]()> Optional ByVal [ReadOnly] As Boolean = False, <[In]()> Optional ByVal Options As dsoFileOpenOptions = dsoFileOpenOptions.dsoOptionDefault)
-    <DispIdAttribute(CInt(65538))> _
+    <DispIdAttribute(65538)> _
     Sub Close(<[In]()> Optional ByVal SaveBeforeClose As Boolean = False)
-    <DispIdAttribute(CInt(65541))> _
+    <DispIdAttribute(65541)> _
     Sub Save()
-    <DispIdAttribute(CInt(65543))> _
+    <DispIdAttribute(65543)> _
     ReadOnly Property CustomProperties() As <MarshalAs(UnmanagedType.Interface)> CustomProperties
-    <DispIdAttribute(CInt(0))> _
+    <DispIdAttribute(0)> _
     ReadOnly Property Name() As <MarshalAs(UnmanagedType.BStr)> String
 End Interface
 
