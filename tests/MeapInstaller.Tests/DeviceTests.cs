@@ -141,7 +141,7 @@ namespace MeapInstaller.Tests
             Assert.Equal(new[] { "127.0.0.11:8081", "127.0.0.13:8081" }, wizard.installedIPMachines);
             foreach (string ip in new[] { "127.0.0.11", "127.0.0.13" })
             {
-                JObject state = StandInFixture.State(ip, 8081);
+                JObject state = StandInFixture.State(ip, DeviceStandIn.Program.ScanFrontPort);
                 Assert.Equal(Server + "/login.aspx", (string)state["serverurl"]);
                 Assert.Equal("W. Europe Time", (string)state["timezone"]);
                 Assert.Equal(1, (int)state["summertime"]);
@@ -161,14 +161,14 @@ namespace MeapInstaller.Tests
             Get<TextBox>(wizard, "txtOsBrowserTimeout").Text = "300";
             Get<ComboBox>(wizard, "cbOsNTPServerStatus").SelectedItem = "On";
             Get<TextBox>(wizard, "txtOsNTPPrimary").Text = "127.0.0.1";
-            int reboots = (int)StandInFixture.State("127.0.0.14", 8081)["reboots"];
+            int reboots = (int)StandInFixture.State("127.0.0.14", DeviceStandIn.Program.ScanFrontPort)["reboots"];
             var dialogs = new Dialogs();
             // Until the scanner restarts (or a failure is shown).
             dialogs.RunUntil(() => Click(wizard, "btnApplySettingsSf"),
-                () => dialogs.Messages.All(m => m.StartsWith("Settings have been")) && (int)StandInFixture.State("127.0.0.14", 8081)["reboots"] == reboots);
+                () => dialogs.Messages.All(m => m.StartsWith("Settings have been")) && (int)StandInFixture.State("127.0.0.14", DeviceStandIn.Program.ScanFrontPort)["reboots"] == reboots);
 
             Assert.Equal("Settings have been sucessfully applied for ScanFront Device - 127.0.0.14:8081", dialogs.Messages.Single());
-            JObject state = StandInFixture.State("127.0.0.14", 8081);
+            JObject state = StandInFixture.State("127.0.0.14", DeviceStandIn.Program.ScanFrontPort);
             Assert.Equal(300, (int)state["browsertimeout"]);
             Assert.Equal(1, (int)state["ntpserver"]);
             Assert.Equal("127.0.0.1", (string)state["primaryntp"]);

@@ -31,8 +31,8 @@ namespace ScanFrontLib.Tests
             catch (WebException) { return false; }
         }
 
-        /// <summary>What the MFP stand-in at ip (or the ScanFront at ip on port 8081) holds now.</summary>
-        public static JObject State(string ip, int port = 8000)
+        /// <summary>What the MFP stand-in at ip (or the ScanFront at ip on its port) holds now.</summary>
+        public static JObject State(string ip, int port = DeviceStandIn.Program.MfpPort)
         {
             using (var client = new WebClient())
                 return JObject.Parse(client.DownloadString("http://" + ip + ":" + port + "/standin/state"));
@@ -42,7 +42,7 @@ namespace ScanFrontLib.Tests
         public static TextBox Log()
         {
             var log = new TextBox { Multiline = true };
-            IntPtr handle = log.Handle;
+            _ = log.Handle;
             return log;
         }
 
