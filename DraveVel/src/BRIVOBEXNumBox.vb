@@ -90,7 +90,7 @@ Public Class BRIVOBEXNumBox
             ' Reading this property has a side effect. An empty box is filled with the mode's zero
             ' text, which raises TextChanged. Only YEAR stays blank.
             If txtNum.Text = "" Then
-                Select Case tempvar
+                Select Case _brivobexMode
                     Case NumberMode.MONEY
                         txtNum.Text = "0.00"
                     Case NumberMode.YEAR
@@ -135,7 +135,7 @@ Public Class BRIVOBEXNumBox
             ' Both "" and "0" count as zero and are replaced with the mode's zero text. With
             ' RemoveTrailingZeroes set, that zero text is a plain "0" in the rate modes.
             If txtNum.Text = "" Or txtNum.Text = "0" Then
-                Select Case tempvar
+                Select Case _brivobexMode
                     Case NumberMode.MONEY
                         txtNum.Text = "0.00"
                     Case NumberMode.YEAR
@@ -171,7 +171,7 @@ Public Class BRIVOBEXNumBox
                         End If
                 End Select
             ElseIf txtNum.Text = "." Then
-                Select Case tempvar
+                Select Case _brivobexMode
                     Case NumberMode.MONEY
                         txtNum.Text = "0."
                     Case NumberMode.YEAR
@@ -200,7 +200,7 @@ Public Class BRIVOBEXNumBox
 
             ' MONEY keeps its two decimals. Every other mode goes through the trailing-zero trim
             ' after validation.
-            If tempvar <> NumberMode.MONEY Then
+            If _brivobexMode <> NumberMode.MONEY Then
                 txtNum.Text = DoRemoveTrailingZeroes(txtNum.Text)
             End If
 
@@ -235,7 +235,7 @@ Public Class BRIVOBEXNumBox
                 ' The returned type depends on the mode: Decimal for MONEY and the rate modes,
                 ' String for YEAR, Integer for INT, Long for INT64. Commas are removed first, so
                 ' group separators from the "N" formats do not reach Parse.
-                Select Case tempvar
+                Select Case _brivobexMode
                     Case NumberMode.MONEY
                         Return Decimal.Parse(IIf(txtNum.Text.Replace(",", "") = "" Or txtNum.Text.Replace(",", "") = "0" Or txtNum.Text.Replace(",", "") = ".", "0.00", txtNum.Text.Replace(",", "")))
                     Case NumberMode.YEAR
@@ -337,13 +337,13 @@ Public Class BRIVOBEXNumBox
         End Set
     End Property
 
-    Private tempvar As NumberMode = NumberMode.MONEY
+    Private _brivobexMode As NumberMode = NumberMode.MONEY
     Public Property brivobexMode As BRIVOBEXNumBox.NumberMode
         Get
-            Return tempvar
+            Return _brivobexMode
         End Get
         Set(ByVal value As BRIVOBEXNumBox.NumberMode)
-            tempvar = value
+            _brivobexMode = value
         End Set
     End Property
 
@@ -408,7 +408,7 @@ Public Class BRIVOBEXNumBox
                 Me.brivobexText = CalcFrm.BRIVOBEXResult.ToString
             End If
         Else
-            Select Case tempvar
+            Select Case _brivobexMode
                 Case NumberMode.MONEY
                     If ((e.KeyChar >= "0"c And e.KeyChar <= "9"c) Or e.KeyChar = "."c Or e.KeyChar = ChrW(Keys.Back) Or e.KeyChar = "-"c) Then
                         e.Handled = False
@@ -499,7 +499,7 @@ Public Class BRIVOBEXNumBox
     ''' called from the setter, e is Nothing, so only the error icon and selection are shown.
     ''' </summary>
     Sub BRIVOBEXValidateValue(Optional ByRef e As CancelEventArgs = Nothing)
-        Select Case tempvar
+        Select Case _brivobexMode
             Case NumberMode.MONEY
                 Try
                     If txtNum.Text = "" Or txtNum.Text = "0" Then txtNum.Text = "0.00"
@@ -709,7 +709,7 @@ Public Class BRIVOBEXNumBox
     Private Sub BRIVOBEXNumBox_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ' Fills the box with the mode's zero text at load time. YEAR stays blank.
         If txtNum.Text = "" Or txtNum.Text = "0" Then
-            Select Case tempvar
+            Select Case _brivobexMode
                 Case NumberMode.MONEY
                     txtNum.Text = "0.00"
                 Case NumberMode.YEAR

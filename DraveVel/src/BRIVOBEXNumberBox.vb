@@ -61,7 +61,7 @@ Public Class BRIVOBEXNumberBox
     ''' <summary>
     ''' The current mode, MONEY unless brivobexMode is set.
     ''' </summary>
-    Private tempvar As NumberMode = NumberMode.MONEY
+    Private _brivobexMode As NumberMode = NumberMode.MONEY
     Private _CustomRate As Integer = 10
 
     Public Event LostFocus_and_Changed(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -211,7 +211,7 @@ Public Class BRIVOBEXNumberBox
             ' Reading this property has a side effect. An empty box is filled with the zero text
             ' for the mode, which fires TextChanged. YEAR stays empty.
             If Me.Text = "" Then
-                Select Case Me.tempvar
+                Select Case Me._brivobexMode
                     Case NumberMode.INT
                         Me.Text = "0"
                     Case NumberMode.INT64
@@ -257,7 +257,7 @@ Public Class BRIVOBEXNumberBox
             ' A bare "0" is widened to the zero text for the mode. For example, MONEY gives
             ' "0.00", and RATECUSTOM with CustomRate 3 gives "0.000".
             If Me.Text = "" Or Me.Text = "0" Then
-                Select Case Me.tempvar
+                Select Case Me._brivobexMode
                     Case NumberMode.INT
                         Me.Text = "0"
                     Case NumberMode.INT64
@@ -299,7 +299,7 @@ Public Class BRIVOBEXNumberBox
             ' A lone dot becomes "0." in decimal modes so typing can continue into the decimals.
             ' Whole-number modes turn it into "0".
             If Me.Text = "." Then
-                Select Case Me.tempvar
+                Select Case Me._brivobexMode
                     Case NumberMode.INT
                         Me.Text = "0"
                     Case NumberMode.INT64
@@ -325,7 +325,7 @@ Public Class BRIVOBEXNumberBox
 
             ' MONEY always keeps its two decimals. Other modes lose trailing zeroes only when
             ' RemoveTrailingZeroes is set.
-            If tempvar <> NumberMode.MONEY Then
+            If _brivobexMode <> NumberMode.MONEY Then
                 Me.Text = DoRemoveTrailingZeroes(Me.Text)
             End If
         End Set
@@ -344,7 +344,7 @@ Public Class BRIVOBEXNumberBox
                 Return 0
             End If
 
-            Select Case Me.tempvar
+            Select Case Me._brivobexMode
                 Case NumberMode.INT
                     Return Integer.Parse(IIf(Me.Text.Replace(",", "") = "", "0", Me.Text.Replace(",", "")))
                 Case NumberMode.INT64
@@ -446,10 +446,10 @@ Public Class BRIVOBEXNumberBox
 
     Property brivobexMode() As NumberMode
         Get
-            Return tempvar
+            Return _brivobexMode
         End Get
         Set(ByVal Value As NumberMode)
-            tempvar = Value
+            _brivobexMode = Value
         End Set
     End Property
 
@@ -526,7 +526,7 @@ Public Class BRIVOBEXNumberBox
             Return
         End If
 
-        Select Case Me.tempvar
+        Select Case Me._brivobexMode
             ' INT, INT64 and YEAR accept only digits and backspace, so no sign or decimal point
             ' can be typed.
             Case NumberMode.INT
@@ -615,7 +615,7 @@ Public Class BRIVOBEXNumberBox
     ''' selects the text.
     ''' </summary>
     Public Sub BRIVOBEXValidateValue(Optional ByRef e As System.ComponentModel.CancelEventArgs = Nothing)
-        Select Case Me.tempvar
+        Select Case Me._brivobexMode
             Case NumberMode.INT
                 Try
                     If Me.Text.Contains(".") Then
