@@ -138,7 +138,7 @@ namespace MeapInstaller
             this.btnSubmitIPAddresses.Click += new System.EventHandler(this.btnSubmitIPAddresses_Click);
 
             this.csvImportButton.BackColor = System.Drawing.Color.Transparent;
-            this.csvImportButton.DialogResult = System.Windows.Forms.DialogResult.OK;
+            this.csvImportButton.DialogResult = System.Windows.Forms.DialogResult.None;
             this.csvImportButton.DisableDuringClick = false;
             this.csvImportButton.EnabledIn_Ignore = false;
             this.csvImportButton.EnabledInBlank = false;
