@@ -39,7 +39,7 @@ namespace ScanFrontLib
                     break;
 
                 default:
-                    if (DeviceType == machineType.ScanFront)
+                    if (deviceType != machineType.ScanFront)
                     {
                         DeviceType = deviceType;
                         SerialNumber = serialNumber;
