@@ -32,8 +32,9 @@ namespace ScanFrontLib
                 var response = await client.GetAsync(string.Format("http://{0}/connect",IPAddress));
                 string jsonsRaw = await response.Content.ReadAsStringAsync();
                 JObject resultContent = JObject.Parse(jsonsRaw);
-                // The ID is read from "connectionid" first, then from "result". If neither can be
-                // read it becomes an empty string, which later calls will still send.
+                // The ID is read from "connectionid". If it is missing, result 1 comes back as "1"
+                // (the device must be restarted) and any other code as error text. If neither can
+                // be read the ID becomes an empty string, which later calls will still send.
                 try
                 {
                     ConnectionID = resultContent["connectionid"].Value<string>();
@@ -42,7 +43,9 @@ namespace ScanFrontLib
                 {
                     try
                     {
-                        ConnectionID = resultContent["result"].Value<string>();
+                        int resultValue = (int)resultContent["result"];
+                        ConnectionID = "";
+                        return resultValue == 1 ? "1" : ResultResponseMessage(resultValue);
                     }
                     catch (Exception)
                     {
