@@ -81,7 +81,11 @@ Public Partial Class BRIVOBEXBaseControl
         For i As Integer = inParent.Controls.Count - 1 To 0 Step -1
             If inParent.Controls(i).Name.StartsWith("lbl_ShowToolTips_AUTO_") Then
 
-                inParent.Controls.Remove(inParent.Controls(i))
+                Dim marker As Control = inParent.Controls(i)
+                Dim markerFont As Font = marker.Font
+                inParent.Controls.Remove(marker)
+                marker.Dispose()
+                markerFont.Dispose()
             Else
                 If inParent.Controls(i).HasChildren Then
                     HideToolTips(inParent.Controls(i))
@@ -114,10 +118,10 @@ Public Partial Class BRIVOBEXBaseControl
                     tt_lbl.Text = "?"
                     ' Offset by inParent's position unless inParent is the container receiving the
                     ' marker.
-                    tt_lbl.Top = c.Top + IIf(inParent.Equals(inCreateControlsIn), 0, inParent.Top)
+                    tt_lbl.Top = c.Top + IIf(inCreateControlsIn Is Nothing OrElse inParent.Equals(inCreateControlsIn), 0, inParent.Top)
                     ' The marker overlaps the control's right edge by 14 pixels, e.g. Left 100 and
                     ' Width 80 give 166.
-                    tt_lbl.Left = (c.Left + c.Width) + IIf(inParent.Equals(inCreateControlsIn), 0, inParent.Left) - 14
+                    tt_lbl.Left = (c.Left + c.Width) + IIf(inCreateControlsIn Is Nothing OrElse inParent.Equals(inCreateControlsIn), 0, inParent.Left) - 14
                     tt_lbl.Visible = True
                     tt_lbl.AutoSize = True
                     tt_lbl.ForeColor = Color.Blue
