@@ -140,6 +140,7 @@ Public Class BRIVOBEXBaseForm
 
         b.ChangeControlMode(_tmpObj, inMode, inChangeFormStatus)
         _tmpObj = Nothing
+        b.Dispose()
         b = Nothing
     End Sub
 
@@ -1139,6 +1140,7 @@ Public Class BRIVOBEXBaseForm
     Private Const SRCCOPY As Int32 = &HCC0020
     Public Function BRIVOBEXPrintForm(Optional inSaveTemp As Boolean = False) As String
         Dim p As String
+        If m_PrintBitmap IsNot Nothing Then m_PrintBitmap.Dispose()
         m_PrintBitmap = Me.GetFormImage()
 
 
@@ -1163,8 +1165,9 @@ Public Class BRIVOBEXBaseForm
             ' Names follow Screenshot_ plus the year, the two-digit month and day, "_", and the
             ' two-digit hour, minute and second. Two captures in the same second get the same
             ' name.
-            tmpfilename += DateTime.Now.Year.ToString() + DateTime.Now.Month.ToString().PadLeft(2, "0") + DateTime.Now.Day.ToString().PadLeft(2, "0") + "_"
-            tmpfilename += DateTime.Now.Hour.ToString().PadLeft(2, "0") + DateTime.Now.Minute.ToString().PadLeft(2, "0") + DateTime.Now.Second.ToString().PadLeft(2, "0") + ".jpg"
+            Dim currentTime As DateTime = DateTime.Now
+            tmpfilename += currentTime.Year.ToString() + currentTime.Month.ToString().PadLeft(2, "0") + currentTime.Day.ToString().PadLeft(2, "0") + "_"
+            tmpfilename += currentTime.Hour.ToString().PadLeft(2, "0") + currentTime.Minute.ToString().PadLeft(2, "0") + currentTime.Second.ToString().PadLeft(2, "0") + ".jpg"
             tmpName = tmp_path & tmpPath & tmpfilename
             m_PrintBitmap.Save(tmpName, System.Drawing.Imaging.ImageFormat.Jpeg)
             p = tmpName
@@ -1190,6 +1193,8 @@ Public Class BRIVOBEXBaseForm
         ' Each GetHdc must be paired with ReleaseHdc before the Graphics is used again.
         mygraphics.ReleaseHdc(dc2)
         memoryGraphics.ReleaseHdc(dc1)
+        memoryGraphics.Dispose()
+        mygraphics.Dispose()
         Return bmp
     End Function
 
@@ -1276,7 +1281,11 @@ Public Class BRIVOBEXBaseForm
         ' loop would skip the control after each removal.
         For X As Integer = inParent.Controls.Count - 1 To 0 Step -1
             If inParent.Controls(X).Name.StartsWith("lbl_ShowToolTips_AUTO_") Then
-                inParent.Controls.Remove(inParent.Controls(X))
+                Dim marker As Control = inParent.Controls(X)
+                Dim markerFont As Font = marker.Font
+                inParent.Controls.Remove(marker)
+                marker.Dispose()
+                markerFont.Dispose()
             ElseIf inParent.Controls(X).HasChildren Then
                 HideToolTips(inParent.Controls(X))
             End If
@@ -1296,10 +1305,10 @@ Public Class BRIVOBEXBaseForm
                     lblHelper.Text = "?"
                     ' When labels go into a different container, the immediate parent's position
                     ' is added. Only that one level of offset is applied.
-                    lblHelper.Top = c.Top + IIf(inParent.Equals(inCreateControlsIn), 0, inParent.Top)
+                    lblHelper.Top = c.Top + IIf(inCreateControlsIn Is Nothing OrElse inParent.Equals(inCreateControlsIn), 0, inParent.Top)
                     ' The marker sits 14 pixels left of the control's right edge, so it overlaps
                     ' that edge.
-                    lblHelper.Left = c.Left + c.Width + IIf(inParent.Equals(inCreateControlsIn), 0, inParent.Left) - 14
+                    lblHelper.Left = c.Left + c.Width + IIf(inCreateControlsIn Is Nothing OrElse inParent.Equals(inCreateControlsIn), 0, inParent.Left) - 14
                     lblHelper.Visible = True
                     lblHelper.AutoSize = True
                     lblHelper.ForeColor = System.Drawing.Color.Blue
@@ -1317,7 +1326,7 @@ Public Class BRIVOBEXBaseForm
                     ' Left combination ends up as None.
                     If c.Anchor = AnchorStyles.Right Then
                         lblHelper.Anchor = AnchorStyles.Right
-                    ElseIf c.Anchor = AnchorStyles.Right Then
+                    ElseIf c.Anchor = AnchorStyles.Left Then
                         lblHelper.Anchor = AnchorStyles.Left
                     ElseIf c.Anchor = (AnchorStyles.Top) Then
                         lblHelper.Anchor = AnchorStyles.Top
