@@ -715,7 +715,7 @@ Public Class BRIVOBEXBaseGrid
     Private Sub BaseGrid_AllowFiltersChanged() Handles Me.AllowFiltersChanged
         With Me.Grid.DisplayLayout.Override
             If bAllowFilters = True Then
-                .AllowRowFiltering = DefaultableBoolean.False
+                .AllowRowFiltering = DefaultableBoolean.True
             Else
                 .AllowRowFiltering = DefaultableBoolean.False
             End If
@@ -725,7 +725,7 @@ Public Class BRIVOBEXBaseGrid
     Private Sub BaseGrid_AllowSummariesChanged() Handles Me.AllowSummariesChanged
         With Me.Grid.DisplayLayout.Override
             If bAllowSummaries = True Then
-                .AllowRowSummaries = AllowRowSummaries.False
+                .AllowRowSummaries = AllowRowSummaries.True
             Else
                 .AllowRowSummaries = AllowRowSummaries.False
             End If
@@ -960,6 +960,7 @@ Public Class BRIVOBEXBaseGrid
 
                         End If
                     End If
+                    frm.Dispose()
 
                 End If
             End If
@@ -1073,7 +1074,7 @@ Public Class BRIVOBEXBaseGrid
 
             ' The format is chosen by the ".xlsx" ending. Any other name, including ".xls", is
             ' written in the 97-2003 format.
-            If Microsoft.VisualBasic.Strings.Right(strFileName, 5) = ".xlsx" Then
+            If Microsoft.VisualBasic.Strings.Right(strFileName, 5).ToLowerInvariant() = ".xlsx" Then
                 Me.ExcelExport(strFileName, WorkbookFormat.Excel2007)
             Else
                 Me.ExcelExport(strFileName, WorkbookFormat.Excel97To2003)
@@ -1107,7 +1108,7 @@ Public Class BRIVOBEXBaseGrid
 
             ExcelExport(inPath, workbookFormat)
         Catch ex As Exception
-
+            Throw
         Finally
             ' The handler is removed in Finally so the format copying applies only to this one
             ' export.
@@ -1173,6 +1174,7 @@ Public Class BRIVOBEXBaseGrid
         ' PerformClick runs the temporary grid's own save dialog and export flow, including its
         ' error logging.
         grid2.btnExcelExport.PerformClick()
+        grid2.Dispose()
 
         ' Grouping is restored with the settings saved above, without expanding all rows.
         If bInitialGrouped Then
@@ -1251,6 +1253,7 @@ Public Class BRIVOBEXBaseGrid
 
         ' Create an instance of the StreamWriter class to write text to a file.
         Dim sw = System.IO.File.CreateText(strFile)
+        Try
 
         Dim wholeline As String = ""
         Dim i, j As Integer
@@ -1272,17 +1275,26 @@ Public Class BRIVOBEXBaseGrid
 
         For i = 0 To (dt.Rows.Count - 1)
             For j = 0 To (dt.Columns.Count - 1)
-                wholeline = wholeline & dt.Rows(i).Item(j).ToString & ","
+                wholeline = wholeline & CsvField(dt.Rows(i).Item(j).ToString) & ","
             Next
             sw.WriteLine(wholeline.TrimEnd(","))
             wholeline = ""
         Next
 
-        ' Close the file
-        sw.Close()
+        Finally
+            ' Close the file
+            sw.Close()
+        End Try
         retValue = True
 
         Return retValue
+    End Function
+
+    Private Function CsvField(ByVal value As String) As String
+        If value.IndexOfAny(New Char() {","c, """"c, ControlChars.Cr, ControlChars.Lf}) >= 0 Then
+            Return """" & value.Replace("""", """""") & """"
+        End If
+        Return value
     End Function
 
     Private Sub btnGroupData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGroupData.Click
@@ -2009,7 +2021,7 @@ Public Class BRIVOBEXBaseGrid
                 End If
             Loop
 
-            If Microsoft.VisualBasic.Strings.Right(strFileName, 5) = ".xlsx" Then
+            If Microsoft.VisualBasic.Strings.Right(strFileName, 5).ToLowerInvariant() = ".xlsx" Then
                 Me.ExcelExport(strFileName, WorkbookFormat.Excel2007, True)
             Else
                 Me.ExcelExport(strFileName, WorkbookFormat.Excel97To2003, True)

@@ -10,7 +10,7 @@ namespace Infragistics.Win.UltraWinGrid;
 public enum AllowAddNew { Default, No, TemplateOnBottom, TemplateOnTop, FixedAddRowOnTop }
 public enum AllowColSwapping { Default, NotAllowed }
 public enum AllowColSizing { Default, Synchronized }
-public enum AllowRowSummaries { Default, False }
+public enum AllowRowSummaries { Default, False, True }
 public enum FilterUIType { Default, FilterRow }
 public enum RowFilterMode { Default, AllRowsInBand }
 public enum RowFilterAction { Default, HideFilteredOutRows }

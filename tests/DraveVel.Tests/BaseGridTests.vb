@@ -67,6 +67,23 @@ Public Class BaseGridTests
         End Try
     End Sub
 
+    ' A value with a comma is quoted, so the row keeps its three columns.
+    <Fact>
+    Public Sub CsvExportQuotesAValueWithAComma()
+        Dim table As DataTable = Sales()
+        table.Rows(0)("Region") = "North, upper"
+        Dim grid As BRIVOBEXBaseGrid = ShowGrid(table)
+        Try
+            Dim csv As String = NewTempPath("quoted")
+            Dim answers As New ModalAnswers() With {.Button = "No"}
+            answers.Files.Enqueue(csv)
+            answers.Run(Sub() Part(Of ToolStripItem)(grid, "btnCSVExport").PerformClick())
+            Assert.Equal("1,""North, upper"",10.5", IO.File.ReadAllLines(csv & ".csv")(1))
+        Finally
+            grid.FindForm().Close()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub CsvExportWithoutAFileNameAsksToRetry()
         Dim grid As BRIVOBEXBaseGrid = ShowGrid(Sales())
