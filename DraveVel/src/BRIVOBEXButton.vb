@@ -161,13 +161,13 @@ Public Class BRIVOBEXButton
         Set(ByVal value As String)
             ' The padding is applied only when Text is set. Changing TextImageRelation afterwards
             ' does not re-pad the existing text.
-            If TextImageRelation = TextImageRelation.ImageBeforeText Then
+            If value IsNot Nothing AndAlso TextImageRelation = TextImageRelation.ImageBeforeText Then
                 If value.StartsWith(" ") Then
                     MyBase.Text = value
                 Else
                     MyBase.Text = " " & value
                 End If
-            ElseIf TextImageRelation = TextImageRelation.TextBeforeImage Then
+            ElseIf value IsNot Nothing AndAlso TextImageRelation = TextImageRelation.TextBeforeImage Then
                 If value.EndsWith(" ") Then
                     MyBase.Text = value
                 Else
@@ -186,7 +186,10 @@ Public Class BRIVOBEXButton
         ' In a single-line If, both statements after Then are conditional, so DoEvents runs only
         ' when DisableDuringClick is set.
         If _DisableDuringClick Then Me.Enabled = False : Application.DoEvents()
-        MyBase.OnClick(e)
-        If _DisableDuringClick Then Me.Enabled = True : Application.DoEvents()
+        Try
+            MyBase.OnClick(e)
+        Finally
+            If _DisableDuringClick Then Me.Enabled = True : Application.DoEvents()
+        End Try
     End Sub
 End Class

@@ -201,16 +201,20 @@ Public Class ControlTests
             Dim enabledDuringClick As Boolean = True
             Dim save As New BRIVOBEXButton() With {.DisableDuringClick = True}
             AddHandler save.Click, Sub() enabledDuringClick = save.Enabled
+            Dim failing As New BRIVOBEXButton() With {.DisableDuringClick = True, .Top = 120}
+            AddHandler failing.Click, Sub() Throw New InvalidOperationException()
             Dim strip As New ToolStrip()
             Dim edit As New BRIVOBEXToolStripButton() With {.Text = "Edit", .VisibleIn_Ignore = False, .VisibleInEditing = False}
             strip.Items.Add(edit)
             Dim caption As New BRIVOBEXLabel() With {.Text = "Up", .Rotation = 1, .Top = 40, .Height = 60}
-            form.Controls.AddRange(New Control() {save, strip, caption})
+            form.Controls.AddRange(New Control() {save, strip, caption, failing})
             form.Show()
 
             save.PerformClick()
             Assert.False(enabledDuringClick)
             Assert.True(save.Enabled)
+            Assert.Throws(Of InvalidOperationException)(Sub() failing.PerformClick())
+            Assert.True(failing.Enabled)
 
             form.ChangeControlMode(form, RalnoTor.ObjectStatus.Edit)
             Assert.False(edit.Visible)
