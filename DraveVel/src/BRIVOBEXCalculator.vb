@@ -58,7 +58,7 @@ Public Class BRIVOBEXCalculator
         BRIVOBEXResult = Decimal.Parse(IIf(UltraCalculator1.DisplayString = "", 0, UltraCalculator1.DisplayString))
 
         'Display current value on status bar
-        StatusStrip1.Text = "Current Result = " & UltraCalculator1.DisplayString
+        lblStatusInfo.Text = "Current Result = " & UltraCalculator1.DisplayString
 
         'Reset pending calculation status.
         PendingCalculation = False
