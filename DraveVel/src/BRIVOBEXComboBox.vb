@@ -318,6 +318,8 @@ Public Class BRIVOBEXComboBox
                     Dim g As Graphics = Me.CreateGraphics  ' Set up for drawing
                     Dim p As New Pen(Color.LightGray, 2)  ' Re-paint the outer rectangle with a thicker pen.
                     g.DrawRectangle(p, Me.ClientRectangle)
+                    p.Dispose()
+                    g.Dispose()
                 End If
         End Select
     End Sub
