@@ -117,11 +117,13 @@ Public Class BRIVOBEXDateBox
             If brivobexDate = #1/1/1900# Then
                 Me.Value = Nothing
             Else
-                ' If the editor rejects the date, the exception is dropped and Value keeps its
-                ' previous content, while brivobexDate already holds the new date.
+                ' If the editor rejects the date, Value keeps its previous content, brivobexDate is
+                ' set back to match it, and the exception is passed on to the caller.
                 Try
                     Me.Value = brivobexDate
                 Catch ex As Exception
+                    brivobexDate = BRIVOBEXValue
+                    Throw
                 End Try
             End If
         End Set
@@ -188,7 +190,9 @@ Public Class BRIVOBEXDateBox
         If m.Msg = 20 Then
             ' WM_ERASEBKGND
             Dim g As Graphics = Graphics.FromHdc(m.WParam)
-            g.FillRectangle(New SolidBrush(_BackColor), ClientRectangle)
+            Using br As New SolidBrush(_BackColor)
+                g.FillRectangle(br, ClientRectangle)
+            End Using
             g.Dispose()
         Else
             MyBase.WndProc(m)
