@@ -39,10 +39,10 @@ Public Class DialogTests
     End Sub
 
     <Fact>
-    Public Sub DialogBoxShowsTheMessageInRed()
+    Public Sub DialogBoxShowsTheMessageInTheColourGiven()
         Using box As New BRIVOBEXDialgBox("Saved.", Color.Green)
             Dim label As Label = Part(Of Label)(box, "lblMessage")
-            Assert.Equal(DialogResult.OK, Answer(box, Sub() Assert.Equal(Color.Red, label.ForeColor), "btnOK"))
+            Assert.Equal(DialogResult.OK, Answer(box, Sub() Assert.Equal(Color.Green, label.ForeColor), "btnOK"))
             Assert.Equal("Saved.", label.Text)
         End Using
     End Sub
