@@ -321,6 +321,13 @@ Imports Microsoft.Practices.EnterpriseLibrary.Data
         CreatedUserName = IIf(tmpRow("CreatedUser_SysRef") Is DBNull.Value, "", RalnoTor.User.GetUserName(CreatedUser_SysRef, DateTime.MinValue))
         ModifiedUser_SysRef = IIf(tmpRow("ModifiedUser_SysRef") Is DBNull.Value, -1, tmpRow("ModifiedUser_SysRef"))
         ModifiedUserName = IIf(tmpRow("ModifiedUser_SysRef") Is DBNull.Value, "", RalnoTor.User.GetUserName(ModifiedUser_SysRef, DateTime.MinValue))
+        _EMail_Sent = IIf(tmpRow("EMail_Sent") Is DBNull.Value, False, tmpRow("EMail_Sent"))
+        _EMail_SentDate = IIf(tmpRow("EMail_SentDate") Is DBNull.Value, #1/1/1900#, tmpRow("EMail_SentDate"))
+        _EMail_SentBy = IIf(tmpRow("EMail_SentBy") Is DBNull.Value, "", tmpRow("EMail_SentBy"))
+        _EMail_SentTo = IIf(tmpRow("EMail_SentTo") Is DBNull.Value, "", tmpRow("EMail_SentTo"))
+        _Printed = IIf(tmpRow("Printed") Is DBNull.Value, False, tmpRow("Printed"))
+        _Printed_Date = IIf(tmpRow("Printed_Date") Is DBNull.Value, #1/1/1900#, tmpRow("Printed_Date"))
+        _Printed_By = IIf(tmpRow("Printed_By") Is DBNull.Value, "", tmpRow("Printed_By"))
         ' Set only after every field and icon has been read, so a row that fails partway leaves
         ' Loaded False.
         Loaded = True
@@ -441,10 +448,11 @@ Imports Microsoft.Practices.EnterpriseLibrary.Data
     Public Function ConvertToBinary(ByVal inFilePath As String) As Byte()
         Dim tmpByteArray() As Byte = Nothing
         Try
-            Dim fs As New FileStream(inFilePath, FileMode.Open)
-            ReDim tmpByteArray(CInt(fs.Length) - 1)
-            fs.Read(tmpByteArray, 0, CInt(fs.Length))
-            fs.Close()
+            Using fs As New FileStream(inFilePath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+                ReDim tmpByteArray(CInt(fs.Length) - 1)
+                fs.Read(tmpByteArray, 0, CInt(fs.Length))
+                fs.Close()
+            End Using
         Catch ex As Exception
             Call New RalnoTor.ErrorLogger().ErrorLog(ex, "Notes: ConvertImagetoBinary", "")
         End Try
@@ -455,12 +463,12 @@ Imports Microsoft.Practices.EnterpriseLibrary.Data
         Dim ms As New MemoryStream
         Try
             ' The stream wraps the given array, and writing that array into it leaves the bytes as
-            ' they were while moving Position to the end. Callers must seek back to 0 before
-            ' reading. On Nothing input the error is logged and the empty stream made above is
-            ' returned.
+            ' they were; Position is then set back to 0 for the reader. On Nothing input the error
+            ' is logged and the empty stream made above is returned.
             ms = New MemoryStream(inBinaryImage, True)
             ms.Write(inBinaryImage, 0, inBinaryImage.Length)
             ms.Flush()
+            ms.Position = 0
         Catch ex As Exception
             Call New RalnoTor.ErrorLogger().ErrorLog(ex, "Notes: ConvertBinarytoImage", "")
         End Try
