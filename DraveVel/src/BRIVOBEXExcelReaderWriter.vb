@@ -177,6 +177,7 @@ Public Class BRIVOBEXExcelReaderWriter
         Else
             connection.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & inFilePath & ";Extended Properties=""Excel 8.0;HDR=YES;IMEX=1"";"
         End If
+        Try
         connection.Open()
 
         Dim command As New System.Data.OleDb.OleDbCommand
@@ -193,6 +194,10 @@ Public Class BRIVOBEXExcelReaderWriter
         End If
 
         Return New DataTable
+
+        Finally
+            connection.Dispose()
+        End Try
 
     End Function
 
