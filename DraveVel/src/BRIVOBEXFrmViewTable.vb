@@ -344,6 +344,14 @@ Public Class BRIVOBEXFrmViewTable
         GridDoubleClick(GridRow)
     End Sub
     '
+    Private Function MaxConstructorParams(ByVal inType As Type) As Integer
+        Dim iMax As Integer = 0
+        For Each c As System.Reflection.ConstructorInfo In inType.GetConstructors()
+            If c.GetParameters().Length > iMax Then iMax = c.GetParameters().Length
+        Next
+        Return iMax
+    End Function
+    '
     Private Sub GridDoubleClick(ByVal GridRow As Infragistics.Win.UltraWinGrid.UltraGridRow)
         '
         'This wull trigger if some other form has called this form and requested to call a detailed Form on DoubleClick of a row ...
@@ -370,6 +378,7 @@ Public Class BRIVOBEXFrmViewTable
                         Exit Do
                     Catch ex As Exception
                         i = i + 1
+                        If i >= MaxConstructorParams(ChildFormType) Then Throw
                     End Try
                 Loop
 
