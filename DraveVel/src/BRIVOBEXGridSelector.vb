@@ -69,6 +69,9 @@ Public Class BRIVOBEXGridSelector
 
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
         'pick the selected rows.
+        If Not _MultiSelect AndAlso grdData.Grid.ActiveRow Is Nothing AndAlso _DataTable.Rows.Count > 0 Then
+            Return
+        End If
         Selected = Me._DataTable.Copy()
         If _MultiSelect Then
             ' Walking backwards keeps the indexes of rows not yet checked from shifting after a
