@@ -171,7 +171,7 @@ Public Class BRIVOBEXIntellisenseBox
                     Loop
                     '###--------------step 3---------------------
                     If Me.Text.Trim.Length > 0 And _indexEnd - _indexstart > 0 Then
-                        If _indexEnd <= Me.Text.Trim.Length Then
+                        If _indexEnd <= Me.Text.Length Then
                             p_selectionStart = Me.Text.Substring(_indexstart, _indexEnd - _indexstart)
                         End If
                     End If
