@@ -37,7 +37,6 @@ Public Class BRIVOBEXLabel
 			myBackBrush = New SolidBrush(myBackColor)
 			myTextBrush = New SolidBrush(myTextColor)
 
-			MyBase.OnPaint(e)
 			panelWidth = Me.Size.Width
 			panelHeight = Me.Size.Height
 
@@ -58,6 +57,9 @@ Public Class BRIVOBEXLabel
 				e.Graphics.RotateTransform(90)
 				e.Graphics.DrawString(Text, Me.Font, myTextBrush, 0, 0, StringFormat.GenericTypographic)
 			End If
+			myPen.Dispose()
+			myBackBrush.Dispose()
+			myTextBrush.Dispose()
 		Else
 			MyBase.OnPaint(e)
 		End If
@@ -65,14 +67,15 @@ Public Class BRIVOBEXLabel
 			' The resx file is read by relative path on every paint, and the first matching key
 			' sets Text. On an error, an empty Text falls back to the key.
 			If FieldNameKey <> "" Then
-				Dim reader As New System.Resources.ResXResourceReader("BRIVOBEXResource.resx")
-				Dim res As System.Collections.IDictionaryEnumerator = reader.GetEnumerator()
-				While res.MoveNext()
-					If res.Key = FieldNameKey Then
-						Me.Text = res.Value.ToString()
-						Exit While
-					End If
-				End While
+				Using reader As New System.Resources.ResXResourceReader("BRIVOBEXResource.resx")
+					Dim res As System.Collections.IDictionaryEnumerator = reader.GetEnumerator()
+					While res.MoveNext()
+						If res.Key = FieldNameKey Then
+							Me.Text = res.Value.ToString()
+							Exit While
+						End If
+					End While
+				End Using
 			End If
 		Catch ex As Exception
 			Me.Text = IIf(Me.Text = "", Me.FieldNameKey, Me.Text)
