@@ -198,7 +198,7 @@ Public Class BRIVOBEXMaskedTextBox
                 Exit Sub
             Case Keys.A And My.Computer.Keyboard.CtrlKeyDown
                 Me.SelectionStart = 0
-                Me.SelectionLength = Me.Text.Length
+                Me.SelectionLength = MyBase.Text.Length
                 Exit Sub
 
         End Select
@@ -257,6 +257,7 @@ Public Class BRIVOBEXMaskedTextBox
 #End Region
 
     Private Sub BRIVOBEXTextBox_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
+        If Not isFlashing Then _OriginalBackColor = Me.BackColor
         Me.BackColor = System.Drawing.Color.LightGoldenrodYellow
         If _HighlightTextOnFocus = True Then Me.SelectAll()
     End Sub
@@ -310,7 +311,27 @@ Public Class BRIVOBEXMaskedTextBox
     ''' </remarks>
     Public Function MaskExample() As String
 
-        Return Me.Mask.Replace("0", "9").Replace("#", "9").Replace("L", "A").Replace("?", "A").Replace("&", "A").Replace("C", "A").Replace("a", "A").Replace("<", "").Replace(">", "").Replace("|", "").Replace("\", "")
+        Dim sb As New System.Text.StringBuilder()
+        Dim i As Integer = 0
+        While i < Me.Mask.Length
+            Dim ch As Char = Me.Mask(i)
+            If ch = "\"c AndAlso i + 1 < Me.Mask.Length Then
+                sb.Append(Me.Mask(i + 1))
+                i += 2
+                Continue While
+            End If
+            Select Case ch
+                Case "0"c, "#"c
+                    sb.Append("9"c)
+                Case "L"c, "?"c, "&"c, "C"c, "a"c
+                    sb.Append("A"c)
+                Case "<"c, ">"c, "|"c, "\"c
+                Case Else
+                    sb.Append(ch)
+            End Select
+            i += 1
+        End While
+        Return sb.ToString()
 
     End Function
 
