@@ -19,10 +19,11 @@ Partial Class BRIVOBEXNumBox
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
         Me.txtNum = New Global.DraveVel.BRIVOBEXTextBox()
-        Me.ErrorProvider1 = New System.Windows.Forms.ErrorProvider()
-        Me.BaseTextBoxToolTip = New System.Windows.Forms.ToolTip()
-        Me.Timer = New System.Windows.Forms.Timer()
+        Me.ErrorProvider1 = New System.Windows.Forms.ErrorProvider(Me.components)
+        Me.BaseTextBoxToolTip = New System.Windows.Forms.ToolTip(Me.components)
+        Me.Timer = New System.Windows.Forms.Timer(Me.components)
         CType(Me.ErrorProvider1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
