@@ -25,7 +25,7 @@ Public Class BRIVOBEXOpenOfficeCalcAutomation
 
         Dim tblColor As Long
 
-        tblColor = RGB(255, 125, 50)
+        tblColor = RGB(50, 125, 255)
         oCell.CellBackColor = tblColor
 
         oWorkBook.storetoURL("file:///C:/vbtest.ods", aArguments)

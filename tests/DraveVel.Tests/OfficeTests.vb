@@ -199,8 +199,8 @@ Public Class OfficeTests
         Using zip As New ICSharpCode.SharpZipLib.Zip.ZipFile(file)
             Dim content As String = New StreamReader(zip.GetInputStream(zip.GetEntry("content.xml"))).ReadToEnd()
             Assert.Contains("<text:p>Testing 1 2 3</text:p>", content)
-            ' RGB(255, 125, 50) read as UNO's &HRRGGBB.
-            Assert.Contains("fo:background-color=""#327dff""", content)
+            ' RGB(50, 125, 255) read as UNO's &HRRGGBB.
+            Assert.Contains("fo:background-color=""#ff7d32""", content)
         End Using
     End Sub
 End Class
