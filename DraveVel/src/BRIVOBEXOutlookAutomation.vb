@@ -247,6 +247,7 @@ Public Class BRIVOBEXOutlookAutomation
             Next
         Catch ex As Exception
             MsgBox(ex.Message)
+            Throw
         End Try
 
         inBoxMsgs = inBoxFolder.Items
