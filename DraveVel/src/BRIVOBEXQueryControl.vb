@@ -21,15 +21,19 @@ Public Class BRIVOBEXQueryControl
         If e.KeyCode = Keys.F5 Then
             grdResult.DataSource = Nothing
             Try
-                If txtQuery.Text.ToUpper.StartsWith("UPDATE") And LoggedUser.CurrentUser.UserName = "BRIVOBEX" Then
+                Dim strQueryStart As String = txtQuery.Text.Trim.ToUpper
+                If strQueryStart.StartsWith("UPDATE") And LoggedUser.CurrentUser.UserName = "BRIVOBEX" Then
 
                     DoSQLCmd(txtQuery.Text, Nothing, strConnectionName, True, 60, _RoutingAPISettings, "ConnectionString")
                     MessageBox.Show("Update Complete!", "Update Complete!", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
-                ElseIf txtQuery.Text.ToUpper.StartsWith("INSERT") And LoggedUser.CurrentUser.UserName = "BRIVOBEX" Then
+                ElseIf strQueryStart.StartsWith("INSERT") And LoggedUser.CurrentUser.UserName = "BRIVOBEX" Then
                     DoSQLCmd(txtQuery.Text, Nothing, strConnectionName, True, 60, _RoutingAPISettings, "ConnectionString")
 
                     MessageBox.Show("Insert Complete!", "Insert Complete!", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                ElseIf LoggedUser.CurrentUser.UserName <> "BRIVOBEX" AndAlso (strQueryStart.StartsWith("UPDATE") OrElse strQueryStart.StartsWith("INSERT") OrElse strQueryStart.StartsWith("DELETE") OrElse strQueryStart.StartsWith("DROP")) Then
+                    dtRusult = New DataTable
+                    MessageBox.Show("Data changes are not permitted for this user.", "Not Permitted", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Else
                     dtRusult = GetList2(txtQuery.Text, Nothing, strConnectionName, True, 60, "", "SQL", _RoutingAPISettings, "ConnectionString")
                 End If

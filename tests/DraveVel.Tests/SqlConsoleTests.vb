@@ -4,7 +4,8 @@ Imports RalnoTor
 Imports Xunit
 
 ' The SQL console (SCLSQLQuery with its BRIVOBEXQueryControl tabs): F5 runs the text and the
-' grid shows the rows; UPDATE and INSERT run as commands for the BRIVOBEX user.
+' grid shows the rows; UPDATE and INSERT run as commands for the BRIVOBEX user, and other
+' users may not change data.
 Public Class SqlConsoleTests
 
     <Fact>
@@ -20,6 +21,10 @@ Public Class SqlConsoleTests
 
             answers.Run(Sub() Run(console, query, "SELECT * FROM NoSuchTable"))
             Assert.Contains("NoSuchTable", answers.Messages.Single())
+
+            ' Data changes are for the BRIVOBEX user only, also after leading spaces.
+            answers.Run(Sub() Run(console, query, "  DELETE FROM Contact_Details WHERE FK_TableRef = 'none'"))
+            Assert.Equal("Data changes are not permitted for this user.", answers.Messages.Last())
         End Using
     End Sub
 
