@@ -12,6 +12,7 @@ Public Class BRIVOBEXTextBox
 #Region " Variables "
     Private _ChangeColorsOnFocus As Boolean = True
     Public _OriginalBackColor As Color
+    Private _UnfocusedBackColor As Color
 
     Private _FlashBackColor As Color
     Private _FlashCount As Integer
@@ -263,7 +264,7 @@ Public Class BRIVOBEXTextBox
                 End If
             Case Asc("A") And My.Computer.Keyboard.CtrlKeyDown
                 SelectionStart = 0
-                SelectionLength = Text.Length
+                SelectionLength = MyBase.Text.Length
             Case Else
                 MyBase.OnKeyDown(e)
         End Select
@@ -315,6 +316,12 @@ Public Class BRIVOBEXTextBox
     Private Sub BRIVOBEXTextBox_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
 
         If _ChangeColorsOnFocus = True Then
+            If isFlashing = True Then
+                _UnfocusedBackColor = _OriginalBackColor
+                _OriginalBackColor = Color.LightGoldenrodYellow
+            Else
+                _UnfocusedBackColor = Me.BackColor
+            End If
             Me.BackColor = Color.LightGoldenrodYellow
         End If
         If _HighlightTextOnFocus = True Then
@@ -326,7 +333,10 @@ Public Class BRIVOBEXTextBox
     Private Sub BRIVOBEXTextBox_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.LostFocus
 
         If _ChangeColorsOnFocus = True Then
-            Me.BackColor = _OriginalBackColor
+            If isFlashing = True Then
+                _OriginalBackColor = _UnfocusedBackColor
+            End If
+            Me.BackColor = _UnfocusedBackColor
         End If
 
         If _Changed = True Then
@@ -372,7 +382,9 @@ Public Class BRIVOBEXTextBox
             Return _HintDetails
         End Get
         Set(ByVal value As TextBoxHintDetails)
+            RemoveHandler _HintDetails.HintChanged, AddressOf HintChanged
             _HintDetails = value
+            AddHandler _HintDetails.HintChanged, AddressOf HintChanged
             Refresh()
             Invalidate()
         End Set
@@ -463,6 +475,7 @@ Public Class BRIVOBEXTextBox
             e.Graphics.DrawString(_HintDetails.HintText, Me.Font, br, r, sf)
             br.Dispose()
             br = Nothing
+            sf.Dispose()
 
         End If
 
@@ -495,7 +508,7 @@ Public Class BRIVOBEXTextBox
             specialFound = False
 
             ' Backspace (character 8) always passes, so the user can delete under any filter.
-            If Asc(inString) <> 8 Then 'Special case for Backspace
+            If Asc(inString) <> 8 AndAlso Asc(inString) <> 3 AndAlso Asc(inString) <> 22 AndAlso Asc(inString) <> 24 Then 'Special case for Backspace, Ctrl+C, Ctrl+V and Ctrl+X
                 If _CharFilter = CharFilterting.AlphaOnly Then
                     ' Only ASCII letters match, so accented letters are rejected.
                     If System.Text.RegularExpressions.Regex.IsMatch(inString, "^[A-Za-z]") = False Then
