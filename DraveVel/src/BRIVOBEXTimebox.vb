@@ -71,11 +71,12 @@ Public Class BRIVOBEXTimebox
     ''' </summary>
     Public ReadOnly Property GetCurrentTime() As Date
         Get
-            _Time = Date.Today
-            _Time = _Time.AddHours(Date.Now.Hour)
-            _Time = _Time.AddMinutes(Date.Now.Minute)
-            _Time = _Time.AddSeconds(Date.Now.Second)
-            _Time = _Time.AddMilliseconds(Date.Now.Millisecond)
+            Dim currentTime As Date = Date.Now
+            _Time = currentTime.Date
+            _Time = _Time.AddHours(currentTime.Hour)
+            _Time = _Time.AddMinutes(currentTime.Minute)
+            _Time = _Time.AddSeconds(currentTime.Second)
+            _Time = _Time.AddMilliseconds(currentTime.Millisecond)
             Return _Time
         End Get
     End Property
@@ -227,10 +228,11 @@ Public Class BRIVOBEXTimebox
     ''' </summary>
     Public Sub SetControlToCurrentTime()
         _Time = Date.Today
-        nHr.Text = Date.Now.Hour
-        nMin.Text = Date.Now.Minute
-        nSec.Text = Date.Now.Second
-        nMs.Text = Date.Now.Millisecond
+        Dim currentTime As Date = Date.Now
+        nHr.Text = currentTime.Hour
+        nMin.Text = currentTime.Minute
+        nSec.Text = currentTime.Second
+        nMs.Text = currentTime.Millisecond
     End Sub
 
 End Class
