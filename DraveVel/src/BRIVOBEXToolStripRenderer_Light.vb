@@ -243,9 +243,9 @@ Public Class BRIVOBEXToolStripRenderer_Light
                     bounds.Inflate(0, -2)
                 End If
                 Dim pen As Pen = New Pen(Color.FromArgb(51, 51, 51))
-                ' This is half the height after Inflate, measured from 0. An item height of 9
-                ' becomes 5, so the line is drawn at y 2.
-                Dim centerHorizontal As Integer = bounds.Height / 2
+                ' This is the centre of the bounds after Inflate. An item height of 9 becomes
+                ' Y 2 and height 5, so the line is drawn at y 4.
+                Dim centerHorizontal As Integer = bounds.Top + bounds.Height \ 2
                 'Draw Backcolor of Separator
                 Dim Bounds2 As Rectangle = New Rectangle(0, 0, e.Item.Width, e.Item.Height)
                 If e.Item.GetCurrentParent.GetType Is GetType(Windows.Forms.MenuStrip) Or e.Item.GetCurrentParent.GetType Is GetType(Windows.Forms.ToolStrip) Or e.Item.GetCurrentParent.GetType Is GetType(Windows.Forms.StatusStrip) Then
@@ -271,7 +271,7 @@ Public Class BRIVOBEXToolStripRenderer_Light
                         e.Graphics.FillRectangle(BackBrush, Bounds2)
                     End Using
                 End If
-                e.Graphics.DrawLine(pen, bounds.X, centerHorizontal, bounds.Width, centerHorizontal)
+                e.Graphics.DrawLine(pen, bounds.X, centerHorizontal, (bounds.Right - 1), centerHorizontal)
                 pen.Dispose()
         End If
     End Sub
