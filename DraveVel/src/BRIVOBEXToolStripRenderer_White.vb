@@ -283,14 +283,14 @@ Public Class BRIVOBEXToolStripRenderer_White
 
                 Dim p_separatorRectangle As Rectangle = New Rectangle(Point.Empty, e.Item.Size)
                 ' For a 100 x 7 item: X 3 and Width 94, then Inflate gives Y 2 and Height 3, so
-                ' the line sits at y = CInt(1.5) = 2, because CInt rounds halves to even.
+                ' the line sits at y = 2 + 3 \ 2 = 3, the centre row of the item.
                 p_separatorRectangle.X += 3
                 p_separatorRectangle.Width = Math.Max(0, p_separatorRectangle.Width - 6)
                 If p_separatorRectangle.Width >= 4 Then
                     p_separatorRectangle.Inflate(0, -2)
                 End If
                 Dim p_separatorPen As Pen = New Pen(Color.FromArgb(51, 51, 51))
-                Dim p_separatorY As Integer = CInt((p_separatorRectangle.Height) / 2)
+                Dim p_separatorY As Integer = p_separatorRectangle.Y + (p_separatorRectangle.Height \ 2)
 
 
                 '###########################################################################
@@ -337,9 +337,9 @@ Public Class BRIVOBEXToolStripRenderer_White
 
                 End If
 
-                ' The line ends at x = Width rather than Right, so in that example it spans 3 to
-                ' 94.
-                e.Graphics.DrawLine(p_separatorPen, p_separatorRectangle.X, p_separatorY, p_separatorRectangle.Width, p_separatorY)
+                ' The line ends at x = Right - 1, so in that example it spans 3 to
+                ' 96.
+                e.Graphics.DrawLine(p_separatorPen, p_separatorRectangle.X, p_separatorY, p_separatorRectangle.Right - 1, p_separatorY)
                 p_separatorPen.Dispose()
             End If
         End Sub
