@@ -216,6 +216,7 @@ Public Class Form_WordEditor
             If BrivobexDocumentViewer.SaveDocumentToSQL(_FK_TableRef, _FK_SysRef, txtSummary.Text) Then
 
                 Dim inNewDocSysRef As Integer = BrivobexDocumentViewer.objBRIVOBEXDocument.SysRef
+                _Doc_SysRef = inNewDocSysRef
                 ChangeControlMode(Me, ObjectStatus.VIEWING)
 
                 If inClose Then
@@ -241,11 +242,11 @@ Public Class Form_WordEditor
 
             Dim oSaveFileDialog As SaveFileDialog = New SaveFileDialog()
             oSaveFileDialog.AddExtension = True
-            ' When _DefaultSaveToFilePath is set it replaces the current file's extension, which
-            ' includes its dot, as ".docx".
-            oSaveFileDialog.DefaultExt = IIf(_DefaultSaveToFilePath = "", System.IO.Path.GetExtension(BrivobexDocumentViewer.FilePath), _DefaultSaveToFilePath)
+            ' The default extension is the current file's extension, which includes its dot, as
+            ' ".docx". When _DefaultSaveToFilePath is set it is the initial directory.
+            oSaveFileDialog.DefaultExt = System.IO.Path.GetExtension(BrivobexDocumentViewer.FilePath)
             oSaveFileDialog.FileName = System.IO.Path.GetFileName(BrivobexDocumentViewer.FilePath)
-            oSaveFileDialog.InitialDirectory = System.IO.Path.GetDirectoryName(BrivobexDocumentViewer.FilePath)
+            oSaveFileDialog.InitialDirectory = IIf(_DefaultSaveToFilePath = "", System.IO.Path.GetDirectoryName(BrivobexDocumentViewer.FilePath), _DefaultSaveToFilePath)
 
             If oSaveFileDialog.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 ' After a successful file save the form always closes with OK.
@@ -425,36 +426,20 @@ Public Class Form_WordEditor
         BrivobexDocumentViewer.Select()
 
         Select Case BrivobexDocumentViewer._DocType
-            ' For Word and Excel this branch shows a PrintDialog and writes the printed audit when
-            ' OK is chosen and the document is stored (SysRef > 0).
+            ' For Word and Excel this branch shows a PrintDialog; when OK is chosen the block below
+            ' prints an Excel workbook and writes the printed audit if the document is stored (SysRef > 0).
             Case BRIVOBEXDocumentViewer.DOCTYPE.WORD
 
                 Dim oPrintDialog As PrintDialog = New PrintDialog()
                 If oPrintDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-                    Try
-                        With BrivobexDocumentViewer.objBRIVOBEXDocument
-                            If .SysRef > 0 Then
-                                .InsertPrintedAudit()
-                            End If
-                        End With
-                    Catch ex As Exception
-                        MessageBox.Show("Error during printing: " & ex.Message, "Printing Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                    End Try
+                    intPrintJobs = 1
                 End If
 
             Case BRIVOBEXDocumentViewer.DOCTYPE.EXCEL
 
                 Dim oPrintDialog As PrintDialog = New PrintDialog()
                 If oPrintDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-                    Try
-                        With BrivobexDocumentViewer.objBRIVOBEXDocument
-                            If .SysRef > 0 Then
-                                .InsertPrintedAudit()
-                            End If
-                        End With
-                    Catch ex As Exception
-                        MessageBox.Show("Error during printing: " & ex.Message, "Printing Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                    End Try
+                    intPrintJobs = 1
                 End If
 
             Case Else
@@ -500,8 +485,12 @@ Public Class Form_WordEditor
             End Try
 
 
-            If blnAuditPrinted Then
-                BrivobexDocumentViewer.objBRIVOBEXDocument.InsertPrintedAudit()
+            If blnAuditPrinted AndAlso BrivobexDocumentViewer.objBRIVOBEXDocument.SysRef > 0 Then
+                Try
+                    BrivobexDocumentViewer.objBRIVOBEXDocument.InsertPrintedAudit()
+                Catch ex As Exception
+                    MessageBox.Show("Error during printing: " & ex.Message, "Printing Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End Try
             End If
 
         End If
@@ -578,6 +567,7 @@ Public Class Form_WordEditor
 
             ' The whole inbox is searched again by EntryID, not by position, because positions can
             ' shift while the picker is open.
+            InboundMessage = Nothing
             For intCtr As Integer = 1 To iaInbox.Count
                 If iaInbox.Item(intCtr).MessageClass = eMailItemType Then
                     InboundMessage = iaInbox.Item(intCtr)
@@ -587,6 +577,10 @@ Public Class Form_WordEditor
                     End If
                 End If
             Next
+
+            If InboundMessage Is Nothing OrElse InboundMessage.EntryID <> tblFound("EntryID") Then
+                Exit Sub
+            End If
 
             Dim strFileName As String = My.Computer.FileSystem.GetTempFileName()
             Dim strTempPath As String = ""
