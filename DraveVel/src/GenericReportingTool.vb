@@ -124,7 +124,7 @@ Public Class GenericReportingTool
                         Case "int"
                             formatType = Data.DbType.Int32
                         Case "bigint"
-                            formatType = Data.DbType.Int32
+                            formatType = Data.DbType.Int64
                         Case "smallint"
                             formatType = Data.DbType.Int32
                         Case "tinyint"
