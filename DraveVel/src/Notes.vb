@@ -442,8 +442,8 @@ Public Class Notes
         Dim vBinaryImage As Byte() = Nothing
         Try
             Dim vStream As System.IO.FileStream
-            vStream = New System.IO.FileStream(inFilePath, IO.FileMode.Open)
-            ReDim vBinaryImage(CInt(vStream.Length))
+            vStream = New System.IO.FileStream(inFilePath, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
+            ReDim vBinaryImage(CInt(vStream.Length) - 1)
             vStream.Read(vBinaryImage, 0, CInt(vStream.Length))
             vStream.Close()
         Catch ex As Exception
@@ -463,6 +463,7 @@ Public Class Notes
             vStrem = New System.IO.MemoryStream(inBinaryImage, True)
             vStrem.Write(inBinaryImage, 0, inBinaryImage.Length)
             vStrem.Flush()
+            vStrem.Position = 0
         Catch ex As Exception
             Dim vErrors As New ErrorLogger
             vErrors.ErrorLog(ex, "Notes: ConvertBinarytoImage", "")
