@@ -45,15 +45,21 @@ Public Class QRCodeGenerator
                 ' This is drawn before the logo so the logo sits on top, and transparent logo
                 ' areas show this colour.
                 gfx.FillRectangle(canvas, positionLeft, positionTop, logo.Width, logo.Height)
+                canvas.Dispose()
             End If
 
             gfx.DrawImage(logo, _
                   New Point(positionLeft, positionTop))
+            logo.Dispose()
 
         End If
 
+        gfx.Dispose()
+
         ' Save stays disabled until an image exists here.
+        Dim oldImage As Image = PictureBox1.Image
         PictureBox1.Image = img
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         btnSaveAs.Enabled = True
     End Sub
 
