@@ -94,6 +94,7 @@ Public Class ReportPrinter
         ' The Graphics origin sits at the printable corner, so subtracting the hard margins places
         ' the image at the physical page corner.
         ev.Graphics.DrawImage(pageImage, New Rectangle(ev.PageBounds.Left - CInt(ev.PageSettings.HardMarginX), ev.PageBounds.Top - CInt(ev.PageSettings.HardMarginY), ev.PageBounds.Width, ev.PageBounds.Height))
+        pageImage.Dispose()
 
         m_currentPageIndex += 1
         ev.HasMorePages = m_currentPageIndex < m_streams.Count
