@@ -14,14 +14,18 @@ Public Class WebScraper
         Dim objRequest As WebRequest
         objRequest = System.Net.HttpWebRequest.Create(url)
         objResponse = objRequest.GetResponse()
-        ' StreamReader decodes as UTF-8 unless the body starts with a byte-order mark. The charset
-        ' named in the response headers is not used.
-        Dim sr As New StreamReader(objResponse.GetResponseStream())
+        Try
+            ' StreamReader decodes as UTF-8 unless the body starts with a byte-order mark. The charset
+            ' named in the response headers is not used.
+            Dim sr As New StreamReader(objResponse.GetResponseStream())
 
-        Dim result As String = sr.ReadToEnd()
+            Dim result As String = sr.ReadToEnd()
 
-        sr.Close()
-        Return result
+            sr.Close()
+            Return result
+        Finally
+            objResponse.Close()
+        End Try
     End Function
 
     Public Function IsValidURL(ByVal strURL As String) As Boolean
@@ -42,9 +46,10 @@ Public Class WebScraper
 
     Private Sub btnScrape_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnScrape.Click
         Me.btnScrape.Enabled = False
-
-        Me.txtContent.Text = readHtmlPage(Me.txtURL.Text)
-
-        Me.btnScrape.Enabled = True
+        Try
+            Me.txtContent.Text = readHtmlPage(Me.txtURL.Text)
+        Finally
+            Me.btnScrape.Enabled = True
+        End Try
     End Sub
 End Class

@@ -95,6 +95,11 @@ Public Class ToolsTests
                 Part(Of Button)(f, "btnScrape").PerformClick()
                 Assert.Equal("<html><title>Test page</title>page</html>", Part(Of TextBox)(f, "txtContent").Text)
                 Assert.True(Part(Of Button)(f, "btnScrape").Enabled)
+
+                ' Nothing listens on the port: the error reaches the caller and Scrape is enabled again.
+                Part(Of TextBox)(f, "txtURL").Text = "http://127.0.0.1:" & FreePort() & "/"
+                Assert.ThrowsAny(Of WebException)(Sub() Part(Of Button)(f, "btnScrape").PerformClick())
+                Assert.True(Part(Of Button)(f, "btnScrape").Enabled)
             End Using
         End Using
     End Sub
