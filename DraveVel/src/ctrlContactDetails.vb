@@ -51,6 +51,7 @@ Public Class ctrlContactDetails
             End If
 
         Catch ex As Exception
+            If objContactDetails Is Nothing Then objContactDetails = New ContactDetails
             Dim objError As New RalnoTor.ErrorLogger
             objError.ErrorLog(ex, "Subagent: Load", "")
         End Try
@@ -83,7 +84,10 @@ Public Class ctrlContactDetails
                 End If
 
             Catch ex As Exception
-
+                Dim objError As New RalnoTor.ErrorLogger
+                objError.ErrorLog(ex, "ContactDetails: Delete", "")
+                MessageBox.Show("The record could not be deleted." & vbCrLf & ex.Message, "Delete", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Me.mLoad()
             End Try
 
         End If
@@ -105,6 +109,8 @@ Public Class ctrlContactDetails
                 End If
             Catch ex As Exception
 
+            Finally
+                lfrmContactDetails.Dispose()
             End Try
         End If
     End Sub
@@ -121,6 +127,8 @@ Public Class ctrlContactDetails
 
         Catch ex As Exception
 
+        Finally
+            lfrmContactDetails.Dispose()
         End Try
 
     End Sub
@@ -207,6 +215,8 @@ Public Class ctrlContactDetails
 
                     Catch ex As Exception
 
+                    Finally
+                        lfrmContactDetails.Dispose()
                     End Try
                 End If
 
