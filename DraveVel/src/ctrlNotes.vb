@@ -130,7 +130,10 @@ Public Class ctrlNotes
           mLoad()
         End If
       Catch ex As Exception
-
+        Dim objErrorHandler As New ErrorLogger
+        objErrorHandler.ErrorLog(ex, "Notes: Delete", "")
+        MessageBox.Show("The note could not be deleted." & vbCr & vbCr & ex.Message, "Delete Note", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        mLoad(Me.isShowingHistory)
       End Try
     End If
 
