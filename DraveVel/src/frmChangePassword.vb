@@ -2,6 +2,7 @@ Imports RalnoTor
 
 Public Class frmChangePassword
     Dim objUser As RalnoTor.User
+    Dim blnCloseOnLoad As Boolean = False
 
     Public Sub New()
         InitializeComponent()
@@ -25,10 +26,16 @@ Public Class frmChangePassword
                 txtName.Text = objUser.UserName
             Else
                 MessageBox.Show("Error loading user!", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Me.Close()
+                blnCloseOnLoad = True
             End If
         Else
             MessageBox.Show("You may not change the BRIVOBEX password this way!", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            blnCloseOnLoad = True
+        End If
+    End Sub
+
+    Private Sub frmChangePassword_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If blnCloseOnLoad Then
             Me.Close()
         End If
     End Sub
@@ -51,7 +58,7 @@ Public Class frmChangePassword
                         Me.Close()
 
                     Catch ex As Exception
-
+                        MessageBox.Show("Error changing password: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End Try
 
 
