@@ -96,6 +96,7 @@ Public Class frmContactDetails
             Me.Close()
 
         Catch ex As Exception
+            MessageBox.Show("The record could not be saved." & vbCrLf & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
