@@ -65,6 +65,7 @@ Public Class frmUsers
             End With
 
         Catch ex As Exception
+            MsgBox(ex.Message)
 
         End Try
     End Sub
@@ -107,6 +108,7 @@ Public Class frmUsers
             Me.Close()
 
         Catch ex As Exception
+            MsgBox(ex.Message)
 
         End Try
     End Sub
@@ -123,7 +125,7 @@ Public Class frmUsers
                 initSubAgentCombo()
 
                 'Initialize Subagent
-                cmbSubagent.SelectedValue = objUser.SubAgent_sysref
+                If objUser IsNot Nothing Then cmbSubagent.SelectedValue = objUser.SubAgent_sysref
 
             Else
                 cmbSubagent.Enabled = False
