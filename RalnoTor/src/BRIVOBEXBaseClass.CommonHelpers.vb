@@ -138,8 +138,8 @@ Partial Public Class BRIVOBEXBaseClass
                 Dim ResultRow As DataRow = ResultTable.NewRow()
 
                 'inseamna ca e o baza SQLServer
-                Try : ResultRow("database") = currentConnectionString.Substring(currentConnectionString.IndexOf("Database=") + 9, currentConnectionString.Substring(currentConnectionString.IndexOf("Database=") + 9).IndexOf(";")) : Catch ex As Exception : End Try
-                Try : ResultRow("server") = currentConnectionString.Substring(currentConnectionString.IndexOf("Server=") + 7, currentConnectionString.Substring(currentConnectionString.IndexOf("Server=") + 7).IndexOf(";")) : Catch ex As Exception : End Try
+                Try : ResultRow("database") = GetSqlConnStrValue(currentConnectionString, "Database=", "Initial Catalog=") : Catch ex As Exception : End Try
+                Try : ResultRow("server") = GetSqlConnStrValue(currentConnectionString, "Server=", "Data Source=") : Catch ex As Exception : End Try
                 Try : ResultRow("user") = currentConnectionString.Substring(currentConnectionString.IndexOf("User ID=") + 8, currentConnectionString.Substring(currentConnectionString.IndexOf("User ID=") + 8).IndexOf(";")) : Catch ex As Exception : End Try
                 Try : ResultRow("password") = currentConnectionString.Substring(currentConnectionString.IndexOf("Password=") + 9, currentConnectionString.Substring(currentConnectionString.IndexOf("Password=") + 9).IndexOf(";")) : Catch ex As Exception : End Try
 
@@ -170,6 +170,14 @@ Partial Public Class BRIVOBEXBaseClass
         End Try
 
         Return ResultTable
+    End Function
+
+    Private Shared Function GetSqlConnStrValue(ByVal inConnStr As String, ByVal ParamArray inKeys() As String) As String
+        For Each key As String In inKeys
+            Dim pos As Integer = inConnStr.IndexOf(key)
+            If pos >= 0 Then Return inConnStr.Substring(pos + key.Length, inConnStr.Substring(pos + key.Length).IndexOf(";"))
+        Next
+        Throw New ArgumentException("Key not found.")
     End Function
 
     ''' <summary>
