@@ -74,8 +74,8 @@ Partial Public Class BRIVOBEXBaseClass
         If NVL(s, "").ToString.Trim <> "" Then
             s = s.Trim()
             ' The length must be a multiple of four, and only base64 characters may appear,
-            ' followed by up to three "=".
-            _return = (s.Length Mod 4 = 0) AndAlso Regex.IsMatch(s, "^[a-zA-Z0-9\+/]*={0,3}$", RegexOptions.None)
+            ' followed by up to two "=".
+            _return = (s.Length Mod 4 = 0) AndAlso Regex.IsMatch(s, "^[a-zA-Z0-9\+/]*={0,2}$", RegexOptions.None)
         End If
 
         Return _return
