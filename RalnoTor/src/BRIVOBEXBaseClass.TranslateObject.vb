@@ -353,12 +353,12 @@ Partial Public Class BRIVOBEXBaseClass
                                 ' A tab control swaps between Top_Left and Top_Right in both
                                 ' directions, so switching back to a left-to-right language
                                 ' restores the original side.
-                                If inObj.TabOrientation = TabOrientationEnum.Top_Right Then
-                                    inObj.TabOrientation = TabOrientationEnum.Top_Left
-                                End If
-                            Else
                                 If inObj.TabOrientation = TabOrientationEnum.Top_Left Then
                                     inObj.TabOrientation = TabOrientationEnum.Top_Right
+                                End If
+                            Else
+                                If inObj.TabOrientation = TabOrientationEnum.Top_Right Then
+                                    inObj.TabOrientation = TabOrientationEnum.Top_Left
                                 End If
                             End If
                         Catch ex As Exception
