@@ -333,7 +333,9 @@ Partial Public Class BRIVOBEXBaseClass
 
                         ' The folder's own Sysref is passed as the parent, so its children point
                         ' back to it.
+                        Dim rowsBefore As Integer = dtFileList.Rows.Count
                         BuildFolderFileList(subFolder, dtFileList, sysref, IIf(currentRelativePath = "", subFolder.Name, Path.Combine(currentRelativePath, subFolder.Name)), inBuildFileHash)
+                        sysref = sysref + (dtFileList.Rows.Count - rowsBefore)
 
                     End If
 
@@ -352,12 +354,16 @@ Partial Public Class BRIVOBEXBaseClass
         Dim uninst_string As String = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\"
 
         Dim clientApps As New List(Of AppInfo)
-        For Each appName In My.Computer.Registry.LocalMachine.OpenSubKey(uninst_string).GetSubKeyNames
-            ' Name or UnInstallPath is Nothing when the entry lacks that value. Only the one
-            ' LocalMachine view is read.
-            clientApps.Add(New AppInfo With {.Name = My.Computer.Registry.LocalMachine.OpenSubKey(uninst_string & appName & "\").GetValue("DisplayName"), _
-                                             .UnInstallPath = My.Computer.Registry.LocalMachine.OpenSubKey(uninst_string & appName & "\").GetValue("UninstallString")})
-        Next
+        Using uninstKey As RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey(uninst_string)
+            For Each appName In uninstKey.GetSubKeyNames
+                ' Name or UnInstallPath is Nothing when the entry lacks that value. Only the one
+                ' LocalMachine view is read.
+                Using appKey As RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey(uninst_string & appName & "\")
+                    clientApps.Add(New AppInfo With {.Name = appKey.GetValue("DisplayName"), _
+                                                     .UnInstallPath = appKey.GetValue("UninstallString")})
+                End Using
+            Next
+        End Using
 
         Return clientApps
     End Function
@@ -369,47 +375,63 @@ Partial Public Class BRIVOBEXBaseClass
 
 
         ' first add apps for current user
-        For Each appName In My.Computer.Registry.CurrentUser.OpenSubKey(uninst_string).GetSubKeyNames
-            Dim valueString As String = ""
-            Try
-                ' An entry without the value throws on ToString, is caught, and is skipped.
-                valueString = My.Computer.Registry.CurrentUser.OpenSubKey(uninst_string & appName & "\").GetValue(inValue).ToString()
+        Using uninstKey As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(uninst_string)
+            If uninstKey IsNot Nothing Then
+                For Each appName In uninstKey.GetSubKeyNames
+                    Dim valueString As String = ""
+                    Try
+                        ' An entry without the value throws on ToString, is caught, and is skipped.
+                        Using appKey As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(uninst_string & appName & "\")
+                            valueString = appKey.GetValue(inValue).ToString()
+                        End Using
 
-            Catch ex As Exception
+                    Catch ex As Exception
 
-            End Try
-            ' Duplicates are found case-sensitively. The final Sort makes the reading order of the
-            ' roots irrelevant.
-            If valueString <> "" AndAlso Not clientApps.Contains(valueString) Then clientApps.Add(valueString)
+                    End Try
+                    ' Duplicates are found case-sensitively. The final Sort makes the reading order of the
+                    ' roots irrelevant.
+                    If valueString <> "" AndAlso Not clientApps.Contains(valueString) Then clientApps.Add(valueString)
 
-        Next
+                Next
+            End If
+        End Using
 
         ' now all users apps:
-        For Each appName In My.Computer.Registry.LocalMachine.OpenSubKey(uninst_string).GetSubKeyNames
-            Dim valueString As String = ""
-            Try
-                valueString = My.Computer.Registry.LocalMachine.OpenSubKey(uninst_string & appName & "\").GetValue(inValue).ToString()
+        Using uninstKey As RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey(uninst_string)
+            For Each appName In uninstKey.GetSubKeyNames
+                Dim valueString As String = ""
+                Try
+                    Using appKey As RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey(uninst_string & appName & "\")
+                        valueString = appKey.GetValue(inValue).ToString()
+                    End Using
 
-            Catch ex As Exception
+                Catch ex As Exception
 
-            End Try
-            If valueString <> "" AndAlso Not clientApps.Contains(valueString) Then clientApps.Add(valueString)
+                End Try
+                If valueString <> "" AndAlso Not clientApps.Contains(valueString) Then clientApps.Add(valueString)
 
-        Next
+            Next
+        End Using
 
         ' now all users apps under Wow6432Node:
         uninst_string = "SOFTWARE\Wow6432Node\Microsoft\Windows\CurrentVersion\Uninstall\"
-        For Each appName In My.Computer.Registry.LocalMachine.OpenSubKey(uninst_string).GetSubKeyNames
-            Dim valueString As String = ""
-            Try
-                valueString = My.Computer.Registry.LocalMachine.OpenSubKey(uninst_string & appName & "\").GetValue(inValue).ToString()
+        Using uninstKey As RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey(uninst_string)
+            If uninstKey IsNot Nothing Then
+                For Each appName In uninstKey.GetSubKeyNames
+                    Dim valueString As String = ""
+                    Try
+                        Using appKey As RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey(uninst_string & appName & "\")
+                            valueString = appKey.GetValue(inValue).ToString()
+                        End Using
 
-            Catch ex As Exception
+                    Catch ex As Exception
 
-            End Try
-            If valueString <> "" AndAlso Not clientApps.Contains(valueString) Then clientApps.Add(valueString)
+                    End Try
+                    If valueString <> "" AndAlso Not clientApps.Contains(valueString) Then clientApps.Add(valueString)
 
-        Next
+                Next
+            End If
+        End Using
 
         clientApps.Sort()
 
@@ -661,7 +683,7 @@ Partial Public Class BRIVOBEXBaseClass
                 NamespaceCollection.Add(ns("Name").ToString())
             Next
         Catch e As ManagementException
-            Console.WriteLine("Exception = %1", e.Message)
+            Console.WriteLine("Exception = {0}", e.Message)
         End Try
 
         If NamespaceCollection.Count > 0 Then
