@@ -22,14 +22,19 @@ Partial Public Class BRIVOBEXBaseClass
         ' literals. A null name is treated as empty.
         Dim query As String = String.Format("select * from SqlServiceAdvancedProperty where SQLServiceType = 1 and PropertyName = '{0}' and ServiceName = '{1}'", If(propertyName, "").Replace("\", "\\").Replace("'", "\'"), If(serviceName, "").Replace("\", "\\").Replace("'", "\'"))
 
-        Dim wmi As New System.Management.ManagementObjectSearcher
-        wmi.Scope = New System.Management.ManagementScope(wmiNamespace)
-        wmi.Query = New System.Management.ObjectQuery(query)
+        Using wmi As New System.Management.ManagementObjectSearcher
+            wmi.Scope = New System.Management.ManagementScope(wmiNamespace)
+            wmi.Query = New System.Management.ObjectQuery(query)
 
-        ' If several objects match, the last one read wins.
-        For Each queryObj As System.Management.ManagementObject In wmi.Get()
-            propertyValue = queryObj.Item("PropertyStrValue").ToString()
-        Next
+            ' If several objects match, the last one read wins.
+            Using results As System.Management.ManagementObjectCollection = wmi.Get()
+                For Each queryObj As System.Management.ManagementObject In results
+                    Using queryObj
+                        propertyValue = queryObj.Item("PropertyStrValue").ToString()
+                    End Using
+                Next
+            End Using
+        End Using
         Return propertyValue
     End Function
 
@@ -121,7 +126,7 @@ Partial Public Class BRIVOBEXBaseClass
     ''' </summary>
     Public Shared Function GetLeftOffset(UserControl As Control) As Integer
         Dim left As Integer = 0
-        If TypeOf UserControl.Parent Is Form = False Then
+        If UserControl.Parent IsNot Nothing AndAlso (TypeOf UserControl.Parent Is Form = False) Then
             left = UserControl.Parent.Left
             left += GetLeftOffset(UserControl.Parent)
         End If
@@ -133,7 +138,7 @@ Partial Public Class BRIVOBEXBaseClass
     ''' </summary>
     Public Shared Function GetTopOffset(UserControl As Control) As Integer
         Dim top As Integer = 0
-        If TypeOf UserControl.Parent Is Form = False Then
+        If UserControl.Parent IsNot Nothing AndAlso (TypeOf UserControl.Parent Is Form = False) Then
             top = UserControl.Parent.Top
             top += GetTopOffset(UserControl.Parent)
         End If
@@ -218,10 +223,10 @@ Partial Public Class BRIVOBEXBaseClass
             ' Folders are created before any file is copied, so every target folder exists
             ' when File.Copy runs.
             For Each dirPath As String In Directory.GetDirectories(inSourcePath, "*", SearchOption.AllDirectories)
-                Directory.CreateDirectory(dirPath.Replace(inSourcePath, inDestinationPath))
+                Directory.CreateDirectory(inDestinationPath & dirPath.Substring(inSourcePath.Length))
             Next
             For Each newPath As String In Directory.GetFiles(inSourcePath, "*.*", SearchOption.AllDirectories)
-                File.Copy(newPath, newPath.Replace(inSourcePath, inDestinationPath), True)
+                File.Copy(newPath, inDestinationPath & newPath.Substring(inSourcePath.Length), True)
             Next
         End If
     End Sub
@@ -251,10 +256,11 @@ Partial Public Class BRIVOBEXBaseClass
             Dim waitingOnAccessString As String = Now.ToString & "|" & claimGUID
 
             Try
-                If lockstring = "" Then
-                    lockstring = waitingOnAccessString
-                    ' The pause gives a competing caller time to overwrite the claim. The
-                    ' check below then shows who won.
+                Dim current As String = lockstring
+                If current = "" Then
+                    Interlocked.CompareExchange(Of String)(lockstring, waitingOnAccessString, current)
+                    ' The claim is written only if no other caller changed the lock since it
+                    ' was read. The check below then shows who won.
                     Thread.Sleep(200)
                 Else
                     Dim lastime As DateTime = Now
