@@ -77,11 +77,12 @@ Partial Public Class BRIVOBEXBaseClass
         Next
         Dim MessageRef As String = ""
         TryDeleteFile(inXMLPath, MessageRef)
-        Dim objStreamWriter As New StreamWriter(inXMLPath)
-        Dim x As New XmlSerializer(inObject.GetType)
-        x.Serialize(objStreamWriter, inObject)
+        Using objStreamWriter As New StreamWriter(inXMLPath)
+            Dim x As New XmlSerializer(inObject.GetType)
+            x.Serialize(objStreamWriter, inObject)
 
-        objStreamWriter.Close()
+            objStreamWriter.Close()
+        End Using
     End Sub
 
 
@@ -90,12 +91,13 @@ Partial Public Class BRIVOBEXBaseClass
     ''' '''  </summary>
     Public Shared Sub DeSerialiseObjectFromXML(ByVal inXMLPath As String, ByRef outObject As Object)
         If File.Exists(inXMLPath) = True Then
-            Dim objStreamReader As StreamReader = New StreamReader(inXMLPath)
-            Dim x As XmlSerializer
-            x = New XmlSerializer(outObject.GetType)
-            outObject = x.Deserialize(objStreamReader)
+            Using objStreamReader As StreamReader = New StreamReader(inXMLPath)
+                Dim x As XmlSerializer
+                x = New XmlSerializer(outObject.GetType)
+                outObject = x.Deserialize(objStreamReader)
 
-            objStreamReader.Close()
+                objStreamReader.Close()
+            End Using
         End If
     End Sub
 
@@ -126,11 +128,12 @@ Partial Public Class BRIVOBEXBaseClass
         Next
         Dim MessageRef As String = ""
         TryDeleteFile(inDatPath, MessageRef)
-        Dim objStreamWriter As New FileStream(inDatPath, FileMode.Create)
-        Dim x As New BinaryFormatter
-        x.Serialize(objStreamWriter, inObject)
+        Using objStreamWriter As New FileStream(inDatPath, FileMode.Create)
+            Dim x As New BinaryFormatter
+            x.Serialize(objStreamWriter, inObject)
 
-        objStreamWriter.Close()
+            objStreamWriter.Close()
+        End Using
     End Sub
 
 
@@ -143,12 +146,13 @@ Partial Public Class BRIVOBEXBaseClass
             If objFileInfo.IsReadOnly = True Then
                 objFileInfo.IsReadOnly = False
             End If
-            Dim objStreamReader As New FileStream(inDatPath, FileMode.Open)
-            Dim x As BinaryFormatter
-            x = New BinaryFormatter
-            outObject = x.Deserialize(objStreamReader)
+            Using objStreamReader As New FileStream(inDatPath, FileMode.Open)
+                Dim x As BinaryFormatter
+                x = New BinaryFormatter
+                outObject = x.Deserialize(objStreamReader)
 
-            objStreamReader.Close()
+                objStreamReader.Close()
+            End Using
         End If
     End Sub
 
