@@ -10,8 +10,8 @@ Imports System.Windows.Forms
 Public Class BRIVOBEXUpdateTable
     ''' <summary>
     ''' Returns Nothing when every column in the script already exists in the table, True after a
-    ''' rebuild, and False on any exception. The history script file is read in every case, so a
-    ''' missing HistoryPath ends in False.
+    ''' rebuild, and False on any exception. The history script file is read only when HistoryPath
+    ''' is given.
     ''' </summary>
     Public Shared Function UpdateTable2(Path As String, Optional HistoryPath As String = Nothing, Optional inUseOracle As Boolean = False, Optional DoBackUp As Boolean = False) As Boolean?
         Try
@@ -21,17 +21,21 @@ Public Class BRIVOBEXUpdateTable
             If HistoryPath <> Nothing Then
                 hasHistoryScript = True
             End If
-            Dim sql As String = IO.File.ReadAllText(Path).Replace("GO", "")
+            Dim sql As String = Regex.Replace(IO.File.ReadAllText(Path), "^\s*GO\s*$", "", RegexOptions.Multiline)
             ' Turning ALTER into CREATE lets the script rebuild the table after it is dropped. The
             ' Substring cuts any header before the first CREATE TABLE and throws, which returns
             ' False, if there is none.
             sql = sql.Replace("ALTER TABLE", "CREATE TABLE")
             sql = sql.Substring(sql.IndexOf("CREATE TABLE"))
-            Dim sqlh As String = IO.File.ReadAllText(HistoryPath).Replace("GO", "")
-            sqlh = sqlh.Replace("ALTER TABLE", "CREATE TABLE")
-            sqlh = sqlh.Substring(sqlh.IndexOf("CREATE TABLE"))
+            Dim sqlh As String = ""
+            Dim HistoryTableName As String = ""
+            If hasHistoryScript Then
+                sqlh = Regex.Replace(IO.File.ReadAllText(HistoryPath), "^\s*GO\s*$", "", RegexOptions.Multiline)
+                sqlh = sqlh.Replace("ALTER TABLE", "CREATE TABLE")
+                sqlh = sqlh.Substring(sqlh.IndexOf("CREATE TABLE"))
+                HistoryTableName = GetSQLScriptName(sqlh)
+            End If
             Dim TableName = GetSQLScriptName(sql)
-            Dim HistoryTableName = GetSQLScriptName(sqlh)
             Dim OldTable = TableName
             ' With no history script, the history table is the table name plus "_History", e.g.
             ' Orders gives Orders_History.
@@ -43,9 +47,9 @@ Public Class BRIVOBEXUpdateTable
             Dim COn = GetConnectionString()
             Using SQLa As New SqlConnection(COn)
                 SQLa.Open()
-                ' A table that does not exist yet also counts as the same here, so the call
-                ' returns Nothing before any create step below runs.
-                If IsSQLSameAsTable(SQLa, sql) Then Return Nothing
+                ' The comparison runs only for an existing table, so a missing table goes on to
+                ' the create step below.
+                If CheckIFExists(SQLa, OldTable, "U") AndAlso IsSQLSameAsTable(SQLa, sql) Then Return Nothing
                 Dim tableExists = CheckIFExists(SQLa, OldTable, "U")
                 Dim historyExists = CheckIFExists(SQLa, OldHTable, "U")
                 If tableExists Then
@@ -68,7 +72,7 @@ Public Class BRIVOBEXUpdateTable
                         BulkDataInsert(OldHDT, COn)
                     End If
                 End If
-                If historyExists Then
+                If historyExists And (hasHistoryScript Or IO.File.Exists("HistoryTemplate.sql")) Then
                     Dim SQLh2 As String = ""
                     If IO.File.Exists("HistoryTemplate.sql") And hasHistoryScript = False Then
                         Dim Fields = ExtractFieldNames(sql, OldTable, SQLa)
@@ -82,6 +86,7 @@ Public Class BRIVOBEXUpdateTable
                     ' back after the new table is created.
                     BRIVOBEXBaseClass.DoSQLCmdWithConnectionString("DROP TABLE " & OldHTable, COn, Nothing, False, 60, "SQL", Nothing)
                     BRIVOBEXBaseClass.DoSQLCmdWithConnectionString(SQLh2, COn, Nothing, False, 60, "SQL", Nothing)
+                    OldHDT.TableName = OldHTable
                     BulkDataInsert(OldHDT, COn)
                 Else
                     If hasHistoryScript = True And historyExists = False Then
@@ -98,14 +103,14 @@ Public Class BRIVOBEXUpdateTable
                     ' A trigger is added only when the template exists, no trg_<table> trigger is
                     ' present, and the history table existed at the start.
                     If IO.File.Exists("TriggerTemplate.sql") And CheckIFExists(SQLa, "trg_" + OldTable, "TR") = False And historyExists Then
-                        Dim Trigger = IO.File.ReadAllText("TriggerTemplate.sql").ToString().Replace("$TableName", OldTable).Replace("$TableName_History", OldHTable)
+                        Dim Trigger = IO.File.ReadAllText("TriggerTemplate.sql").ToString().Replace("$TableName_History", OldHTable).Replace("$TableName", OldTable)
                         BRIVOBEXBaseClass.DoSQLCmdWithConnectionString(Trigger, COn, Nothing, False, 60, "SQL", Nothing)
                     End If
                 Else
                     If sql <> Nothing Then
                         BRIVOBEXBaseClass.DoSQLCmdWithConnectionString(sql, COn, Nothing, False, 60, "SQL", Nothing)
                         If IO.File.Exists("TriggerTemplate.sql") And CheckIFExists(SQLa, "trg_" + OldTable, "TR") = False And historyExists Then
-                            Dim Trigger = IO.File.ReadAllText("TriggerTemplate.sql").ToString().Replace("$TableName", OldTable).Replace("$TableName_History", OldHTable)
+                            Dim Trigger = IO.File.ReadAllText("TriggerTemplate.sql").ToString().Replace("$TableName_History", OldHTable).Replace("$TableName", OldTable)
                             BRIVOBEXBaseClass.DoSQLCmdWithConnectionString(Trigger, COn, Nothing, False, 60, "SQL", Nothing)
                         End If
                     End If
@@ -121,9 +126,9 @@ Public Class BRIVOBEXUpdateTable
     End Function
     Private Shared Function GetConnectionString() As String
         Dim CustomConnectionString = "Database=AppDatabase;Server=dbserver.example\sqltest;User ID=app_user;Password=<password>;Connect Timeout=240"
-        ' IIf evaluates both arguments, so the configuration lookup runs even when the value is
-        ' the literal "BRIVOBEXDefaultDB" and the built-in string is returned.
-        Return IIf(BRIVOBEXDefaultDB.Value <> "BRIVOBEXDefaultDB", ConfigurationManager.ConnectionStrings(BRIVOBEXDefaultDB.Value).ConnectionString, CustomConnectionString)
+        ' If evaluates only the chosen branch, so the configuration lookup is skipped when the
+        ' value is the literal "BRIVOBEXDefaultDB" and the built-in string is returned.
+        Return If(BRIVOBEXDefaultDB.Value <> "BRIVOBEXDefaultDB", ConfigurationManager.ConnectionStrings(BRIVOBEXDefaultDB.Value).ConnectionString, CustomConnectionString)
     End Function
     ''' <summary>
     ''' True when every field taken from the script is already a column, compared
@@ -167,12 +172,14 @@ Public Class BRIVOBEXUpdateTable
     Public Shared Function UpdateDB(SQL As String, v As Boolean) As Boolean
         Try
             Dim SQLa As New SqlConnection(GetConnectionString)
+            SQLa.Open()
             Dim sqlFile As String = IO.File.ReadAllText(SQL)
             Dim Transa As DbTransaction = SQLa.BeginTransaction(IsolationLevel.ReadCommitted)
-            Dim lines = sqlFile.Replace("GO", ";").Split(";")
+            Dim lines = Regex.Replace(sqlFile, "^\s*GO\s*$", ";", RegexOptions.Multiline).Split(";")
             For Each line As String In lines
                 BRIVOBEXBaseClass.DoSQLCmdWithConnectionString(line, SQLa.ConnectionString, Transa, False, 60, "SQL", Nothing)
             Next
+            Transa.Commit()
         Catch ex As Exception
             Return False
         End Try
@@ -181,8 +188,8 @@ Public Class BRIVOBEXUpdateTable
     ''' <summary>
     ''' Needs GetDataStructure.sql with $TableName and $Script placeholders and at least two
     ''' ';'-separated statements. The first runs as a command and the second must return field names
-    ''' in its first column. A semicolon inside the table script also splits here. A missing file or
-    ''' any error gives an empty array.
+    ''' in its first column. A semicolon inside the table script also splits here. A missing file
+    ''' gives an empty array, and any error is passed to the caller.
     ''' </summary>
     Public Shared Function ExtractFieldNames(Script As String, TableName As String, Con As SqlConnection) As String()
         Dim Result As New List(Of String)
@@ -207,6 +214,7 @@ Public Class BRIVOBEXUpdateTable
                 End Using
             End If
         Catch ex As Exception
+            Throw
 
         End Try
         Return Result.ToArray()
@@ -257,15 +265,15 @@ Public Class BRIVOBEXUpdateTable
                 Case "SYSTEM.DATETIME"
                     result.Append(" datetime")
                     defaultValueAdded = False
-                Case "SYSTEM.String"
-                    result.AppendFormat(" nvarchar({0})", table.Columns(i).MaxLength)
-                Case "SYSTEM.Single"
-                    result.Append(" Single")
+                Case "SYSTEM.STRING"
+                    result.AppendFormat(" nvarchar({0})", IIf(table.Columns(i).MaxLength = -1, "MAX", table.Columns(i).MaxLength))
+                Case "SYSTEM.SINGLE"
+                    result.Append(" real")
                     ID = True
-                Case "SYSTEM.Double"
-                    result.Append(" Double")
+                Case "SYSTEM.DOUBLE"
+                    result.Append(" float")
                     ID = True
-                Case "SYSTEM.Decimal"
+                Case "SYSTEM.DECIMAL"
                     result.AppendFormat(" Decimal(18, 6)")
                     ID = True
                 Case Else
@@ -279,7 +287,8 @@ Public Class BRIVOBEXUpdateTable
             Else
                 If table.Columns(i).DefaultValue IsNot Nothing Then
                     If defaultValueAdded Then
-                        If ID Then
+                        If IsDBNull(table.Columns(i).DefaultValue) Then
+                        ElseIf ID Then
                             resultS.AppendFormat(vbLf + "ALTER TABLE {0} ADD CONSTRAINT [DF_{0}_{1}]  Default ({2}) For [{1}];", table.TableName, table.Columns(i).ColumnName, table.Columns(i).DefaultValue)
                         Else
                             resultS.AppendFormat(vbLf + "ALTER TABLE {0} ADD CONSTRAINT [DF_{0}_{1}]  Default ('{2}') FOR [{1}];", table.TableName, table.Columns(i).ColumnName, table.Columns(i).DefaultValue)
@@ -328,6 +337,7 @@ Public Class BRIVOBEXUpdateTable
             result.Remove(result.Length - 1, 1)
         End If
         result.AppendFormat(")")
+        result.Append(resultS)
         Return result.ToString()
     End Function
     Public Shared Function UpdateSP(scriptFile As String, Optional inUseOracle As Boolean = False) As Boolean
@@ -345,7 +355,7 @@ Public Class BRIVOBEXUpdateTable
                 Else
                     TextSQL = TextSQL.Remove(0, TextSQL.IndexOf("ALTER PROCEDURE"))
                 End If
-                TextSQL = TextSQL.Replace("GO", "")
+                TextSQL = Regex.Replace(TextSQL, "^\s*GO\s*$", "", RegexOptions.Multiline)
                 BRIVOBEXBaseClass.DoSQLCmdWithConnectionString(TextSQL, constr, Nothing, False, 60, "SQL", Nothing)
                 con.Close()
             End Using
