@@ -129,6 +129,7 @@ Public Class RestAPI_Connector
             End Try
 
             httpResponse = request.GetResponse()
+            Using httpResponse
 
             Try
                 If _CallerObject IsNot Nothing Then
@@ -159,6 +160,7 @@ Public Class RestAPI_Connector
             Else
                 Return Nothing
             End If
+            End Using
 
         Catch ex As Exception
 
@@ -293,6 +295,7 @@ Public Class RestAPI_Connector
             End Try
 
             httpResponse = request.GetResponse()
+            Using httpResponse
 
             Try
                 If _CallerObject IsNot Nothing Then
@@ -322,6 +325,7 @@ Public Class RestAPI_Connector
             Else
                 Return Nothing
             End If
+            End Using
 
         Catch ex As Exception
 
