@@ -55,7 +55,7 @@ Public Class SCLFTPLib
             request.Credentials = New NetworkCredential(inUsername, inPassword)
 
             request.ContentLength = inFile.Length
-            request.ServicePoint.ConnectionLimit = inFile.Length
+            If inFile.Length > 0 Then request.ServicePoint.ConnectionLimit = inFile.Length
             ' Every setting must be in place before GetRequestStream, which opens the connection
             ' and logs in. Changing a setting after that throws.
             request.EnableSsl = inUseSSL
@@ -142,7 +142,7 @@ Public Class SCLFTPLib
             request.Credentials = New NetworkCredential(inUsername, inPassword)
 
             request.ContentLength = inFile.Length
-            request.ServicePoint.ConnectionLimit = inFile.Length
+            If inFile.Length > 0 Then request.ServicePoint.ConnectionLimit = inFile.Length
             request.EnableSsl = inUseSSL
             'Write inFile to the Request Stream.
             Using requestStream As IO.Stream = request.GetRequestStream()
@@ -236,6 +236,8 @@ Public Class SCLFTPLib
 
             'Create Target File Path
             If inServer.EndsWith("/") And inFile.StartsWith("/") Then
+                sTarget = inServer & inFile.Substring(1)
+            ElseIf inServer.EndsWith("/") Or inFile.StartsWith("/") Then
                 sTarget = inServer & inFile
             Else
                 sTarget = inServer & "/" & inFile
@@ -247,22 +249,25 @@ Public Class SCLFTPLib
             request.Method = System.Net.WebRequestMethods.Ftp.DownloadFile
             request.UsePassive = inUsePassive
             request.KeepAlive = inKeepAlive
-            ' This is ASCII transfer mode, so the server may translate line endings. The local
-            ' copy can differ byte for byte from the server copy.
-            request.UseBinary = False
+            ' This is binary transfer mode, so the local copy matches the server copy byte for
+            ' byte.
+            request.UseBinary = True
             request.Credentials = New NetworkCredential(inUsername, inPassword)
             request.EnableSsl = inUseSSL
 
             'Read the file and write it to the destination
-            Dim response As System.Net.FtpWebResponse = request.GetResponse()
-            Dim responseStream As IO.Stream = response.GetResponseStream()
-            ' File.Create truncates any existing file at this path.
-            Dim writeStream As IO.Stream = IO.File.Create(inDestinationFolder)
-            ' The data is copied straight to disk, so a large file is never held whole in memory.
-            responseStream.CopyTo(writeStream)
-            response.Close()
-            responseStream.Close()
-            writeStream.Close()
+            Using response As System.Net.FtpWebResponse = request.GetResponse()
+                Using responseStream As IO.Stream = response.GetResponseStream()
+                    ' File.Create truncates any existing file at this path.
+                    Using writeStream As IO.Stream = IO.File.Create(inDestinationFolder)
+                        ' The data is copied straight to disk, so a large file is never held whole in memory.
+                        responseStream.CopyTo(writeStream)
+                        response.Close()
+                        responseStream.Close()
+                        writeStream.Close()
+                    End Using
+                End Using
+            End Using
 
             Return True
 
@@ -293,6 +298,8 @@ Public Class SCLFTPLib
 
             'Create Target Folder
             If inServer.EndsWith("/") And inFolder.StartsWith("/") Then
+                sTarget = inServer & inFolder.Substring(1)
+            ElseIf inServer.EndsWith("/") Or inFolder.StartsWith("/") Then
                 sTarget = inServer & inFolder
             Else
                 sTarget = inServer & "/" & inFolder
@@ -392,6 +399,8 @@ Public Class SCLFTPLib
 
             'Create Target Folder
             If inServer.EndsWith("/") And inFolder.StartsWith("/") Then
+                sTarget = inServer & inFolder.Substring(1)
+            ElseIf inServer.EndsWith("/") Or inFolder.StartsWith("/") Then
                 sTarget = inServer & inFolder
             Else
                 sTarget = inServer & "/" & inFolder
@@ -437,6 +446,8 @@ Public Class SCLFTPLib
 
             'Create Target Folder
             If inServer.EndsWith("/") And inFolder.StartsWith("/") Then
+                sTarget = inServer & inFolder.Substring(1)
+            ElseIf inServer.EndsWith("/") Or inFolder.StartsWith("/") Then
                 sTarget = inServer & inFolder
             Else
                 sTarget = inServer & "/" & inFolder
@@ -483,6 +494,8 @@ Public Class SCLFTPLib
 
             'Create Target Folder
             If inServer.EndsWith("/") And inFolder.StartsWith("/") Then
+                sTarget = inServer & inFolder.Substring(1)
+            ElseIf inServer.EndsWith("/") Or inFolder.StartsWith("/") Then
                 sTarget = inServer & inFolder
             Else
                 sTarget = inServer & "/" & inFolder
@@ -528,6 +541,8 @@ Public Class SCLFTPLib
 
             'Create Target Folder
             If inServer.EndsWith("/") And inFolder.StartsWith("/") Then
+                sTarget = inServer & inFolder.Substring(1)
+            ElseIf inServer.EndsWith("/") Or inFolder.StartsWith("/") Then
                 sTarget = inServer & inFolder
             Else
                 sTarget = inServer & "/" & inFolder
@@ -575,6 +590,8 @@ Public Class SCLFTPLib
 
             'Create Target Folder
             If inServer.EndsWith("/") And inFolder.StartsWith("/") Then
+                sTarget = inServer & inFolder.Substring(1)
+            ElseIf inServer.EndsWith("/") Or inFolder.StartsWith("/") Then
                 sTarget = inServer & inFolder
             Else
                 sTarget = inServer & "/" & inFolder
@@ -593,12 +610,12 @@ Public Class SCLFTPLib
             Dim dt As New DataTable
             dt.Columns.Add("DirectoryName", GetType(System.String))
 
-            ' The loop ends when Peek reports end of stream. An empty listing gives an empty table
+            ' The loop ends at end of stream. An empty listing gives an empty table
             ' that still has its DirectoryName column.
-            Do While (responseReader.Peek() >= 0)
-                ' Each stored value starts with Environment.NewLine, so a listed entry "reports"
-                ' is stored as a line break followed by "reports", not as the bare name.
-                dt.Rows.Add(Environment.NewLine & responseReader.ReadLine)
+            Do While Not responseReader.EndOfStream
+                ' Each stored value is the bare name, so a listed entry "reports"
+                ' is stored as "reports".
+                dt.Rows.Add(responseReader.ReadLine)
             Loop
 
             responseReader.Close()
@@ -632,6 +649,8 @@ Public Class SCLFTPLib
 
             'Create Target Folder
             If inServer.EndsWith("/") And inFolder.StartsWith("/") Then
+                sTarget = inServer & inFolder.Substring(1)
+            ElseIf inServer.EndsWith("/") Or inFolder.StartsWith("/") Then
                 sTarget = inServer & inFolder
             Else
                 sTarget = inServer & "/" & inFolder
@@ -652,10 +671,10 @@ Public Class SCLFTPLib
             Dim dt As New DataTable
             dt.Columns.Add("DirectoryName", GetType(System.String))
 
-            Do While (responseReader.Peek() >= 0)
-                ' Each stored value starts with Environment.NewLine, as in the shorter overload,
-                ' so callers receive the name with a leading line break.
-                dt.Rows.Add(Environment.NewLine & responseReader.ReadLine)
+            Do While Not responseReader.EndOfStream
+                ' Each stored value is the bare name, as in the shorter overload,
+                ' so callers receive the name as listed.
+                dt.Rows.Add(responseReader.ReadLine)
             Loop
 
             responseReader.Close()
@@ -693,6 +712,8 @@ Public Class SCLFTPLib
 
             'Create Target Folder
             If inServer.EndsWith("/") And inFolder.StartsWith("/") Then
+                sTarget = inServer & inFolder.Substring(1)
+            ElseIf inServer.EndsWith("/") Or inFolder.StartsWith("/") Then
                 sTarget = inServer & inFolder
             Else
                 sTarget = inServer & "/" & inFolder
@@ -716,7 +737,7 @@ Public Class SCLFTPLib
             ' All lines are buffered and the reader is disposed before any row is added. An empty
             ' listing gives an empty FileName table.
             Using responseReader As New StreamReader(responseStream)
-                While responseReader.Peek() <> -1
+                While Not responseReader.EndOfStream
                     arrFiles.Add(responseReader.ReadLine())
                 End While
             End Using
@@ -761,6 +782,8 @@ Public Class SCLFTPLib
 
             'Create Target Folder
             If inServer.EndsWith("/") And inFolder.StartsWith("/") Then
+                sTarget = inServer & inFolder.Substring(1)
+            ElseIf inServer.EndsWith("/") Or inFolder.StartsWith("/") Then
                 sTarget = inServer & inFolder
             Else
                 sTarget = inServer & "/" & inFolder
@@ -784,7 +807,7 @@ Public Class SCLFTPLib
             Dim responseStream As IO.Stream = response.GetResponseStream()
 
             Using responseReader As New StreamReader(responseStream)
-                While responseReader.Peek() <> -1
+                While Not responseReader.EndOfStream
                     arrFiles.Add(responseReader.ReadLine())
                 End While
             End Using

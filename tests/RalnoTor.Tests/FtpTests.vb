@@ -25,8 +25,7 @@ Public Class FtpTests
         Dim names As DataTable = ftp.GetFileNamesInTargetDirectory(Server, folder, "anonymous", "guest", False)
         ' The server lists a folder's entries under the folder's name.
         Assert.Equal({"a.txt", "one.txt", "sub"}.Select(Function(n) folder.Substring(5) & "/" & n), names.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("FileName"))).OrderBy(Function(n) n))
-        ' Each listed folder comes with a line break before its name.
-        Assert.Contains(Environment.NewLine & folder.Substring(1), ftp.GetDirectories(Server, "/pub", "anonymous", "guest", False).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("DirectoryName"))))
+        Assert.Contains(folder.Substring(1), ftp.GetDirectories(Server, "/pub", "anonymous", "guest", False).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("DirectoryName"))))
 
         Assert.True(ftp.DownloadFile(local, Server, folder & "/a.txt", "anonymous", "guest"))
         Assert.Equal(content, File.ReadAllBytes(Path.Combine(local, "a.txt")))
@@ -37,7 +36,7 @@ Public Class FtpTests
         Assert.Contains("250", ftp.DeleteFile(Server, folder & "/one.txt", "anonymous", "guest", False, True))
         Assert.Contains("250", ftp.DeleteDirectory(Server, folder & "/sub", "anonymous", "guest", False, True))
         Assert.Contains("250", ftp.DeleteDirectory(Server, folder, "anonymous", "guest", False))
-        Assert.DoesNotContain(Environment.NewLine & folder.Substring(1), ftp.GetDirectories(Server, "/pub", "anonymous", "guest", False, True).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("DirectoryName"))))
+        Assert.DoesNotContain(folder.Substring(1), ftp.GetDirectories(Server, "/pub", "anonymous", "guest", False, True).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("DirectoryName"))))
     End Sub
 
     <Fact>
