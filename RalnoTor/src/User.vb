@@ -246,6 +246,7 @@ Public Class User
         Catch ex As Exception
             Dim mErr = New ErrorLogger
             mErr.ErrorLog(ex, "User: Insert", "")
+            Throw
         End Try
 
         Return mSysRef
@@ -272,6 +273,7 @@ Public Class User
         Catch ex As Exception
             Dim mErr = New ErrorLogger
             mErr.ErrorLog(ex, "User: Update", "")
+            Throw
         End Try
     End Sub
 
@@ -681,7 +683,7 @@ Public Class User
                     myFunction.SyncUserFunctions(tmpRow("SysRef"), inDefaultHasRights)
                 Next
 
-                Return False
+                Return inDefaultHasRights
             End If
 
         Catch ex As Exception

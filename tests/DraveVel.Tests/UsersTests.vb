@@ -251,6 +251,9 @@ Public Class UsersTests
         Dim own As UserFunctions = member.Functions.Single(Function(f) f.FunctionID = userFunction)
         own.UpdateUserRoleFuncMem(own.MembershipSysRef, True)
         Assert.True(BRIVOBEXBaseForm.GetRoleRights("Root", userFunction, "Per-user right", True))
+        ' A new right registered with rights by default is granted at once.
+        Assert.True(BRIVOBEXBaseForm.GetRoleRights("Root", userFunction & "_default", "Default right", True, True))
+        Assert.True(BRIVOBEXBaseForm.GetRoleRights("Root", userFunction & "_role", "Default role right", False, True))
     End Sub
 
     ' The forced log-off counts down and closes the application at zero.
