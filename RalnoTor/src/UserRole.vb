@@ -262,6 +262,7 @@ Public Class UserRole
         Catch ex As Exception
             Dim cErr = New ErrorLogger()
             cErr.ErrorLog(ex, "UserRole: Insert")
+            Throw
         End Try
 
         Return mSysRef
@@ -282,6 +283,7 @@ Public Class UserRole
         Catch ex As Exception
             Dim cErr = New ErrorLogger()
             cErr.ErrorLog(ex, "UserRole: Update")
+            Throw
         End Try
     End Function
 
@@ -336,8 +338,7 @@ Public Class UserRole
                 End If
             End If
             ' On a miss the function is registered if needed and synced into every role. This call
-            ' still returns False even when inDefaultHasRights is True, and the next call finds
-            ' the synced row.
+            ' returns inDefaultHasRights, and the next call finds the synced row.
             If foundOK = False Then
                 Dim tmpUserFunction As New UserFunctions
                 tmpUserFunction.LoadForFunctionID(inParentFunction, inFunctionID)
@@ -362,7 +363,7 @@ Public Class UserRole
                 For Each tmpRow As DataRow In dt.Rows
                     tmpUserFunction.SyncRoleFunctions(tmpRow("SysRef"), inDefaultHasRights)
                 Next
-                GetUserRoleRights = False
+                GetUserRoleRights = inDefaultHasRights
             End If
         Catch ex As Exception
             Dim cErr As New ErrorLogger
