@@ -246,6 +246,7 @@ Partial Public Class BRIVOBEXBaseForm_Material
 
         Dim tmpForm As New BRIVOBEXBaseForm
         tmpForm.ChangeControlMode(ContainingObject, inMode, inChangeFormStatus)
+        tmpForm.Dispose()
 
     End Sub
 

@@ -41,6 +41,7 @@ Partial Public Class BRIVOBEXBaseForm_Material
     ''' Without inSaveTemp, ".jpg" is appended to whatever name the dialog returns.
     ''' </summary>
     Public Function BRIVOBEXPrintForm(Optional ByVal inSaveTemp As Boolean = False) As String
+        If m_PrintBitmap IsNot Nothing Then m_PrintBitmap.Dispose()
         m_PrintBitmap = GetFormImage()
         If inSaveTemp = False Then
             Dim PrintSaveDialog As New SaveFileDialog
@@ -61,7 +62,8 @@ Partial Public Class BRIVOBEXBaseForm_Material
             ' The name has one-second resolution, following the pattern
             ' Screenshot_yyyyMMdd_HHmmss.jpg. Two captures within the same second write to the
             ' same file.
-            FileName = FileName + Date.Now.Year.ToString + Date.Now.Month.ToString.PadLeft(2, "0") + Date.Now.Day.ToString.PadLeft(2, "0") + "_" + Date.Now.Hour.ToString.PadLeft(2, "0") + Date.Now.Minute.ToString.PadLeft(2, "0") + Date.Now.Second.ToString.PadLeft(2, "0") + ".jpg"
+            Dim currentTime As Date = Date.Now
+            FileName = FileName + currentTime.Year.ToString + currentTime.Month.ToString.PadLeft(2, "0") + currentTime.Day.ToString.PadLeft(2, "0") + "_" + currentTime.Hour.ToString.PadLeft(2, "0") + currentTime.Minute.ToString.PadLeft(2, "0") + currentTime.Second.ToString.PadLeft(2, "0") + ".jpg"
             ImagePath = documentsFolder & dir & FileName
             m_PrintBitmap.Save(ImagePath, System.Drawing.Imaging.ImageFormat.Jpeg)
             Return ImagePath
@@ -83,6 +85,8 @@ Partial Public Class BRIVOBEXBaseForm_Material
         ' used while its HDC is held.
         formGraphics.ReleaseHdc(dc2)
         memoryGraphics.ReleaseHdc(dc1)
+        memoryGraphics.Dispose()
+        formGraphics.Dispose()
         Return MyImage
     End Function
 
@@ -172,7 +176,11 @@ Partial Public Class BRIVOBEXBaseForm_Material
         ' The loop runs backwards because removing a control shifts the indexes of those after it.
         For i As Integer = inParent.Controls.Count - 1 To 0 Step -1
             If inParent.Controls(i).Name.StartsWith("lbl_ShowToolTips_AUTO_") Then
-                inParent.Controls.Remove(inParent.Controls(i))
+                Dim marker As Control = inParent.Controls(i)
+                Dim markerFont As Font = marker.Font
+                inParent.Controls.Remove(marker)
+                marker.Dispose()
+                markerFont.Dispose()
             Else
                 If inParent.Controls(i).HasChildren Then HideToolTips(inParent.Controls(i))
             End If
@@ -199,8 +207,8 @@ Partial Public Class BRIVOBEXBaseForm_Material
                     ' added to map the position out one level. For example, a control at Left 100
                     ' and Width 80 inside a panel at Left 20 gets its marker at 100 + 80 + 20 - 14
                     ' = 186.
-                    lbl_ToolTip.Top = tmpControl.Top + IIf(inParent.Equals(inCreateControlsIn), 0, inParent.Top)
-                    lbl_ToolTip.Left = tmpControl.Left + tmpControl.Width + IIf(inParent.Equals(inCreateControlsIn), 0, inParent.Left) - 14
+                    lbl_ToolTip.Top = tmpControl.Top + IIf(inCreateControlsIn Is Nothing OrElse inParent.Equals(inCreateControlsIn), 0, inParent.Top)
+                    lbl_ToolTip.Left = tmpControl.Left + tmpControl.Width + IIf(inCreateControlsIn Is Nothing OrElse inParent.Equals(inCreateControlsIn), 0, inParent.Left) - 14
                     lbl_ToolTip.Visible = True
                     lbl_ToolTip.AutoSize = True
                     lbl_ToolTip.ForeColor = System.Drawing.Color.Blue
