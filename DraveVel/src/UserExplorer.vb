@@ -813,6 +813,7 @@ Public Class UserExplorer
 
                         Dim objFrm As New frmUsers(mHasSubagentFunctionality)
                         objFrm.ShowDialog()
+                        objFrm.Dispose()
                         objFrm = Nothing
 
                     Else
@@ -825,6 +826,7 @@ Public Class UserExplorer
 
                                 Dim objFrmURM As New InsertUserRoleMembership(listUsers(x))
                                 objFrmURM.ShowDialog()
+                                objFrmURM.Dispose()
                                 objFrmURM = Nothing
 
                             End If
@@ -841,6 +843,7 @@ Public Class UserExplorer
 
                         Dim objFrmRoles As New frmRoles
                         objFrmRoles.ShowDialog()
+                        objFrmRoles.Dispose()
                         objFrmRoles = Nothing
 
                     End If
@@ -945,6 +948,7 @@ Public Class UserExplorer
 
                     End If
 
+                    objFrm.Dispose()
                     objFrm = Nothing
 
                 Else
@@ -963,6 +967,7 @@ Public Class UserExplorer
 
                 End If
 
+                objFrm.Dispose()
                 objFrm = Nothing
 
         End Select
