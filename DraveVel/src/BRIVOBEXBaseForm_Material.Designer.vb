@@ -184,7 +184,7 @@ Partial Class BRIVOBEXBaseForm_Material
         Me.BrivobexPanel_FormBorder.Location = New System.Drawing.Point(0, 0)
         Me.BrivobexPanel_FormBorder.Name = "BrivobexPanel_FormBorder"
         Me.BrivobexPanel_FormBorder.Size = New System.Drawing.Size(853, 517)
-        Me.BrivobexPanel_FormBorder.TabIndex = HTBOTTOM
+        Me.BrivobexPanel_FormBorder.TabIndex = 15
         Me.BrivobexPanel_FormBorder.TransparentClicks = True
         '
         'StatusStrip1
@@ -331,7 +331,7 @@ Partial Class BRIVOBEXBaseForm_Material
         Me.Panel2.Location = New System.Drawing.Point(1, 1)
         Me.Panel2.Name = "Panel2"
         Me.Panel2.Size = New System.Drawing.Size(851, 36)
-        Me.Panel2.TabIndex = HTTOPRIGHT
+        Me.Panel2.TabIndex = 14
         Me.Panel2.TransparentClicks = False
         '
         'btnCloseWhite
