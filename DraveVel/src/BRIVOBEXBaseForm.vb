@@ -370,7 +370,6 @@ Public Class BRIVOBEXBaseForm
 
                                 If tmpObj.HasChildren Then
                                     For Each tmpObj1 In tmpObj.Controls
-                                        tmpObj1.GetType.Name.ToString()
                                         ' Children are assumed to be either a RichTextBoxPrintCtrl
                                         ' or a ToolStrip. Any other child type fails the ToolStrip
                                         ' cast with InvalidCastException.
@@ -385,7 +384,6 @@ Public Class BRIVOBEXBaseForm
 
                                 If tmpObj.HasChildren Then
                                     For Each tmpObj1 In tmpObj.Controls
-                                        tmpObj1.GetType.Name.ToString()
                                         If tmpObj1.GetType.Name = "RichTextBoxPrintCtrl" Then
                                             CType(tmpObj1, RichTextBox).ReadOnly = False
                                         Else

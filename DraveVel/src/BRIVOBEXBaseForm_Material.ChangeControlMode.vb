@@ -228,7 +228,6 @@ Partial Class BRIVOBEXBaseForm_Material
                         If Not inMode = ObjectStatus.Edit And Not inMode = ObjectStatus.Add Then
                             If obj.HasChildren Then
                                 For Each subctrl As Object In obj.Controls
-                                    Dim str As String = subctrl.GetType.Name.ToString
                                     ' The editor child is matched by type name and cast to
                                     ' RichTextBox. Every other child is cast to ToolStrip, so a
                                     ' child of any other type throws InvalidCastException.
@@ -242,7 +241,6 @@ Partial Class BRIVOBEXBaseForm_Material
                         Else
                             If obj.HasChildren Then
                                 For Each subctrl As Object In obj.Controls
-                                    Dim str As String = subctrl.GetType.Name.ToString
                                     If subctrl.GetType.Name = "RichTextBoxPrintCtrl" Then
                                         CType(subctrl, RichTextBox).ReadOnly = False
                                     Else

@@ -772,12 +772,12 @@ Public Class BRIVOBEXBaseGrid
 
     Private Sub Grid_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Grid.MouseClick
         If e.Clicks = 1 Then
-            Dim this As UIElement = Grid.DisplayLayout.UIElement.ElementFromPoint(New Point(e.X, e.Y))
+            Dim clickedElement As UIElement = Grid.DisplayLayout.UIElement.ElementFromPoint(New Point(e.X, e.Y))
 
             ' Over headers or empty space there is no row context, so gridRow is Nothing and no
             ' click event is raised.
-            Dim gridRow As UltraGridRow = CType(this.GetContext(GetType(UltraGridRow)), UltraGridRow)
-            Dim gridCell As UltraGridCell = CType(this.GetContext(GetType(UltraGridCell)), UltraGridCell)
+            Dim gridRow As UltraGridRow = CType(clickedElement.GetContext(GetType(UltraGridRow)), UltraGridRow)
+            Dim gridCell As UltraGridCell = CType(clickedElement.GetContext(GetType(UltraGridCell)), UltraGridCell)
             Dim bIsRightClick As Boolean = False
             If e.Button = System.Windows.Forms.MouseButtons.Right Then
                 bIsRightClick = True
@@ -821,13 +821,13 @@ Public Class BRIVOBEXBaseGrid
 
         If e.Clicks = 2 Then
 
-            Dim this As UIElement = Grid.DisplayLayout.UIElement.ElementFromPoint(New Point(e.X, e.Y))
+            Dim clickedElement As UIElement = Grid.DisplayLayout.UIElement.ElementFromPoint(New Point(e.X, e.Y))
             ' The type name is compared as a string, so only a plain row or cell qualifies. A
             ' group-by row has the type name "UltraGridGroupByRow" and does not raise the
             ' double-click event.
-            If this.SelectableItem IsNot Nothing AndAlso (this.SelectableItem.GetType().Name = "UltraGridRow" Or this.SelectableItem.GetType().Name = "UltraGridCell") Then
-                Dim gridRow As UltraGridRow = CType(this.GetContext(GetType(UltraGridRow)), UltraGridRow)
-                Dim gridCell As UltraGridCell = CType(this.GetContext(GetType(UltraGridCell)), UltraGridCell)
+            If clickedElement.SelectableItem IsNot Nothing AndAlso (clickedElement.SelectableItem.GetType().Name = "UltraGridRow" Or clickedElement.SelectableItem.GetType().Name = "UltraGridCell") Then
+                Dim gridRow As UltraGridRow = CType(clickedElement.GetContext(GetType(UltraGridRow)), UltraGridRow)
+                Dim gridCell As UltraGridCell = CType(clickedElement.GetContext(GetType(UltraGridCell)), UltraGridCell)
                 If gridRow IsNot Nothing Then
                     RaiseEvent BRIVOBEXGridDoubleClick(gridRow, gridCell, e)
                 End If
@@ -1249,45 +1249,41 @@ Public Class BRIVOBEXBaseGrid
     End Sub
 
     Private Function DoCSVExport(ByVal strFile As String) As Boolean
-        Dim retValue As Boolean = False
 
         ' Create an instance of the StreamWriter class to write text to a file.
         Dim sw = System.IO.File.CreateText(strFile)
         Try
 
-        Dim wholeline As String = ""
-        Dim i, j As Integer
+            Dim wholeline As String = ""
+            Dim i, j As Integer
 
-        Dim dt As DataTable = New DataTable
-        ' DoCSVExport needs DataSource to be a DataTable. It writes that table's columns and rows
-        ' in table order, so grid sorting, filters and hidden columns do not apply.
-        dt = Grid.DataSource
+            ' DoCSVExport needs DataSource to be a DataTable. It writes that table's columns and rows
+            ' in table order, so grid sorting, filters and hidden columns do not apply.
+            Dim dt As DataTable = Grid.DataSource
 
-        'Export the column headers
-        For i = 0 To (dt.Columns.Count - 1)
-            With dt.Columns(i)
-                wholeline = wholeline & .ColumnName.Trim & ","
-            End With
-        Next
-        ' The first line holds the column names. The trailing comma is trimmed off each line.
-        sw.WriteLine(wholeline.TrimEnd(","))
-        wholeline = ""
-
-        For i = 0 To (dt.Rows.Count - 1)
-            For j = 0 To (dt.Columns.Count - 1)
-                wholeline = wholeline & CsvField(dt.Rows(i).Item(j).ToString) & ","
+            'Export the column headers
+            For i = 0 To (dt.Columns.Count - 1)
+                With dt.Columns(i)
+                    wholeline = wholeline & .ColumnName.Trim & ","
+                End With
             Next
+            ' The first line holds the column names. The trailing comma is trimmed off each line.
             sw.WriteLine(wholeline.TrimEnd(","))
             wholeline = ""
-        Next
+
+            For i = 0 To (dt.Rows.Count - 1)
+                For j = 0 To (dt.Columns.Count - 1)
+                    wholeline = wholeline & CsvField(dt.Rows(i).Item(j).ToString) & ","
+                Next
+                sw.WriteLine(wholeline.TrimEnd(","))
+                wholeline = ""
+            Next
 
         Finally
             ' Close the file
             sw.Close()
         End Try
-        retValue = True
-
-        Return retValue
+        Return True
     End Function
 
     Private Function CsvField(ByVal value As String) As String

@@ -178,22 +178,22 @@ Public Class BRIVOBEXExcelReaderWriter
             connection.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & inFilePath & ";Extended Properties=""Excel 8.0;HDR=YES;IMEX=1"";"
         End If
         Try
-        connection.Open()
+            connection.Open()
 
-        Dim command As New System.Data.OleDb.OleDbCommand
-        command.Connection = connection
-        command.CommandType = System.Data.CommandType.Text
-        ' Stripping "]" keeps the name from closing the bracketed identifier early. The trailing
-        ' "$" selects the whole worksheet.
-        command.CommandText = "SELECT * FROM [" & Replace(inSheetName, "]", "") & "$]"
-        Dim adapter As New System.Data.OleDb.OleDbDataAdapter(command)
+            Dim command As New System.Data.OleDb.OleDbCommand
+            command.Connection = connection
+            command.CommandType = System.Data.CommandType.Text
+            ' Stripping "]" keeps the name from closing the bracketed identifier early. The trailing
+            ' "$" selects the whole worksheet.
+            command.CommandText = "SELECT * FROM [" & Replace(inSheetName, "]", "") & "$]"
+            Dim adapter As New System.Data.OleDb.OleDbDataAdapter(command)
 
-        adapter.Fill(excel)
-        If excel.Tables.Count > 0 Then
-            Return excel.Tables(0)
-        End If
+            adapter.Fill(excel)
+            If excel.Tables.Count > 0 Then
+                Return excel.Tables(0)
+            End If
 
-        Return New DataTable
+            Return New DataTable
 
         Finally
             connection.Dispose()

@@ -21,17 +21,17 @@ Public Class BRIVOBEXQueryControl
         If e.KeyCode = Keys.F5 Then
             grdResult.DataSource = Nothing
             Try
-                Dim strQueryStart As String = txtQuery.Text.Trim.ToUpper
-                If strQueryStart.StartsWith("UPDATE") And LoggedUser.CurrentUser.UserName = "BRIVOBEX" Then
+                Dim upperQuery As String = txtQuery.Text.Trim.ToUpper
+                If upperQuery.StartsWith("UPDATE") And LoggedUser.CurrentUser.UserName = "BRIVOBEX" Then
 
                     DoSQLCmd(txtQuery.Text, Nothing, strConnectionName, True, 60, _RoutingAPISettings, "ConnectionString")
                     MessageBox.Show("Update Complete!", "Update Complete!", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
-                ElseIf strQueryStart.StartsWith("INSERT") And LoggedUser.CurrentUser.UserName = "BRIVOBEX" Then
+                ElseIf upperQuery.StartsWith("INSERT") And LoggedUser.CurrentUser.UserName = "BRIVOBEX" Then
                     DoSQLCmd(txtQuery.Text, Nothing, strConnectionName, True, 60, _RoutingAPISettings, "ConnectionString")
 
                     MessageBox.Show("Insert Complete!", "Insert Complete!", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                ElseIf LoggedUser.CurrentUser.UserName <> "BRIVOBEX" AndAlso (strQueryStart.StartsWith("UPDATE") OrElse strQueryStart.StartsWith("INSERT") OrElse strQueryStart.StartsWith("DELETE") OrElse strQueryStart.StartsWith("DROP")) Then
+                ElseIf LoggedUser.CurrentUser.UserName <> "BRIVOBEX" AndAlso (upperQuery.StartsWith("UPDATE") OrElse upperQuery.StartsWith("INSERT") OrElse upperQuery.StartsWith("DELETE") OrElse upperQuery.StartsWith("DROP")) Then
                     dtRusult = New DataTable
                     MessageBox.Show("Data changes are not permitted for this user.", "Not Permitted", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Else

@@ -507,8 +507,9 @@ Public Class BRIVOBEXTextBox
             inString = e.KeyChar
             specialFound = False
 
-            ' Backspace (character 8) always passes, so the user can delete under any filter.
-            If Asc(inString) <> 8 AndAlso Asc(inString) <> 3 AndAlso Asc(inString) <> 22 AndAlso Asc(inString) <> 24 Then 'Special case for Backspace, Ctrl+C, Ctrl+V and Ctrl+X
+            ' Backspace (character 8) and Ctrl+C, Ctrl+V and Ctrl+X (3, 22 and 24) always pass, so
+            ' the user can delete, copy, paste and cut under any filter.
+            If Asc(inString) <> 8 AndAlso Asc(inString) <> 3 AndAlso Asc(inString) <> 22 AndAlso Asc(inString) <> 24 Then
                 If _CharFilter = CharFilterting.AlphaOnly Then
                     ' Only ASCII letters match, so accented letters are rejected.
                     If System.Text.RegularExpressions.Regex.IsMatch(inString, "^[A-Za-z]") = False Then

@@ -356,8 +356,8 @@ Imports RalnoTor
             T = GetList2(tmpCommand)
 
         Catch e As Exception
-            Dim t1 As New ErrorLogger
-            t1.ErrorLog(e, Me.ToString() & ": GetDistinctDescription")
+            Dim objError As New ErrorLogger
+            objError.ErrorLog(e, Me.ToString() & ": GetDistinctDescription")
         End Try
         Return T
     End Function
@@ -375,8 +375,8 @@ Imports RalnoTor
             T = GetList2(tmpCommand)
 
         Catch e As Exception
-            Dim t1 As New ErrorLogger
-            t1.ErrorLog(e, ": GetContactDetails")
+            Dim objError As New ErrorLogger
+            objError.ErrorLog(e, ": GetContactDetails")
         End Try
         Return T
     End Function
