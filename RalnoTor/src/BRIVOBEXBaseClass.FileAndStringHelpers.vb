@@ -158,9 +158,9 @@ Partial Public Class BRIVOBEXBaseClass
         inContains = NVL(inContains, "").ToString().Trim()
         If inIgnoreWhiteSpaces Then
             inString = inString.ToString().Replace(" ", "").Replace(vbNewLine, "")
-            inContains = inContains.ToString().Replace(" ", "").Replace(vbNewLine, "")
+            inContains = inContains.Replace(" ", "").Replace(vbNewLine, "")
         End If
-        Return (inString.ToString.IndexOf(inContains.ToString(), StringComparison.OrdinalIgnoreCase) > -1)
+        Return (inString.ToString.IndexOf(inContains, StringComparison.OrdinalIgnoreCase) > -1)
     End Function
 
 #End Region
@@ -187,10 +187,10 @@ Partial Public Class BRIVOBEXBaseClass
         inStartsWith = NVL(inStartsWith, "").ToString().Trim()
         If inIgnoreWhiteSpaces Then
             inString = inString.ToString().Replace(" ", "").Replace(vbNewLine, "")
-            inStartsWith = inStartsWith.ToString().Replace(" ", "").Replace(vbNewLine, "")
+            inStartsWith = inStartsWith.Replace(" ", "").Replace(vbNewLine, "")
         End If
         ' An empty prefix always matches.
-        Return (inString.ToString.StartsWith(inStartsWith.ToString, StringComparison.OrdinalIgnoreCase))
+        Return (inString.ToString.StartsWith(inStartsWith, StringComparison.OrdinalIgnoreCase))
     End Function
 
 #End Region
@@ -202,10 +202,10 @@ Partial Public Class BRIVOBEXBaseClass
         inEndsWith = NVL(inEndsWith, "").ToString().Trim()
         If inIgnoreWhiteSpaces Then
             inString = inString.ToString().Replace(" ", "").Replace(vbNewLine, "")
-            inEndsWith = inEndsWith.ToString().Replace(" ", "").Replace(vbNewLine, "")
+            inEndsWith = inEndsWith.Replace(" ", "").Replace(vbNewLine, "")
         End If
         ' An empty suffix always matches.
-        Return (inString.ToString.EndsWith(inEndsWith.ToString, StringComparison.OrdinalIgnoreCase))
+        Return (inString.ToString.EndsWith(inEndsWith, StringComparison.OrdinalIgnoreCase))
     End Function
 
 #End Region

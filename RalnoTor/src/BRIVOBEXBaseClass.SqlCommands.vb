@@ -456,16 +456,9 @@ Partial Public Class BRIVOBEXBaseClass
     ''' </summary>
     Public Shared Function SCLdbExecuteDataset(ByVal inQueryType As SCLdbQueryType, ByRef inDB As Database, ByRef indbC As DbCommand, Optional ByVal Params As [Object](,) = Nothing) As DataSet
 
-        Dim DS As New DataSet
-
-        DS = inDB.ExecuteDataSet(indbC)
-
-        Return DS
+        Return inDB.ExecuteDataSet(indbC)
     End Function
     Public Shared Function SCLdbExecuteScalar(ByVal inQueryType As SCLdbQueryType, ByRef inDB As Database, ByRef indbC As DbCommand) As Object
-
-        Dim ds As New DataSet
-        Dim scalar As Object = -1
 
         ' ExecuteScalar gives the first column of the first row. It returns Nothing when there are
         ' no rows, and DBNull when that value is null.
@@ -477,7 +470,6 @@ Partial Public Class BRIVOBEXBaseClass
     ''' </summary>
     Public Shared Function SCLdbExecuteNonQuery(ByVal inQueryType As SCLdbQueryType, ByRef inDB As Database, ByRef indbC As DbCommand) As Boolean
 
-        Dim ds As New DataSet
         Return inDB.ExecuteNonQuery(indbC)
     End Function
 

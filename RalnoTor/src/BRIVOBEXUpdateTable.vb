@@ -103,14 +103,14 @@ Public Class BRIVOBEXUpdateTable
                     ' A trigger is added only when the template exists, no trg_<table> trigger is
                     ' present, and the history table existed at the start.
                     If IO.File.Exists("TriggerTemplate.sql") And CheckIFExists(SQLa, "trg_" + OldTable, "TR") = False And historyExists Then
-                        Dim Trigger = IO.File.ReadAllText("TriggerTemplate.sql").ToString().Replace("$TableName_History", OldHTable).Replace("$TableName", OldTable)
+                        Dim Trigger = IO.File.ReadAllText("TriggerTemplate.sql").Replace("$TableName_History", OldHTable).Replace("$TableName", OldTable)
                         BRIVOBEXBaseClass.DoSQLCmdWithConnectionString(Trigger, COn, Nothing, False, 60, "SQL", Nothing)
                     End If
                 Else
                     If sql <> Nothing Then
                         BRIVOBEXBaseClass.DoSQLCmdWithConnectionString(sql, COn, Nothing, False, 60, "SQL", Nothing)
                         If IO.File.Exists("TriggerTemplate.sql") And CheckIFExists(SQLa, "trg_" + OldTable, "TR") = False And historyExists Then
-                            Dim Trigger = IO.File.ReadAllText("TriggerTemplate.sql").ToString().Replace("$TableName_History", OldHTable).Replace("$TableName", OldTable)
+                            Dim Trigger = IO.File.ReadAllText("TriggerTemplate.sql").Replace("$TableName_History", OldHTable).Replace("$TableName", OldTable)
                             BRIVOBEXBaseClass.DoSQLCmdWithConnectionString(Trigger, COn, Nothing, False, 60, "SQL", Nothing)
                         End If
                     End If

@@ -466,7 +466,7 @@ Public Class BRIVOBEXWebserviceConnector
 
                 For Each pt As PortType In sc_service.PortTypes
                     For Each op As Web.Services.Description.Operation In pt.Operations
-                        If op.Name.ToString.Trim = inMethodName.ToString.Trim Then
+                        If op.Name.Trim = inMethodName.Trim Then
                             Dim s_input_message_name As String = op.Messages.Input.Message.Name
                             Dim s_output_message_name As String = op.Messages.Output.Message.Name
 
@@ -491,7 +491,7 @@ Public Class BRIVOBEXWebserviceConnector
                                 End Try
                                 If Not sc_element1 Is Nothing Then
                                     Dim s_element_name As String = NVL(sc_element1.Name, "")
-                                    If sc_element1.Name.ToString.Trim = s_input_element_name.ToString.Trim Or sc_element1.Name.ToString.Trim = s_output_element_name.ToString.Trim Then
+                                    If sc_element1.Name.Trim = s_input_element_name.Trim Or sc_element1.Name.Trim = s_output_element_name.Trim Then
                                         'Rereive Namespace for Input
                                         Try
                                             out_method_namespace = sc_element1.QualifiedName.Namespace
@@ -537,7 +537,7 @@ Public Class BRIVOBEXWebserviceConnector
 
                                                         dr.Item("Complex") = CheckComplex(xse_sequence_element.SchemaTypeName.Name)
                                                         dr.Item("Value") = ""
-                                                        dr.Item("Type") = IIf(sc_element1.Name.ToString.Trim = s_input_element_name.ToString.Trim, "Input", "Output")
+                                                        dr.Item("Type") = IIf(sc_element1.Name.Trim = s_input_element_name.Trim, "Input", "Output")
 
                                                         If dr.Item("Complex") = True And Not dr.Item("DataType") = "Undefined" Then 'CONSTRUCT NEW SUBOBECT - ONE LEVEL ONLY
                                                             Dim dt_subtable As DataTable = GetObjectDefinition(dr.Item("DataType"))
@@ -571,7 +571,7 @@ Public Class BRIVOBEXWebserviceConnector
 
                                             dr.Item("Complex") = CheckComplex(sc_element1.SchemaTypeName.Name)
                                             dr.Item("Value") = ""
-                                            dr.Item("Type") = IIf(sc_element1.Name.ToString.Trim = s_input_element_name.ToString.Trim, "Input", "Output")
+                                            dr.Item("Type") = IIf(sc_element1.Name.Trim = s_input_element_name.Trim, "Input", "Output")
 
                                             If dr.Item("Complex") = True Then 'CONSTRUCT NEW SUBOBECT - ONE LEVEL ONLY
                                                 Dim dt_subtable As DataTable = GetObjectDefinition(dr.Item("DataType"))

@@ -131,35 +131,35 @@ Public Class RestAPI_Connector
             httpResponse = request.GetResponse()
             Using httpResponse
 
-            Try
-                If _CallerObject IsNot Nothing Then
-                    _CallerObject.AddDebugLog("INFO", "HttpResponse.StatusCode: " & httpResponse.StatusCode.ToString(), "", "RestAPI_Connector", "ExecuteCall_POST")
-                End If
-            Catch ex As Exception
-
-            End Try
-
-
-            'Process the response
-            If Convert.ToInt32(httpResponse.StatusCode) >= 200 And Convert.ToInt32(httpResponse.StatusCode) <= 299 Then
-
-                responseStream = httpResponse.GetResponseStream()
-                streamReader = New StreamReader(responseStream)
-                Dim json = streamReader.ReadToEnd()
-                httpResponse.Close()
-
                 Try
                     If _CallerObject IsNot Nothing Then
-                        _CallerObject.AddDebugLog("INFO", "Response: " & json, "", "RestAPI_Connector", "ExecuteCall_POST")
+                        _CallerObject.AddDebugLog("INFO", "HttpResponse.StatusCode: " & httpResponse.StatusCode.ToString(), "", "RestAPI_Connector", "ExecuteCall_POST")
                     End If
                 Catch ex As Exception
 
                 End Try
-                Return json
 
-            Else
-                Return Nothing
-            End If
+
+                'Process the response
+                If Convert.ToInt32(httpResponse.StatusCode) >= 200 And Convert.ToInt32(httpResponse.StatusCode) <= 299 Then
+
+                    responseStream = httpResponse.GetResponseStream()
+                    streamReader = New StreamReader(responseStream)
+                    Dim json = streamReader.ReadToEnd()
+                    httpResponse.Close()
+
+                    Try
+                        If _CallerObject IsNot Nothing Then
+                            _CallerObject.AddDebugLog("INFO", "Response: " & json, "", "RestAPI_Connector", "ExecuteCall_POST")
+                        End If
+                    Catch ex As Exception
+
+                    End Try
+                    Return json
+
+                Else
+                    Return Nothing
+                End If
             End Using
 
         Catch ex As Exception
@@ -297,34 +297,34 @@ Public Class RestAPI_Connector
             httpResponse = request.GetResponse()
             Using httpResponse
 
-            Try
-                If _CallerObject IsNot Nothing Then
-                    _CallerObject.AddDebugLog("INFO", "HttpResponse.StatusCode: " & httpResponse.StatusCode.ToString(), "", "RestAPI_Connector", "ExecuteCall_GET")
-                End If
-            Catch ex As Exception
-
-            End Try
-
-            'Process the response
-            If Convert.ToInt32(httpResponse.StatusCode) >= 200 And Convert.ToInt32(httpResponse.StatusCode) <= 299 Then
-
-                responseStream = httpResponse.GetResponseStream()
-                streamReader = New StreamReader(responseStream)
-                Dim json = streamReader.ReadToEnd()
-                httpResponse.Close()
-
                 Try
                     If _CallerObject IsNot Nothing Then
-                        _CallerObject.AddDebugLog("INFO", "Response: " & json, "", "RestAPI_Connector", "ExecuteCall_GET")
+                        _CallerObject.AddDebugLog("INFO", "HttpResponse.StatusCode: " & httpResponse.StatusCode.ToString(), "", "RestAPI_Connector", "ExecuteCall_GET")
                     End If
                 Catch ex As Exception
 
                 End Try
-                Return json
 
-            Else
-                Return Nothing
-            End If
+                'Process the response
+                If Convert.ToInt32(httpResponse.StatusCode) >= 200 And Convert.ToInt32(httpResponse.StatusCode) <= 299 Then
+
+                    responseStream = httpResponse.GetResponseStream()
+                    streamReader = New StreamReader(responseStream)
+                    Dim json = streamReader.ReadToEnd()
+                    httpResponse.Close()
+
+                    Try
+                        If _CallerObject IsNot Nothing Then
+                            _CallerObject.AddDebugLog("INFO", "Response: " & json, "", "RestAPI_Connector", "ExecuteCall_GET")
+                        End If
+                    Catch ex As Exception
+
+                    End Try
+                    Return json
+
+                Else
+                    Return Nothing
+                End If
             End Using
 
         Catch ex As Exception

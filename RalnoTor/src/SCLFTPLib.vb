@@ -613,8 +613,7 @@ Public Class SCLFTPLib
             ' The loop ends at end of stream. An empty listing gives an empty table
             ' that still has its DirectoryName column.
             Do While Not responseReader.EndOfStream
-                ' Each stored value is the bare name, so a listed entry "reports"
-                ' is stored as "reports".
+                ' Each row holds one name as the server lists it.
                 dt.Rows.Add(responseReader.ReadLine)
             Loop
 
@@ -672,8 +671,7 @@ Public Class SCLFTPLib
             dt.Columns.Add("DirectoryName", GetType(System.String))
 
             Do While Not responseReader.EndOfStream
-                ' Each stored value is the bare name, as in the shorter overload,
-                ' so callers receive the name as listed.
+                ' Each row holds one name as the server lists it.
                 dt.Rows.Add(responseReader.ReadLine)
             Loop
 
