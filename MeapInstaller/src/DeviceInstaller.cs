@@ -267,9 +267,8 @@ namespace MeapInstaller
             pbMFPInstallationLogic.MarqueeAnimationSpeed = 50;
             // Every control in panel12 is disabled so settings cannot change while the
             // installation is running.
-            foreach (var txt in panel12.Controls)
+            foreach (Control c in panel12.Controls)
             {
-                Control c = (Control)txt;
                 c.Enabled = false;
             }
             btnMFPInstallation.Enabled = false;
