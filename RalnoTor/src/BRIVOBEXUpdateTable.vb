@@ -47,10 +47,10 @@ Public Class BRIVOBEXUpdateTable
             Dim COn = GetConnectionString()
             Using SQLa As New SqlConnection(COn)
                 SQLa.Open()
+                Dim tableExists = CheckIFExists(SQLa, OldTable, "U")
                 ' The comparison runs only for an existing table, so a missing table goes on to
                 ' the create step below.
-                If CheckIFExists(SQLa, OldTable, "U") AndAlso IsSQLSameAsTable(SQLa, sql) Then Return Nothing
-                Dim tableExists = CheckIFExists(SQLa, OldTable, "U")
+                If tableExists AndAlso IsSQLSameAsTable(SQLa, sql) Then Return Nothing
                 Dim historyExists = CheckIFExists(SQLa, OldHTable, "U")
                 If tableExists Then
                     OldDT = BRIVOBEXBaseClass.GetList2WithConnectionString("Select * From " & OldTable, COn, Nothing, False, 60, "SQL", Nothing)
