@@ -226,7 +226,9 @@ Public Class BRIVOBEXDocumentViewer
                                 ' file.
                                 Dim tmpPath As String = _FilePath
 
-                                WebBrowser.Navigate(CreateHTMLFile(strHeader, True))
+                                ' The mark of the web opens the mail in the Internet zone, not the
+                                ' local machine zone of a file on this disk.
+                                WebBrowser.Navigate(CreateHTMLFile("<!-- saved from url=(0014)about:internet -->" + strHeader, True))
                                 WebBrowser.Visible = True
                                 WebBrowser.BringToFront()
                                 DocLoaded = True
@@ -494,7 +496,7 @@ Public Class BRIVOBEXDocumentViewer
         Try
 
             With objBRIVOBEXDocument
-                If isFileOpenOrReadOnly(inPath) = True Then
+                If System.IO.File.Exists(inPath) AndAlso isFileOpenOrReadOnly(inPath) = True Then
                     MessageBox.Show("The Document is still open in the background." + vbCrLf + "Please close the document and press OK to continue..", "Cannot Access Document", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     ' Polls without pausing and blocks this thread until the file can be opened
                     ' exclusively, that is, until whatever application holds it lets it go.
@@ -541,7 +543,7 @@ Public Class BRIVOBEXDocumentViewer
         Try
 
             With objBRIVOBEXDocument
-                If isFileOpenOrReadOnly(_FilePath) = True Then
+                If System.IO.File.Exists(_FilePath) AndAlso isFileOpenOrReadOnly(_FilePath) = True Then
                     MessageBox.Show("The Document is still open in the background." + vbCrLf + "Please close the document and press OK to continue..", "Cannot Access Document", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     While isFileOpenOrReadOnly(_FilePath) = True
                         'Do nothing until file is open or it has been updated.

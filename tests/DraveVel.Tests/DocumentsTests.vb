@@ -147,6 +147,15 @@ Public Class DocumentsTests
 
             Assert.Null(DbValue("SELECT SysRef FROM Documents WHERE FK_SysRef = @FK", "FK", fk))
 
+            ' A copy deleted meanwhile is not waited for: the save fails.
+            Dim viewer As BRIVOBEXDocumentViewer = Part(Of BRIVOBEXDocumentViewer)(editor, "BrivobexDocumentViewer")
+            Dim kept As Byte() = IO.File.ReadAllBytes(viewer.FilePath)
+            IO.File.Delete(viewer.FilePath)
+            Dim saving = Threading.Tasks.Task.Run(Function() viewer.SaveDocumentToSQL("CLIENT", fk, "Notes"))
+            Assert.True(saving.Wait(10000))
+            Assert.False(saving.Result)
+            IO.File.WriteAllBytes(viewer.FilePath, kept)
+
             ' Still open in another program: asked to close it; the save goes on once it is closed.
             summary.Text = "Notes"
             Dim lock As New IO.FileStream(Part(Of BRIVOBEXDocumentViewer)(editor, "BrivobexDocumentViewer").FilePath, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None)
