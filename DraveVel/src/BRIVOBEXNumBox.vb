@@ -199,8 +199,8 @@ Public Class BRIVOBEXNumBox
             End If
 
             ' MONEY keeps its two decimals. Every other mode goes through the trailing-zero trim
-            ' after validation.
-            If _brivobexMode <> NumberMode.MONEY Then
+            ' after validation, except the partial entry "0.", which keeps its point.
+            If _brivobexMode <> NumberMode.MONEY AndAlso txtNum.Text <> "0." Then
                 txtNum.Text = DoRemoveTrailingZeroes(txtNum.Text)
             End If
 
@@ -209,11 +209,10 @@ Public Class BRIVOBEXNumBox
 
     ''' <summary>
     ''' Trims zeros only after a decimal point, then drops a bare trailing point. "1.2500" gives
-    ''' "1.25", "3.0000" gives "3", and "100" stays "100". When the option is on, the input must be
-    ''' non-empty, because Substring is given a negative start otherwise.
+    ''' "1.25", "3.0000" gives "3", and "100" stays "100". An empty input comes back unchanged.
     ''' </summary>
     Private Function DoRemoveTrailingZeroes(ByVal input As String) As String
-        If _RemoveTrailingZeroes Then
+        If _RemoveTrailingZeroes AndAlso input <> "" Then
             If input.Contains(".") And input.Substring(input.Length - 1) = "0" Then
                 Return DoRemoveTrailingZeroes(input.Substring(0, input.Length - 1))
             Else
@@ -528,7 +527,7 @@ Public Class BRIVOBEXNumBox
                 End Try
                 ' Years outside 1800 to 2100 are rejected with their own message after the format
                 ' check.
-                If (Not txtNum.Text = "" AndAlso (CType(txtNum.Text, Double) < 1800 Or CType(txtNum.Text, Double) > 2100)) _
+                If (Not txtNum.Text = "" AndAlso IsNumeric(txtNum.Text) AndAlso (CType(txtNum.Text, Double) < 1800 Or CType(txtNum.Text, Double) > 2100)) _
                     Then
                     ErrorProvider1.SetError(txtNum, "Incorrect Year range. Range is between 1800 and 2100.")
                     If Not e Is Nothing Then
@@ -666,20 +665,24 @@ Public Class BRIVOBEXNumBox
         ' A maximum of 0 means no upper limit. A value over the limit is replaced through the
         ' setter, which raises TextChanged again. The nested call sees an in-range value and
         ' raises BRIVOBEXTextChanged, and this outer call stays silent, so the event fires once.
-        If brivobexMaximumValue > 0 Then
-            If brivobexTextValue > CDec(brivobexMaximumValue) Then
-                SOK = False
-                Me.brivobexText = brivobexMaximumValue
+        ' Text that does not read as a number yet, such as "1-2", is not compared.
+        Try
+            If brivobexMaximumValue > 0 Then
+                If brivobexTextValue > CDec(brivobexMaximumValue) Then
+                    SOK = False
+                    Me.brivobexText = brivobexMaximumValue
+                End If
             End If
-        End If
-        ' With no minimum set, no lower limit applies. Otherwise the same clamp-and-re-raise rule
-        ' as the maximum applies.
-        If BrivobexMinimumValue.HasValue Then
-            If (brivobexTextValue < BrivobexMinimumValue) Then
-                SOK = False
-                Me.brivobexText = BrivobexMinimumValue.Value
+            ' With no minimum set, no lower limit applies. Otherwise the same clamp-and-re-raise rule
+            ' as the maximum applies.
+            If BrivobexMinimumValue.HasValue Then
+                If (brivobexTextValue < BrivobexMinimumValue) Then
+                    SOK = False
+                    Me.brivobexText = BrivobexMinimumValue.Value
+                End If
             End If
-        End If
+        Catch ex As FormatException
+        End Try
 
         If SOK Then
             ' _Changed remembers an accepted edit until focus leaves, where it drives

@@ -324,8 +324,8 @@ Public Class BRIVOBEXNumberBox
             If Me.Text <> "0." Then BRIVOBEXValidateValue()
 
             ' MONEY always keeps its two decimals. Other modes lose trailing zeroes only when
-            ' RemoveTrailingZeroes is set.
-            If _brivobexMode <> NumberMode.MONEY Then
+            ' RemoveTrailingZeroes is set, and "0." keeps its point.
+            If _brivobexMode <> NumberMode.MONEY AndAlso Me.Text <> "0." Then
                 Me.Text = DoRemoveTrailingZeroes(Me.Text)
             End If
         End Set
@@ -731,7 +731,7 @@ Public Class BRIVOBEXNumberBox
                 End Try
                 ' Years from 1800 to 2100 inclusive pass. The text is converted to a number for
                 ' the comparison.
-                If Me.Text <> "" AndAlso (Me.Text < 1800 Or Me.Text > 2100) Then
+                If Me.Text <> "" AndAlso IsNumeric(Me.Text) AndAlso (Me.Text < 1800 Or Me.Text > 2100) Then
                     If Not e Is Nothing Then
                         e.Cancel = True
                     End If
@@ -778,9 +778,12 @@ Public Class BRIVOBEXNumberBox
         ' A limit of zero means no limit, so a maximum applies only when above zero and a minimum
         ' only when nonzero. Clamping goes through brivobexText, which re-enters this handler with
         ' the clamped value. That inner pass raises BRIVOBEXTextChanged, so the outer pass must not
-        ' raise it again.
-        If _brivobexMaximumValue > 0 AndAlso brivobexTextValue > _brivobexMaximumValue Then numvalid = False : brivobexText = Me.brivobexMaximumValue
-        If _brivobexMinimumValue <> 0 AndAlso brivobexTextValue < _brivobexMinimumValue Then numvalid = False : brivobexText = Me.brivobexMinimumValue
+        ' raise it again. Text that does not read as a number yet, such as "1-2", is not compared.
+        Try
+            If _brivobexMaximumValue > 0 AndAlso brivobexTextValue > _brivobexMaximumValue Then numvalid = False : brivobexText = Me.brivobexMaximumValue
+            If _brivobexMinimumValue <> 0 AndAlso brivobexTextValue < _brivobexMinimumValue Then numvalid = False : brivobexText = Me.brivobexMinimumValue
+        Catch ex As FormatException
+        End Try
 
         If numvalid Then
             _Changed = True
@@ -824,7 +827,7 @@ Public Class BRIVOBEXNumberBox
     ''' zeroes, so "100" stays "100". It does nothing unless RemoveTrailingZeroes is set.
     ''' </summary>
     Private Function DoRemoveTrailingZeroes(ByVal input As String) As String
-        If _RemoveTrailingZeroes Then
+        If _RemoveTrailingZeroes AndAlso input <> "" Then
             'Removing trailing zeo implementation
             If input.Contains(".") And input.Substring(input.Length - 1) = "0" Then
                 Return DoRemoveTrailingZeroes(input.Substring(0, input.Length - 1))

@@ -76,6 +76,34 @@ Public Class ControlTests
         year.BRIVOBEXValidateValue(check)
         Assert.True(check.Cancel)
         Assert.Equal("Incorrect Year range. Range is between 1800 and 2100.", Part(Of ErrorProvider)(year, "ErrorProvider1").GetError(year.txtNum))
+
+        ' With trailing zeroes trimmed: an empty year is kept, a year that is no number is a format
+        ' error, "." over the whole value starts "0.", and a minus inside the digits is not compared.
+        year.RemoveTrailingZeroes = True
+        year.brivobexText = ""
+        year.txtNum.Text = "19x5"
+        check = New ComponentModel.CancelEventArgs()
+        year.BRIVOBEXValidateValue(check)
+        Assert.True(check.Cancel)
+        Assert.Equal("Incorrect Year format.", Part(Of ErrorProvider)(year, "ErrorProvider1").GetError(year.txtNum))
+        Dim ratio As New BRIVOBEXNumBox() With {.brivobexMode = BRIVOBEXNumBox.NumberMode.RATE, .RemoveTrailingZeroes = True, .brivobexMaximumValue = 100}
+        ratio.brivobexText = "1.5"
+        ratio.txtNum.SelectAll()
+        Assert.True(KeyPress(ratio.txtNum, "."c).Handled)
+        Assert.Equal("0.", ratio.txtNum.Text)
+        ratio.txtNum.Text = "1-2"
+        Dim years As New BRIVOBEXNumberBox() With {.brivobexMode = BRIVOBEXNumberBox.NumberMode.YEAR, .RemoveTrailingZeroes = True}
+        years.brivobexText = ""
+        years.Text = "19x5"
+        check = New ComponentModel.CancelEventArgs()
+        Raise(years, "OnValidating", check)
+        Assert.True(check.Cancel)
+        Dim rate As New BRIVOBEXNumberBox() With {.brivobexMode = BRIVOBEXNumberBox.NumberMode.RATE, .RemoveTrailingZeroes = True}
+        rate.brivobexText = "1.5"
+        rate.SelectAll()
+        Assert.True(KeyPress(rate, "."c).Handled)
+        Assert.Equal("0.", rate.Text)
+        money.Text = "1-2"
     End Sub
 
     <Fact>
