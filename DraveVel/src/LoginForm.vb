@@ -136,8 +136,9 @@ Public Class LoginForm
 
     Private Sub LoginForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
-        ' Auto-login accepts any Windows account whose name matches a stored user, without a
-        ' password, and sets OK before the form is shown.
+        ' Auto-login accepts a domain account whose name matches a stored user, without a
+        ' password, and sets OK before the form is shown. A local account of this machine
+        ' (MACHINE\USERNAME) is no domain user and is not logged in.
         If _AutoLoginIfADUserExists Then
 
             Dim longName As String = My.User.Name 'Normally in the form:  USERSERVER\USERNAME
@@ -146,7 +147,7 @@ Public Class LoginForm
 
             LoggedUser.CurrentUser.UserName = username
 
-            If LoggedUser.CurrentUser.ExistsByName(username, Nothing) Then
+            If Not String.Equals(parts(0), Environment.MachineName, StringComparison.OrdinalIgnoreCase) AndAlso LoggedUser.CurrentUser.ExistsByName(username, Nothing) Then
 
                 LoggedUser.CurrentUser.RegisterLoginDateTime()
 

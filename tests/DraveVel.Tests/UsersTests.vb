@@ -28,7 +28,8 @@ Public Class UsersTests
         Assert.False(IsDBNull(UserRow(known.SysRef)("LastLoginDate")))
     End Sub
 
-    ' Auto-login takes the Windows account's name (after the domain) without a password.
+    ' Auto-login takes the Windows account's name (after the domain) without a password; a local
+    ' account of this machine is not logged in.
     <Fact>
     Public Sub AutoLoginTakesTheAccountName()
         Dim known As User = NewUser("secret")
@@ -40,6 +41,11 @@ Public Class UsersTests
                 Assert.Equal(DialogResult.OK, form.DialogResult)
             End Using
             Thread.CurrentPrincipal = New GenericPrincipal(New GenericIdentity("DOMAIN\nobody_" & Guid.NewGuid().ToString("N")), Nothing)
+            Using form As New LoginForm(True)
+                form.Show()
+                Assert.Equal(DialogResult.Cancel, form.DialogResult)
+            End Using
+            Thread.CurrentPrincipal = New GenericPrincipal(New GenericIdentity(Environment.MachineName & "\" & known.UserName), Nothing)
             Using form As New LoginForm(True)
                 form.Show()
                 Assert.Equal(DialogResult.Cancel, form.DialogResult)
