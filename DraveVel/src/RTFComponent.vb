@@ -250,9 +250,7 @@ Public Class RTFComponent
         SaveFileDialog1.DefaultExt = "rtf"
         SaveFileDialog1.Filter = "Rich Text Files|*.rtf|Text Files|*.txt|HTML Files|*.htm|All Files|*.*"
         SaveFileDialog1.FilterIndex = 1
-        SaveFileDialog1.ShowDialog()
-
-        If SaveFileDialog1.FileName <> "" Then
+        If SaveFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK AndAlso SaveFileDialog1.FileName <> "" Then
             ' get the filename extension. Used to choose DataFormat
             FileExtension = IO.Path.GetExtension(SaveFileDialog1.FileName)
             FileExtension = FileExtension.ToUpper

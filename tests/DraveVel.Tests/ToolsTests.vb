@@ -192,6 +192,12 @@ Public Class ToolsTests
             dialogs.Answers.Enqueue(file)
             dialogs.Run(Sub() Part(Of ToolStripMenuItem)(editor, "mnuitmSaveAs").PerformClick())
             Assert.Contains("one two one", IO.File.ReadAllText(file))
+            ' Save As cancelled: the file keeps what it had.
+            box.Text = "cancelled"
+            dialogs.Answers.Enqueue("")
+            dialogs.Run(Sub() Part(Of ToolStripMenuItem)(editor, "mnuitmSaveAs").PerformClick())
+            Assert.Contains("one two one", IO.File.ReadAllText(file))
+            box.Modified = False
             Part(Of ToolStripMenuItem)(editor, "mnuitmNew").PerformClick()
             Assert.Equal("", box.Text)
             dialogs.Answers.Enqueue(file)
