@@ -131,9 +131,12 @@ Public Class BRIVOBEXActiveXScriptControl
 
     Public Sub AddObject(ByVal inName As String, ByVal inValue As Object)
 
-        If inValue Is Nothing Then
+        If inValue Is Nothing OrElse IsDBNull(inValue) Then
             inValue = ""
         End If
+        ' The type is taken before the value is cleaned up as text below, so numbers and dates
+        ' keep their own branch.
+        Dim inType As Type = inValue.GetType
 
         ' Double quotes are stripped because string values are written into the script inside
         ' "..." and an inner quote would end the literal.
@@ -171,7 +174,7 @@ Public Class BRIVOBEXActiveXScriptControl
 
         ' String values are quoted, Date values become #...# literals, and anything else is
         ' written as raw script text.
-        Select Case inValue.GetType
+        Select Case inType
             Case GetType(String)
                 ' Split cuts at the first underscore, not at the marker, so "12_|_x" gives "12"
                 ' and "a_b_|_c" gives "a".

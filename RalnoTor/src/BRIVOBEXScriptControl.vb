@@ -80,9 +80,12 @@ Public Class BRIVOBEXScriptControl
   Public Sub AddObject(ByVal inName As String, ByVal inValue As Object)
     Dim inType As Type
 
-    If inValue Is Nothing Then
+    If inValue Is Nothing OrElse IsDBNull(inValue) Then
       inValue = ""
     End If
+    ' The type is taken before the value is cleaned up as text, so numbers and dates keep their
+    ' own branch below.
+    inType = inValue.GetType
     inValue = BRIVOBEXBaseClass.RemoveChars(inValue.ToString, False, True, True, True).Replace("""", "")
 
     Try
@@ -98,8 +101,6 @@ Public Class BRIVOBEXScriptControl
     End Try
 
     inName = System.Text.RegularExpressions.Regex.Replace(inName, "[^a-zA-Z0-9_]", " ")
-
-    inType = inValue.GetType
 
     Select Case inType
       Case GetType(String)

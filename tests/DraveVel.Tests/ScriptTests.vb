@@ -10,11 +10,13 @@ Public Class ScriptTests
             sc.AddObject("Net Amount%", 12.5)
             sc.AddObject("Type", "Gold")
             sc.AddObject("%", 1)
+            sc.AddObject("Due", #1/31/2024#)
             sc.AddCode("Function Twice(x)" & vbCrLf & "Twice = x * 2" & vbCrLf & "End Function")
 
             Assert.Equal(25.0, sc.Evaluate("Twice(Net_Amount)"))
-            ' Objects are written as text: + joins them.
-            Assert.Equal("12.512.5", sc.Evaluate("Net_Amount + Net_Amount"))
+            ' Numbers are added as numbers and dates as dates.
+            Assert.Equal(25.0, sc.Evaluate("Net_Amount + Net_Amount"))
+            Assert.Equal(CObj(#1/31/2024#), sc.Evaluate("Due"))
             Assert.Equal("big", sc.Evaluate("IIF(Net_Amount > 10, ""big"", ""small"")"))
             Assert.Equal("Gold", sc.Evaluate("NVL(mType, ""none"")"))
             Assert.Equal(3.5, sc.Evaluate("SUM(Array(1, """", 2.5))"))

@@ -9,11 +9,13 @@ Public Class ScriptTests
         Dim sc As New BRIVOBEXScriptControl
         sc.AddObject("Net Amount", 12.5)
         sc.AddObject("Customer", "Acme" & vbCrLf & "Ltd")
+        sc.AddObject("Due", #1/31/2024#)
         sc.AddCode("Function Twice(x)" & vbNewLine & "Twice = x * 2" & vbNewLine & "End Function")
 
         Assert.Equal(25.0, sc.Evaluate("Twice(Net_Amount)"))
-        ' Objects are written as text: + joins them.
-        Assert.Equal("12.512.5", sc.Evaluate("Net_Amount + Net_Amount"))
+        ' Numbers are added as numbers and dates as dates.
+        Assert.Equal(25.0, sc.Evaluate("Net_Amount + Net_Amount"))
+        Assert.Equal(CObj(#1/31/2024#), sc.Evaluate("Due"))
         Assert.Equal("Acme Ltd", sc.Evaluate("Customer"))
         Assert.Equal("small", sc.Evaluate("IIF(Net_Amount > 100, ""big"", ""small"")"))
         Assert.Equal("none", sc.Evaluate("NVL(""  "", ""none"")"))
