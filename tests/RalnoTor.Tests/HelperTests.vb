@@ -87,6 +87,8 @@ Public Class HelperTests
             "<p>Hello&nbsp;<b>World</b> &amp; more</p><br>Next line<table><tr><td>a</td><td>b</td></tr></table></body></html>", problem)
         Assert.Equal(" " & vbCr & vbCr & "Hello World  more" & vbCr & "Next line" & vbCr & vbCr & vbTab & "a" & vbTab & "b", text)
         Assert.Equal("", problem)
+        ' Text between two script or style blocks stays.
+        Assert.Equal("a b", BRIVOBEXBaseClass.StripHTML("<script>x()</script>a<style>p {}</style> b<script>y()</script>", problem))
 
         Assert.Null(BRIVOBEXBaseClass.StripHTML(Nothing, problem))
         Assert.NotEqual("", problem)
