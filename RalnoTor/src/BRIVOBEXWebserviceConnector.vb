@@ -730,13 +730,13 @@ Public Class BRIVOBEXWebserviceConnector
                         s_message = s_message & "<" & dr_main_param.Item("Name") & ">"
                         For Each dr_complex_detail As DataRow In dt_complex_info.Rows
                             s_message = s_message & "<" & dr_complex_detail.Item("Name") & ">"
-                            s_message = s_message & dr_complex_detail.Item("Value").ToString
+                            s_message = s_message & System.Security.SecurityElement.Escape(dr_complex_detail.Item("Value").ToString)
                             s_message = s_message & "</" & dr_complex_detail.Item("Name") & ">"
                         Next
                         s_message = s_message & "</" & dr_main_param.Item("Name") & ">"
                     Else
                         s_message = s_message & "<" & dr_main_param.Item("Name") & ">"
-                        s_message = s_message & dr_main_param.Item("Value").ToString
+                        s_message = s_message & System.Security.SecurityElement.Escape(dr_main_param.Item("Value").ToString)
                         s_message = s_message & "</" & dr_main_param.Item("Name") & ">"
                     End If
                 Else
@@ -986,10 +986,10 @@ Public Class BRIVOBEXWebserviceConnector
                                             If String_Equals(dr_complex_detail.Item("DataType"), "boolean", False) Then
                                                 s_message &= IIf(ParseBoolean(dr_complex_detail.Item("Value"), False), "1", "0")
                                             Else
-                                                s_message &= dr_complex_detail.Item("Value").ToString
+                                                s_message &= System.Security.SecurityElement.Escape(dr_complex_detail.Item("Value").ToString)
                                             End If
                                         Catch ex As Exception
-                                            s_message &= dr_complex_detail.Item("Value").ToString
+                                            s_message &= System.Security.SecurityElement.Escape(dr_complex_detail.Item("Value").ToString)
                                         End Try
                                         If String_StartsWith(dr_complex_detail.Item("Namespace"), "urn:", False) Then
                                             s_message &= "</urn:" & dr_complex_detail.Item("Name").ToString.Split(".")(1) & ">"
@@ -1014,10 +1014,10 @@ Public Class BRIVOBEXWebserviceConnector
                                         If String_Equals(dr_complex_detail.Item("DataType"), "boolean", False) Then
                                             s_message &= IIf(ParseBoolean(dr_complex_detail.Item("Value"), False), "1", "0")
                                         Else
-                                            s_message &= dr_complex_detail.Item("Value").ToString
+                                            s_message &= System.Security.SecurityElement.Escape(dr_complex_detail.Item("Value").ToString)
                                         End If
                                     Catch ex As Exception
-                                        s_message &= dr_complex_detail.Item("Value").ToString
+                                        s_message &= System.Security.SecurityElement.Escape(dr_complex_detail.Item("Value").ToString)
                                     End Try
                                     s_message &= "</" & dr_complex_detail.Item("Name") & ">"
                                 Next
@@ -1037,10 +1037,10 @@ Public Class BRIVOBEXWebserviceConnector
                                 If String_Equals(dr_main_param.Item("DataType"), "boolean", False) Then
                                     s_message &= IIf(ParseBoolean(dr_main_param.Item("Value"), False), "1", "0")
                                 Else
-                                    s_message &= dr_main_param.Item("Value").ToString
+                                    s_message &= System.Security.SecurityElement.Escape(dr_main_param.Item("Value").ToString)
                                 End If
                             Catch ex As Exception
-                                s_message &= dr_main_param.Item("Value").ToString
+                                s_message &= System.Security.SecurityElement.Escape(dr_main_param.Item("Value").ToString)
                             End Try
                             If String_StartsWith(dr_main_param.Item("Namespace"), "urn:", False) Then
                                 s_message &= "</urn:" & dr_main_param.Item("Name") & ">"

@@ -22,6 +22,9 @@ Public Class WebServiceTests
         params.Select("Name = 'inDBConnectionName'")(0)("Value") = "BRIVOBEXDefaultDB"
         Dim result As DataSet = ws.ExecuteCall("GetListSQL", params)
         Assert.Equal("admin", result.Tables(0).Rows(0)("UserName"))
+        ' A value with markup characters reaches the service as it was given.
+        params.Select("Name = 'strQuery'")(0)("Value") = "SELECT UserName FROM Users WHERE UserName <> '' AND UserName = 'admin'"
+        Assert.Equal("admin", CType(ws.ExecuteCall("GetListSQL", params), DataSet).Tables(0).Rows(0)("UserName"))
 
         Assert.Equal("Hello World", ws.ExecuteCall("HelloWorld", ws.GetParametersByMethod("HelloWorld")))
     End Sub
