@@ -367,7 +367,7 @@ Public Class BRIVOBEXWebserviceConnector
                 schemaeTagElementsA.Descendants.Where(Function(f) f.Name.LocalName = "schema").Remove()
                 For Each importElement As XElement In importElements
 
-                    Dim y As XDocument = XDocument.Load(importElement.Attribute("namespace").Value + "\" + importElement.Attribute("schemaLocation").Value)
+                    Dim y As XDocument = XDocument.Load(New Uri(New Uri(_Url), importElement.Attribute("schemaLocation").Value).AbsoluteUri)
                     Dim complextypes As New List(Of XElement)
                     complextypes = (From f3 In y.Elements().Descendants() Where f3.Name.LocalName = "complexType").ToList()
                     Dim ff As XNode = y.Document.FirstNode
@@ -760,6 +760,7 @@ Public Class BRIVOBEXWebserviceConnector
             l_Response = CType(l_request.GetResponse(), HttpWebResponse)
             Dim sr_Reader As New StreamReader(l_Response.GetResponseStream(), System.Text.Encoding.UTF8)
             Dim s_Response As String = sr_Reader.ReadToEnd()
+            l_Response.Close()
 
             Dim lst_params As New List(Of Parameter)
 
@@ -935,8 +936,8 @@ Public Class BRIVOBEXWebserviceConnector
             End If
             For Each dr As DataRow In dt_current_method_parameters.Rows
                 If String_StartsWith(dr.Item("Namespace"), "urn:", False) Then
-                    If Not lst_namespaces.Contains(s_out_namespace) Then
-                        lst_namespaces.Add(s_out_namespace)
+                    If Not lst_namespaces.Contains(dr.Item("Namespace")) Then
+                        lst_namespaces.Add(dr.Item("Namespace"))
                     End If
                 End If
             Next
@@ -973,7 +974,7 @@ Public Class BRIVOBEXWebserviceConnector
                                 If Not s_message.Contains("<" & dr_main_param.Item("Name").ToString.Split(".")(0) & ">") Then
                                     Dim dr_items() As DataRow
 
-                                    dr_items = dt_current_method_parameters.Select("Name Like '%" & dr_main_param.Item("Name").ToString.Split(".")(0) & "%'")
+                                    dr_items = dt_current_method_parameters.Select("Name Like '" & dr_main_param.Item("Name").ToString.Split(".")(0) & ".%'")
 
                                     s_message &= "<" & dr_main_param.Item("Name").ToString.Split(".")(0) & IIf(Not inAddMethodName, " xmlns=""" & GetNamespace & """>", ">")
                                     For Each dr_complex_detail As DataRow In dr_items

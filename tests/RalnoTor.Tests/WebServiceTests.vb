@@ -27,6 +27,16 @@ Public Class WebServiceTests
         Assert.Equal("admin", CType(ws.ExecuteCall("GetListSQL", params), DataSet).Tables(0).Rows(0)("UserName"))
 
         Assert.Equal("Hello World", ws.ExecuteCall("HelloWorld", ws.GetParametersByMethod("HelloWorld")))
+
+        ' A schema imported by a WSDL file is read from its location beside the file.
+        Dim folder As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
+        IO.File.WriteAllText(IO.Path.Combine(folder, "types.xsd"), "<s:schema xmlns:s=""http://www.w3.org/2001/XMLSchema"" targetNamespace=""urn:types""><s:complexType name=""Item"" /></s:schema>")
+        Dim wsdl As String = IO.Path.Combine(folder, "service.wsdl")
+        IO.File.WriteAllText(wsdl, "<definitions xmlns=""http://schemas.xmlsoap.org/wsdl/""><types><s:schema xmlns:s=""http://www.w3.org/2001/XMLSchema"">" &
+                                   "<s:import namespace=""urn:types"" schemaLocation=""types.xsd"" /></s:schema></types></definitions>")
+        Using wsdlFile As IO.Stream = IO.File.OpenRead(wsdl)
+            Assert.Contains("name=""Item""", New BRIVOBEXWebserviceConnector(wsdl).Merge(wsdlFile))
+        End Using
     End Sub
 
     <Fact>
