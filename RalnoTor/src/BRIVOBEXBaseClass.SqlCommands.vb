@@ -82,9 +82,10 @@ Partial Public Class BRIVOBEXBaseClass
                 Try
                     ds = RESTAPIClient.ConsumeRoutingAPI(inRoutingAPISettings, "GenericQueryInLine", strQUERY, Nothing, inDBConnectionName, scalarValue, Nothing, Nothing, "")
                 Catch ex As Exception
+                    Throw
                 End Try
-                ' Routing failures are swallowed by the inner Try, so the caller gets Nothing with
-                ' no log entry. It never gets the New Object sentinel from this path.
+                ' A routing failure goes to the outer Catch, as on the database path. A routed
+                ' call that returns no row gives Nothing.
                 scalarValue = Nothing
                 If Not ds Is Nothing AndAlso ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
                     scalarValue = ds.Tables(0).Rows(0)(0)
@@ -152,9 +153,10 @@ Partial Public Class BRIVOBEXBaseClass
                 Try
                     ds = RESTAPIClient.ConsumeRoutingAPI(inRoutingAPISettings, "GenericQueryInLine", strCommand, inParams, inDbConnectionName, scalarValue, Nothing, Nothing, "")
                 Catch ex As Exception
+                    Throw
                 End Try
-                ' Routing failures are swallowed by the inner Try, so the caller gets Nothing with
-                ' no log entry.
+                ' A routing failure goes to the outer Catch, as on the database path. A routed
+                ' call that returns no row gives Nothing.
                 scalarValue = Nothing
                 If Not ds Is Nothing AndAlso ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
                     scalarValue = ds.Tables(0).Rows(0)(0)

@@ -83,6 +83,8 @@ Public Class WebServiceTests
         Dim routing As New RoutingAPISettings With {.WS_UseWebService = True, .WS_WebServiceURL = Api, .WS_Username = "routing", .WS_AuthenticationKey = "wrong"}
         Assert.Throws(Of WebException)(Function() BRIVOBEXBaseClass.GetList2("SELECT 1", Nothing, Nothing, True, inRoutingAPISettings:=routing))
         Assert.Equal(0, BRIVOBEXBaseClass.GetList2("SELECT 1", inRoutingAPISettings:=routing).Rows.Count)
+        Assert.Throws(Of WebException)(Function() BRIVOBEXBaseClass.GetSQLSingleValue("SELECT 1", inHandleErrorsOutside:=True, inRoutingAPISettings:=routing))
+        Assert.Throws(Of WebException)(Function() BRIVOBEXBaseClass.GetSQLSingleValue("SELECT @A", New Object(,) {{"A", DbType.Int32, 1}}, inHandleErrorsOutside:=True, inRoutingAPISettings:=routing))
     End Sub
 
 End Class
