@@ -384,7 +384,10 @@ Public Class BRIVOBEXDocumentViewer
             End If
 
             'Setup the Document Filename. We will name it the 'Blob' Reference so that we can reference it for deletion if needed.
-            DocFilename = RootPath + TempFolderName + objBRIVOBEXDocument.FK_TableRef.Trim + "." + objBRIVOBEXDocument.FK_SysRef.ToString.Trim + "." + objBRIVOBEXDocument.Summary.Trim + objBRIVOBEXDocument.FileExtension
+            ' Characters that no file name may hold are replaced in the summary part.
+            Dim s_summary As String = objBRIVOBEXDocument.Summary.Trim
+            RalnoTor.BRIVOBEXBaseClass.RemoveIllegalFolderFileChars(s_summary, "_")
+            DocFilename = RootPath + TempFolderName + objBRIVOBEXDocument.FK_TableRef.Trim + "." + objBRIVOBEXDocument.FK_SysRef.ToString.Trim + "." + s_summary + objBRIVOBEXDocument.FileExtension
 
             ' The folder was just deleted, so an existing file here means the delete did not
             ' succeed. That file is then reused as is.

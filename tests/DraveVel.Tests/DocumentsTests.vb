@@ -165,6 +165,12 @@ Public Class DocumentsTests
             Assert.Equal(ObjectStatus.Browse, editor.objStatus)
             Assert.Equal(".html", DbValue("SELECT FileExtension FROM Documents WHERE FK_SysRef = @FK", "FK", fk))
         End Using
+
+        ' A stored summary that no file name may hold still opens its working copy.
+        BRIVOBEXBaseClass.DoSQLCmd("UPDATE Documents SET Summary = 'Notes 1/2' WHERE FK_SysRef = @FK", {{"FK", DbType.Int32, fk}})
+        Using editor As New Form_WordEditor("CLIENT", fk, CInt(DbValue("SELECT SysRef FROM Documents WHERE FK_SysRef = @FK", "FK", fk)))
+            Assert.Equal("<p>Hello</p>", IO.File.ReadAllText(Part(Of BRIVOBEXDocumentViewer)(editor, "BrivobexDocumentViewer").FilePath))
+        End Using
     End Sub
 
 
